@@ -202,14 +202,14 @@ Partial Class FrmDBSync
     Friend WithEvents checkLBTabellen As CheckedListBox
     Friend WithEvents TimerAutoSchliessen As Timer
     Friend WithEvents PanelOben As Panel
-    Friend WithEvents LblHeadline As Label
+    Friend WithEvents LblHeadline As System.Windows.Forms.Label
     Friend WithEvents Divider1 As Divider
-    Friend WithEvents LblUeberschrift As Label
-    Friend WithEvents CmdSchliessen As Button
-    Friend WithEvents CmdAbbruch As Button
-    Friend WithEvents lblAutoSchliessen As Label
-    Friend WithEvents LblFortschritt As Label
-    Friend WithEvents lblFortschrittZeit As Label
-    Friend WithEvents LblAbarbeitung As Label
+    Friend WithEvents LblUeberschrift As System.Windows.Forms.Label
+    Friend WithEvents CmdSchliessen As System.Windows.Forms.Button
+    Friend WithEvents CmdAbbruch As System.Windows.Forms.Button
+    Friend WithEvents lblAutoSchliessen As System.Windows.Forms.Label
+    Friend WithEvents LblFortschritt As System.Windows.Forms.Label
+    Friend WithEvents lblFortschrittZeit As System.Windows.Forms.Label
+    Friend WithEvents LblAbarbeitung As System.Windows.Forms.Label
     Friend WithEvents PBarFortschritt As ProgressBar
 End Class

@@ -116,9 +116,9 @@ Partial Module mdlShopConnectOXID
                         ' Adding one day keeps the licence valid through the whole end day; an end
                         ' date of day D only fails once midnight starting D+1 has passed. The date
                         ' text is converted implicitly, so it must parse in the current culture.
-                        If DateAdd(DateInterval.Day, 1, strDemo) < Now Then
+                        If DateAdd(DateInterval.Day, 1, CDate(strDemo)) < Now Then
                             CSProgrammLizenz.LizenzEndeDatum = CDate("31.12.1999")
-                            Meldung = "Lizenzendedatum aus Lizenz: *" & DateAdd(DateInterval.Day, 1, strDemo).ToString & "* ist kleiner als: " & vbCrLf
+                            Meldung = "Lizenzendedatum aus Lizenz: *" & DateAdd(DateInterval.Day, 1, CDate(strDemo)).ToString & "* ist kleiner als: " & vbCrLf
                             Meldung = Meldung & "Now: " & Now.ToString
                             Protokoll.WriteEntry(Meldung, 999)
                             bolLizenzEndeDatum = True
@@ -151,9 +151,9 @@ Partial Module mdlShopConnectOXID
                         CSProgrammLizenz.ModulKundenspezifischePreise = False
                         Protokoll.WriteEntry("Modul: kundenspezifische Preise - Kein Endedatum in der Lizenzdatei gefunden.", 999)
                     Else
-                        If DateAdd(DateInterval.Day, 1, strDemo) < Now Then
+                        If DateAdd(DateInterval.Day, 1, CDate(strDemo)) < Now Then
                             CSProgrammLizenz.ModulKundenspezifischePreiseEndeDatum = strDemo
-                            Meldung = "Modul: Kundenspezifische Preise Lizenz abgelaufen: *" & DateAdd(DateInterval.Day, 1, strDemo).ToString & "* ist kleiner als: " & vbCrLf
+                            Meldung = "Modul: Kundenspezifische Preise Lizenz abgelaufen: *" & DateAdd(DateInterval.Day, 1, CDate(strDemo)).ToString & "* ist kleiner als: " & vbCrLf
                             Meldung = Meldung & "Now: " & Now.ToString
                             Protokoll.WriteEntry(Meldung, 999)
                             CSProgrammLizenz.ModulKundenspezifischePreiseEndeDatum = CDate("31.12.1999")

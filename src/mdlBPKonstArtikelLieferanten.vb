@@ -1,0 +1,19 @@
+Module mdlBPKonstArtikelLieferanten
+
+    Public BPArtikelLieferanten As BpNT.AutoDataSet
+
+#Region "Tabelle ARTIKELLIEFERANTEN"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Artikellieferanten: der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "ArtNrAdrNr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPArtikelLieferanten_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPArtikelLieferanten, "ARTIKELLIEFERANTEN", "ArtikelLieferanten", "ArtNrAdrNr", "BPArtikelLieferanten_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELLIEFERANTEN_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module

@@ -1,0 +1,19 @@
+Module mdlBPKonstArtikelZusaetze
+
+    Public BPArtikelZusaetze As BpNT.AutoDataSet
+
+#Region "Tabelle ARTIKELZUSAETZE"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Artikelzusätze (Zubehör): der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "ArtNr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPArtikelzusaetze_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPArtikelZusaetze, "ARTIKELZUSAETZE", "ArtikelZusaetze", "ArtNr", "BPArtikelzusaetze_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELZUSAETZE_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module

@@ -1,0 +1,19 @@
+Module mdlBPKonstBenutzer
+
+    Public BPBenutzer As BpNT.AutoDataSet
+
+#Region "Tabelle BENUTZER"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Benutzer: der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPBenutzer_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPBenutzer, "BENUTZER", "Benutzer", "Nr", "BPBenutzer_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("BENUTZER_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module

@@ -1,0 +1,19 @@
+Module mdlBPKonstLagerbestand
+
+    Public BPLagerbestand As BpNT.AutoDataSet
+
+#Region "Tabelle LAGERBESTAND"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Lagerbestand: der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPLagerbestand_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPLagerbestand, "LAGERBESTAND", "Lagerbestand", "Nr", "BPLagerbestand_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("LAGERBESTAND_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module

@@ -1,0 +1,33 @@
+Module mdlBPKonstVersandArchiv
+
+    Public BPVersandArchiv As BpNT.AutoDataSet
+
+#Region "Tabelle VERSANDARCHIV"
+#Region "Feldbezeichnungen von VersandArchiv"
+
+    Public BPVersandarchiv_BelegNr As BpNT.AutoField = Nothing
+
+    '=====================================================================
+    'Ermitteln der Feldbezeichnungen der Tabelle VersandArchiv
+    '=====================================================================
+    Public Sub BPKonstVersandArchiv_init()
+        BPVersandarchiv_BelegNr = BPFeldHolen(BPVersandArchiv, "BelegNr")
+    End Sub
+
+    '=====================================================================
+    'Die Funktion initialisiert das Versandarchiv (Index "Belegnr").
+    '=====================================================================
+    Public Function BPVersandArchiv_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleInitialisiert.Contains("VERSANDARCHIV") Then
+            If Not BPTabelleOeffnen(BPVersandArchiv, "VERSANDARCHIV", "VersandArchiv", "Belegnr", "BPVersandArchiv_Initialisieren") Then Return False
+            BPKonstVersandArchiv_init()
+        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VERSANDARCHIV_INIT") Then
+            BPKonstVersandArchiv_init()
+        End If
+        If MitInit Then BPTabelleInitialisiert.Add("VERSANDARCHIV_INIT")
+        Return True
+    End Function
+#End Region
+#End Region
+
+End Module

@@ -1,0 +1,19 @@
+Module mdlBPKonstVersandarten
+
+    Public BPVersandarten As BpNT.AutoDataSet
+
+#Region "Tabelle VERSANDARTEN"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Versandarten: der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPVersandarten_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPVersandarten, "VERSANDARTEN", "Versandarten", "Nr", "BPVersandarten_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("VERSANDARTEN_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module

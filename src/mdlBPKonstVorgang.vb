@@ -1,0 +1,44 @@
+Module mdlBPKonstVorgang
+
+    Public BPVorgang As BpNT.AutoDataSet
+    ''' <summary>Zweiter Zeiger auf die Vorgänge (Prüfung des Bestellstatus), bewegt BPVorgang nicht.</summary>
+    Public BPVorgang2 As BpNT.AutoDataSet
+    ''' <summary>Spezialobjekt "Vorgang" zum Anlegen von Vorgängen mit Positionen.</summary>
+    Public BPSpecialObjectVorgangAnlegen As BpNT.IAutoVorgang = Nothing
+    ''' <summary>Spezialobjekt "Vorgang" zum Buchen eines Vorgangs.</summary>
+    Public BPSpecialObjectVorgangBuchen As Object = Nothing
+    ''' <summary>Betragsobjekt eines Positionspreises (EPr) beim Anlegen von Vorgangspositionen.</summary>
+    Public BPBetragGrp As BpNT.AutoBetragGrp = Nothing
+
+#Region "Tabelle VORGANG"
+#Region "Feldbezeichnungen von Vorgang"
+
+    Public BPVorgang_BelegNr As BpNT.AutoField = Nothing
+
+    '=====================================================================
+    'Ermitteln der Feldbezeichnungen der Tabelle Vorgang
+    '=====================================================================
+    Public Sub BPKonstVorgang_init()
+        BPVorgang_BelegNr = BPFeldHolen(BPVorgang, "BelegNr")
+    End Sub
+
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Vorgang (Index "BelegNr") und den
+    'zweiten Zeiger für die Prüfungen des Bestellstatus.
+    '=====================================================================
+    Public Function BPVorgang_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleInitialisiert.Contains("VORGANG") Then
+            If Not BPTabelleOeffnen(BPVorgang, "VORGANG", "Vorgang", "BelegNr", "BPVorgang_Initialisieren") Then Return False
+            BPKonstVorgang_init()
+        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANG_INIT") Then
+            BPKonstVorgang_init()
+        End If
+        If MitInit Then BPTabelleInitialisiert.Add("VORGANG_INIT")
+
+        If Not BPTabelleOeffnen(BPVorgang2, "VORGANG2", "Vorgang", "BelegNr", "BPVorgang_Initialisieren") Then Return False
+        Return True
+    End Function
+#End Region
+#End Region
+
+End Module

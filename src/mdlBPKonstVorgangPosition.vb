@@ -1,0 +1,35 @@
+Module mdlBPKonstVorgangPosition
+
+    Public BPVorgangPosition As BpNT.AutoDataSet
+
+#Region "Tabelle VORGANGPOSITION"
+#Region "Feldbezeichnungen von VorgangPosition"
+
+    Public BPVorgangPosition_Belegnr As BpNT.AutoField = Nothing
+    Public BPVorgangPosition_ArtNr As BpNT.AutoField = Nothing
+
+    '=====================================================================
+    'Ermitteln der Feldbezeichnungen der Tabelle VorgangPosition
+    '=====================================================================
+    Public Sub BPKonstVorgangPosition_init()
+        BPVorgangPosition_Belegnr = BPFeldHolen(BPVorgangPosition, "BelegNr")
+        BPVorgangPosition_ArtNr = BPFeldHolen(BPVorgangPosition, "ArtNr")
+    End Sub
+
+    '=====================================================================
+    'Die Funktion initialisiert die Vorgangspositionen (Index "Nr": BelegNr, PosNr).
+    '=====================================================================
+    Public Function BPVorgangPosition_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleInitialisiert.Contains("VORGANGPOSITION") Then
+            If Not BPTabelleOeffnen(BPVorgangPosition, "VORGANGPOSITION", "VorgangPosition", "Nr", "BPVorgangPosition_Initialisieren") Then Return False
+            BPKonstVorgangPosition_init()
+        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANGPOSITION_INIT") Then
+            BPKonstVorgangPosition_init()
+        End If
+        If MitInit Then BPTabelleInitialisiert.Add("VORGANGPOSITION_INIT")
+        Return True
+    End Function
+#End Region
+#End Region
+
+End Module

@@ -1,0 +1,19 @@
+Module mdlBPKonstWarengruppen
+
+    Public BPWarengruppen As BpNT.AutoDataSet
+
+#Region "Tabelle WARENGRUPPEN"
+    '=====================================================================
+    'Die Funktion initialisiert die Tabelle Warengruppen: der Datenzeiger wird über das
+    'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
+    'MitInit wird nur vermerkt.
+    '=====================================================================
+    Public Function BPWarengruppen_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
+        If Not BPTabelleOeffnen(BPWarengruppen, "WARENGRUPPEN", "Warengruppen", "Nr", "BPWarengruppen_Initialisieren") Then Return False
+        If MitInit Then BPTabelleInitialisiert.Add("WARENGRUPPEN_INIT")
+        Return True
+    End Function
+#End Region
+
+End Module
