@@ -27,7 +27,6 @@ Partial Class FrmEinstAllgMySQL
             Cmd4_SCODBTabelleTest.BackColor = System.Drawing.Color.LightGreen
             Protokoll.WriteEntry("Die Tabelle 'shopconnect' in der OXID Datenbank wurde geprüft.", 999)
         Else
-            MySQLVerbindungSteht = ""
             TxtSCODBTabelleTest.Text = "Fehler beim Prüfen / Anlegen der Tabelle 'shopconnect' --> Protokoll!"
             TxtSCODBTabelleTest.BackColor = System.Drawing.Color.LightPink
             Cmd4_SCODBTabelleTest.BackColor = System.Drawing.Color.LightPink

@@ -12,7 +12,7 @@ Public Class FrmHauptForm
     Private LetzteMinute As String = ""
 
     Private Sub FrmHauptForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Text = "ShopConnectOXID " & GetProgrammversion(False)
+        Me.Text = "ShopConnectOXID - " & GetProgrammversion(False)
         Try
             Hintergrundbild_laden()
         Catch ex As Exception
@@ -44,14 +44,21 @@ Public Class FrmHauptForm
         End If
 
         If ProgrammStartParameter = "dbsync" Then
-            ' FrmAbgleich_Shown starts the DB sync itself for this start parameter.
-            AbgleichOeffnen()
+            ' FrmAbgleich_Shown starts the DB sync itself for this start parameter. An unattended
+            ' run that cannot reach the shop ends at once.
+            If ShopdatenbankErreichbar() Then
+                AbgleichOeffnen()
+            Else
+                Programm_beenden()
+            End If
         ElseIf DBSyncBeimStart AndAlso ProgrammStartParameter <> "noauto" Then
             Protokoll.WriteEntry("Der DBSync ist fällig und wird gestartet.", 999)
-            AbgleichOeffnen()
-            AddHandler FrmAbgleich.Shown, AddressOf DBSync_Starten
+            If ShopdatenbankErreichbar() Then
+                AddHandler FrmAbgleich.Shown, AddressOf DBSync_Starten
+                AbgleichOeffnen()
+            End If
         ElseIf AutoStart Then
-            AbgleichOeffnen()
+            If ShopdatenbankErreichbar() Then AbgleichOeffnen()
         End If
     End Sub
 
@@ -130,7 +137,7 @@ Public Class FrmHauptForm
 
     ''' <summary>Fills the status bar from the current settings (they may have just been changed).</summary>
     Public Sub Statusbar_Eintragen()
-        lblToolStripStatusVersion.Text = "Version " & GetProgrammversion(False)
+        lblToolStripStatusVersion.Text = GetProgrammversion(False)
 
         Dim Anmeldung As String = ""
         Dim Shopadresse As String = ""
@@ -166,8 +173,31 @@ Public Class FrmHauptForm
         FrmAbgleich.MdiParent = Me
         FrmAbgleich.WindowState = FormWindowState.Maximized
         FrmAbgleich.Opacity = 1
-        FrmAbgleich.Show()
+        Try
+            FrmAbgleich.Show()
+        Catch ex As Exception
+            ' E.g. the shop database's access data are not set yet (Einstellungen → OXID MySQL).
+            Meldung = "Das Abgleichfenster kann nicht geöffnet werden. Sind die Zugangsdaten der OXID Datenbank eingetragen?" & vbNewLine & ex.Message
+            Protokoll.WriteErrorEntry(Meldung)
+            Try
+                FrmAbgleich.Close()
+            Catch
+            End Try
+            MenueDarstellung(True, False)
+            MessageBox.Show(Meldung, "Abgleich", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
+
+    ''' <summary>The automatics open the sync window only when the shop database answers.</summary>
+    Private Function ShopdatenbankErreichbar() As Boolean
+        Try
+            If Mysql_CheckTableState() Then Return True
+        Catch ex As Exception
+            Protokoll.WriteErrorEntry("Mysql_CheckTableState: " & ex.Message)
+        End Try
+        Protokoll.WriteEntry("Die OXID Datenbank ist nicht erreichbar - das Abgleichfenster wird nicht automatisch geöffnet.", 999)
+        Return False
+    End Function
 
     Private Sub ToolStripMenuItemAbgleich_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemAbgleich.Click
         AbgleichOeffnen()

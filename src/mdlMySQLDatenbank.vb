@@ -2,8 +2,8 @@
 ''' Zugriff auf die MySQL-Datenbank des OXID-Shops. MySQLConnectToDatabase öffnet die gemeinsame
 ''' Verbindung MySQLVerbindung (auf Wunsch über den SSH-Tunnel aus mdlChilkat); alle Funktionen hier
 ''' benutzen sie, gesichert durch das Besetzt-Kennzeichen MYSQL_EXECUTE, das auch der übrige Code
-''' (mdlsync) beachtet. Ist die Verbindung weg, wird sie über Mysql_CheckTableState neu aufgebaut,
-''' höchstens MySQLRetryConnectAttempt Mal mit MySQLRetryConnectWaitTimeInSeconds Pause.
+''' (mdlsync) beachtet. Ist die Verbindung weg, wird sie mit den gespeicherten Zugangsdaten neu
+''' aufgebaut, höchstens MySQLRetryConnectAttempt Mal mit MySQLRetryConnectWaitTimeInSeconds Pause.
 ''' </summary>
 Public Module mdlMySQLDatenbank
 
@@ -132,8 +132,9 @@ Public Module mdlMySQLDatenbank
     End Function
 
     ''' <summary>
-    ''' Sorgt für eine offene MySQLVerbindung; baut sie sonst über Mysql_CheckTableState neu auf
-    ''' (mit den Wiederholungen aus MySQLRetryConnectAttempt / …WaitTimeInSeconds).
+    ''' Sorgt für eine offene MySQLVerbindung; baut sie sonst mit den gespeicherten Zugangsdaten
+    ''' (und dem SSH-Tunnel, wenn SSHUse gesetzt ist) neu auf, höchstens MySQLRetryConnectAttempt
+    ''' Mal mit MySQLRetryConnectWaitTimeInSeconds Pause.
     ''' </summary>
     Private Function MySQLVerbindungSicherstellen() As Boolean
         If MySQLVerbindung IsNot Nothing AndAlso MySQLVerbindung.State = ConnectionState.Open Then Return True
@@ -141,19 +142,20 @@ Public Module mdlMySQLDatenbank
         Dim Pause As Integer = Math.Max(1, Math.Min(MySQLRetryConnectWaitTimeInSeconds, 60))
         For i As Integer = 1 To Versuche
             Try
-                If Mysqlcsb IsNot Nothing Then
-                    If Mysql_CheckTableState() Then Return True
-                Else
-                    Mysqlcsb = GetMySQLZugangsdaten(True)
-                    Dim SSH As Boolean = CBool(FBGetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing))
-                    If MySQLConnectToDatabase(Mysqlcsb, SSH) = "" Then Return True
+                Mysqlcsb = GetMySQLZugangsdaten(True)
+                Dim SSH As Boolean = CBool(FBHashGetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN))
+                Dim Fehlertext As String = MySQLConnectToDatabase(Mysqlcsb, SSH)
+                If Fehlertext = "" Then
+                    MySQLHinweis("Die MySQL Verbindung wurde neu aufgebaut.")
+                    Return True
                 End If
+                MySQLFehler("MySQL Verbindungsaufbau (" & i.ToString & ". Versuch): " & Fehlertext)
             Catch ex As Exception
                 MySQLFehler("MySQL Verbindungsaufbau: " & ex.Message)
             End Try
             If i < Versuche Then System.Threading.Thread.Sleep(Pause * 1000)
         Next
-        Return MySQLVerbindung IsNot Nothing AndAlso MySQLVerbindung.State = ConnectionState.Open
+        Return False
     End Function
 
     ''' <summary>
