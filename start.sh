@@ -20,7 +20,7 @@ export LANG=de_DE.UTF-8
 # The büro+ stand-in's data file (stubs/BpNT); the sample is copied there when it is missing.
 export BPNT_DATAFILE="${BPNT_DATAFILE:-$APPDATA/BpNT/BpNT.xml}"
 
-PACKAGES="mono-complete xvfb xauth"
+PACKAGES="mono-complete xvfb xauth locales"
 install_packages() {
     local p missing=""
     for p in $PACKAGES; do
@@ -30,6 +30,11 @@ install_packages() {
         echo "installing:$missing"
         apt-get -o DPkg::Lock::Timeout=600 update -qq
         DEBIAN_FRONTEND=noninteractive apt-get -o DPkg::Lock::Timeout=600 install -y -qq $missing >/dev/null
+    fi
+    # LANG=de_DE.UTF-8 needs that locale: without it Mono's default encoding is ASCII, and every
+    # "ä" or "¶" (a formula's line break) written to the settings database (charset NONE) is "?".
+    if ! locale -a 2>/dev/null | grep -qix 'de_DE\.utf-\?8'; then
+        localedef -i de_DE -f UTF-8 de_DE.UTF-8
     fi
 }
 
@@ -53,8 +58,6 @@ setup_bpnt() {
 </values>
 XML
     fi
-    mkdir -p "$APPDATA/PHPSkripte"
-    cp -u "$ROOT/src/PHPSkripte/delete.tmp4.php" "$APPDATA/PHPSkripte/"
 }
 
 # ---------------------------------------------------------------- Firebird

@@ -18,6 +18,7 @@ Partial Class FrmAbgleich
     Friend WithEvents DGVSyncUpload As PureComponents.EntrySet.Lists.LightGrid
     Friend WithEvents DGVSyncBestellungen As PureComponents.EntrySet.Lists.LightGrid
     Friend WithEvents CmdDiag As System.Windows.Forms.Button
+    Friend WithEvents PBoxCS As New System.Windows.Forms.PictureBox With {.Name = "PBoxCS", .Location = New System.Drawing.Point(890, 5), .Size = New System.Drawing.Size(48, 42), .Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right, .TabStop = False}
     Friend WithEvents CmdSyncBestellungen As System.Windows.Forms.Button
     Friend WithEvents CmdSyncUpload As System.Windows.Forms.Button
     Friend WithEvents CmdDBSync As System.Windows.Forms.Button

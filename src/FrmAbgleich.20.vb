@@ -167,7 +167,7 @@ Partial Public Class FrmAbgleich
         End If ' Fehlerstatus die Farbe angibt vorhanden?
     End Sub
 
-    Private Sub PBoxCS_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub PBoxCS_DoubleClick(sender As Object, e As EventArgs) Handles PBoxCS.DoubleClick
         Dim Ergebnis As String = InputBox("Kennwort für die erweiterte Diagnose?", "Kennwort?")
         ' The button is shown only when the input begins with the fixed four-character prefix;
         ' anything else leaves it unchanged.

@@ -30,5 +30,7 @@ Public Class FrmChilkat
             LstProtokoll.Items.RemoveAt(0)
         Loop
         LstProtokoll.TopIndex = LstProtokoll.Items.Count - 1
+        ' An upload on the UI thread blocks the message loop, so the window paints itself now.
+        Me.Refresh()
     End Sub
 End Class

@@ -60,6 +60,9 @@ Public Class FrmEinstAllgemein
         ' The SQL tools start locked on every load. Only a double-click on PBoxCS followed by an
         ' accepted password unlocks them.
         SQLFreischaltung = False
+        ' InitializeComponent ends with ResumeLayout(False): the MDI area is still 1x1 here. A page
+        ' docked into it that narrow breaks Mono's AutoScroll bars (ArgumentOutOfRangeException).
+        Me.PerformLayout()
         Call Open_MDIForm_by_Name("FrmEinstAllgMySQL")
 
         cmdExit.Enabled = True

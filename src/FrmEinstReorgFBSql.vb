@@ -25,12 +25,12 @@ Public Class FrmEinstReorgFBSql
             If FrmEinstReorgMySql.IstAbfrage(SQL) Then
                 If FBDataset.Tables.Contains(Ergebnistabelle) Then FBDataset.Tables.Remove(Ergebnistabelle)
                 Protokoll.WriteEntry("FBSql Abfrage: " & SQL, 999)
-                FBFillDataset(Ergebnistabelle, FBDataAdapter_ShowTables, "", SQL, "", Nothing, Nothing)
-                If FBDataset.Tables.Contains(Ergebnistabelle) Then
+                ' On an error FBFillDataset leaves an empty table and the reason in Meldung.
+                If FBFillDataset(Ergebnistabelle, FBDataAdapter_ShowTables, "", SQL, "", Nothing, Nothing) Then
                     DGVErgebnis.DataSource = FBDataset.Tables(Ergebnistabelle)
                     LblErgebnis.Text = FBDataset.Tables(Ergebnistabelle).Rows.Count.ToString & " Datenzeilen gefunden."
                 Else
-                    LblErgebnis.Text = "Die Abfrage konnte nicht ausgeführt werden - siehe Protokoll."
+                    LblErgebnis.Text = "Die Abfrage konnte nicht ausgeführt werden. " & Meldung
                 End If
             Else
                 If PanelSQLFreischaltung.BackColor <> System.Drawing.Color.LightGreen Then

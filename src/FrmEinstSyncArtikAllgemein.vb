@@ -139,7 +139,7 @@ Public Class FrmEinstSyncArtikAllgemein
 
     End Sub
 
-    Private Sub ComboBPARTSelFeld_WSHOPID_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBPARTSelFeld_WSHOPID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBPARTSelFeld_WSHOPID.SelectedIndexChanged
         txtBPARTSelFeld_WSHOPID.Focus()
         txtBPARTSelFeld_WSHOPID.Text = Trim(Microsoft.VisualBasic.Left(ComboBPARTSelFeld_WSHOPID.Text, InStr(ComboBPARTSelFeld_WSHOPID.Text, "-") - 1))
 

@@ -20,6 +20,9 @@ Public Class FrmHauptForm
         End Try
         MenueDarstellung(True, False)
         Statusbar_Eintragen()
+        ' Pictures and documents on their way to the shop (FTP queue, uploads, watermark preview).
+        TempOrdner_Artikel = CommonAppDataFolder & "\TEMP_ARTIKEL"
+        System.IO.Directory.CreateDirectory(TempOrdner_Artikel)
 
         LetzteMinute = Format(Now, "HH:mm")
         lblToolStripStatusUhrzeit.Text = LetzteMinute
@@ -46,11 +49,8 @@ Public Class FrmHauptForm
         If ProgrammStartParameter = "dbsync" Then
             ' FrmAbgleich_Shown starts the DB sync itself for this start parameter. An unattended
             ' run that cannot reach the shop ends at once.
-            If ShopdatenbankErreichbar() Then
-                AbgleichOeffnen()
-            Else
-                Programm_beenden()
-            End If
+            If ShopdatenbankErreichbar() Then AbgleichOeffnen()
+            If Not FrmAbgleich.Visible Then Programm_beenden()
         ElseIf DBSyncBeimStart AndAlso ProgrammStartParameter <> "noauto" Then
             Protokoll.WriteEntry("Der DBSync ist fällig und wird gestartet.", 999)
             If ShopdatenbankErreichbar() Then
@@ -167,6 +167,7 @@ Public Class FrmHauptForm
             FrmAbgleich.BringToFront()
             Exit Sub
         End If
+        Protokoll.WriteEntry("Das Abgleichfenster wird geöffnet.", 999)
         AnzeigeFormular = FrmAbgleich
         mdlGlobal.frmAbgleich = FrmAbgleich
         MenueDarstellung(False, True)

@@ -24,6 +24,7 @@ Public Class FrmLogin
             Gespeichert = StringNOTDBNull(FBGetProgrammParameter("BPAnmeldename", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "")
             TxtKennwort.Text = StringNOTDBNull(FBGetProgrammParameter("BPKennwort", FBProgramParameterType.PASSWORD, "APPPARAMETER", Nothing), "")
             AutoLogon = BooleanNotDBnull(FBGetProgrammParameter("AutoLogon", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing), False)
+            Protokoll.WriteEntryProcedure("Gespeicherte Anmeldung: " & Gespeichert & ", AutoLogon: " & AutoLogon.ToString & ", Startparameter: " & ProgrammStartParameter, ProtokollStufe.PRO_Variablen)
             Einstellungsdatenbank_OK = True
             LblStatus.Text = ""
         Catch ex As Exception
@@ -59,7 +60,8 @@ Public Class FrmLogin
         Else
             TxtKennwort.Select()
         End If
-        If AutoLogon AndAlso ProgrammStartParameter <> "noauto" AndAlso ComboFirma.Text <> "" AndAlso TxtBenutzer.Text <> "" Then
+        ' /DBSync runs unattended, so it logs in with the stored login like AutoLogon.
+        If (AutoLogon OrElse ProgrammStartParameter = "dbsync") AndAlso ProgrammStartParameter <> "noauto" AndAlso ComboFirma.Text <> "" AndAlso TxtBenutzer.Text <> "" Then
             Protokoll.WriteEntry("Autologon an " & BPProgrammversion & " mit den gespeicherten Anmeldedaten.", 999)
             Me.Refresh()
             Anmelden()

@@ -85,7 +85,7 @@ Public Module LL19
                 If k < n AndAlso Text(k) = "("c Then Continue While
                 Dim Gross As String = Name.ToUpper
                 Select Case Gross
-                    Case "", "AND", "OR", "NOT", "XOR", "TRUE", "FALSE"
+                    Case "", "AND", "OR", "NOT", "XOR", "MOD", "TRUE", "FALSE"
                     Case Else
                         If Bekannt.Add(Gross) Then Namen.Add(Gross)
                 End Select

@@ -296,8 +296,9 @@ Partial Public Class FrmAbgleich
         Me.Refresh()
 
         ' Applied after the block above, so an interval of 0 always leaves the DBSync button
-        ' disabled.
-        If intIntervall = 0 Then
+        ' disabled. The "dbsync" start parameter reads no interval and needs the button: it is
+        ' clicked to run the DB sync that then ends the program.
+        If intIntervall = 0 AndAlso ProgrammStartParameter <> "dbsync" Then
             CmdDBSync.Enabled = False
             CmdDBSync.Text = "DBSync (nie)"
         End If

@@ -221,13 +221,14 @@ Partial Public Class FrmAbgleich
         ' A DBNull setting counts as False.
         ChkMediaabarbeiten.Checked = BooleanNotDBnull(FBGetProgrammParameter("MEDIAABARBEITEN", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing), False)
 
-        If CBool(FBGetProgrammParameter("AutoStartArtikelabgleich", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)) = True Then
+        ' The start parameter /noAuto keeps both time automations off; they can be ticked by hand.
+        If CBool(FBGetProgrammParameter("AutoStartArtikelabgleich", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)) = True AndAlso ProgrammStartParameter <> "noauto" Then
             ChkZeitautomatikUpload.Checked = True
             ' WARTEND only marks the sync as pending. The timer tick starts it.
             Status_Artikelabgleich = Abgleich_Status.WARTEND 'Wird über den Timer ausgelöst
         End If
 
-        If CBool(FBGetProgrammParameter("AutoStartBestellungabgleich", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)) And (IntervallBestellungAbgleich > 0) Then
+        If CBool(FBGetProgrammParameter("AutoStartBestellungabgleich", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)) And (IntervallBestellungAbgleich > 0) AndAlso ProgrammStartParameter <> "noauto" Then
             ChkZeitautomatikDownload.Checked = True
             Status_BestellungAbgleich = Abgleich_Status.WARTEND 'Wird über den Timer ausgelöst
         End If

@@ -117,6 +117,7 @@ Partial Class FrmAbgleich
         Me.PanelOben.Controls.Add(Me.grpBoxBestellungen)
         Me.PanelOben.Controls.Add(Me.GrpBoxArtikel)
         Me.PanelOben.Controls.Add(Me.CmdAdrDublette)
+        Me.PanelOben.Controls.Add(Me.PBoxCS)
         Me.PanelOben.Dock = System.Windows.Forms.DockStyle.Top
         Me.PanelOben.Location = New System.Drawing.Point(0, 24)
         Me.PanelOben.Name = "PanelOben"

@@ -118,7 +118,9 @@ Module mdlBPKonstBilder
                     Return Bild
             End Select
 
-            Bild.GET_Bildname_mit_Endung = StringNOTDBNull(Bild.SET_Speicherort_mit_Name_ohne_Endung, "") & "." & Bild.GET_Endung
+            ' Mit dem Trennzeichen des Systems: wer das Bild mit Image.Save neu schreibt (Wasserzeichen),
+            ' legt unter Mono sonst eine Datei mit "\" im Namen an (System.Drawing kennt MONO_IOMAP nicht).
+            Bild.GET_Bildname_mit_Endung = (StringNOTDBNull(Bild.SET_Speicherort_mit_Name_ohne_Endung, "") & "." & Bild.GET_Endung).Replace("\"c, System.IO.Path.DirectorySeparatorChar)
             Dim Ordner As String = System.IO.Path.GetDirectoryName(Bild.GET_Bildname_mit_Endung)
             If Ordner <> "" AndAlso Not System.IO.Directory.Exists(Ordner) Then System.IO.Directory.CreateDirectory(Ordner)
             If System.IO.File.Exists(Bild.GET_Bildname_mit_Endung) Then

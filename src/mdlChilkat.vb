@@ -158,7 +158,12 @@ Public Module mdlChilkat
                         Dim Ordner As String = Ziel.Substring(0, Ziel.LastIndexOf("/"c) + 1)
                         If Ordner.Length > 1 Then ChilkatFTP_CreateDir(Ordner)
                     End If
-                    If ChilkatFTP.PutFile(LokaleDatei, Ziel) Then Return Chilkat_Upload_Result.uploaded
+                    FTPStatusMelden(System.IO.Path.GetFileName(LokaleDatei.Replace("\", "/")) & " wird hochgeladen nach " & Ziel)
+                    If ChilkatFTP.PutFile(LokaleDatei, Ziel) Then
+                        FTPStatusMelden(Ziel & " ist hochgeladen.")
+                        Return Chilkat_Upload_Result.uploaded
+                    End If
+                    FTPStatusMelden("FEHLER beim Hochladen nach " & Ziel)
                     ChilkatFehler("ChilkatFTP_Uploadfile: " & LokaleDatei & " -> " & Ziel & vbNewLine & ChilkatFTP.LastErrorText)
                     If Versuch = 1 AndAlso Not ChilkatFTP.CheckConnection() Then
                         ' Verbindung verloren: nach der eingestellten Pause neu verbinden.
@@ -277,6 +282,33 @@ Public Module mdlChilkat
         If Vorher IsNot Nothing Then ChilkatFTP.ChangeRemoteDir(Vorher)
         Return True
     End Function
+
+    ''' <summary>
+    ''' Schreibt einen Schritt der FTP-Übertragung in das Statusfenster FrmChilkat, wenn die
+    ''' Einstellung FTPSHOWSTATUS an ist. Das Fenster ist die Standardinstanz des
+    ''' Oberflächen-Threads, die auch der Abgleich schließt, sobald die Warteschlange leer ist;
+    ''' aus einem Hintergrund-Thread (FTP-Warteschlange, Abgleich) wird der Eintrag über das
+    ''' Anzeigeformular an den Oberflächen-Thread weitergereicht.
+    ''' </summary>
+    Private Sub FTPStatusMelden(ByVal Statustext As String)
+        If Not FTPStatusAnzeigen Then Exit Sub
+        Try
+            Dim Oberflaeche As Form = AnzeigeFormular
+            If Oberflaeche Is Nothing OrElse Oberflaeche.IsDisposed OrElse Not Oberflaeche.IsHandleCreated Then
+                Oberflaeche = Nothing
+                For Each Offen As Form In Application.OpenForms
+                    If Offen.IsHandleCreated AndAlso Not Offen.IsDisposed Then Oberflaeche = Offen : Exit For
+                Next
+            End If
+            If Oberflaeche IsNot Nothing AndAlso Oberflaeche.InvokeRequired Then
+                Oberflaeche.BeginInvoke(New Action(Of String)(AddressOf FTPStatusMelden), Statustext)
+            ElseIf Oberflaeche IsNot Nothing Then
+                My.Forms.FrmChilkat.FTPStatus_Eintragen(Statustext)
+            End If
+        Catch ex As Exception
+            ChilkatHinweis("FTP Status: " & ex.Message)
+        End Try
+    End Sub
 
     ''' <summary>Ein FTP-Pfad mit / statt \ und ohne doppelte Schrägstriche.</summary>
     Private Function FTPPfad(ByVal Pfad As String) As String

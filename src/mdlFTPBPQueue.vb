@@ -521,6 +521,7 @@ Module mdlFTPBPQueue
         Dim ShopwareMediaStruct As ShopwareMediumStruct = Nothing
         Dim UploadResult As Chilkat_Upload_Result
         Dim ItemCount As Integer
+        Dim ItemCountStart As Integer = 0
         Dim FTPQueue_Zeilenleser As FbDataReader = Nothing
 
         '----------------------------------------------------------------------
@@ -534,6 +535,7 @@ Module mdlFTPBPQueue
             sql = "SELECT FTPID from FTPQUEUE where FTPQueue.shopid<>'' and prio<50000;"
             ' The same count feeds the label through ReportProgress before each entry.
             ItemCount = FBGetRecordcount("FTPQUEUE", sql, Nothing)
+            ItemCountStart = Math.Max(ItemCountStart, ItemCount)
             _State.Rekordanzahl = ItemCount
             _State.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
             Task.ReportProgress(0, _State)
@@ -912,6 +914,12 @@ Module mdlFTPBPQueue
             ' ein Datensatz, der wirklich übertragen werden muss
             '----------------------------------------------------
             FTPFileSize = FileLen(TempOrdner_Artikel & "\" & Disk_Filename)
+            ' The open queue page shows the file and how far this run has got.
+            If Not IsNothing(MediaQueueFormular) Then
+                Dim Vorschaubild As Image = Nothing
+                Try : Vorschaubild = Image.FromStream(New MemoryStream(File.ReadAllBytes(TempOrdner_Artikel & "\" & Disk_Filename))) : Catch ex As Exception : End Try
+                MediaQueueFormularupdate(Vorschaubild, Math.Max(1, CInt(100 * (ItemCountStart - ItemCount + 1) / Math.Max(1, ItemCountStart))))
+            End If
             ' Large files are only logged; the size in bytes is also stored in sync_ftpfiles.
             If BytesToMegabytes(FTPFileSize) > 1 Then
                 Meldung = "ACHTUNG - die Datei ist sehr groß (" & BytesToMegabytes(FTPFileSize).ToString & " MB)"

@@ -80,7 +80,11 @@ Public Module mdlPureComponentsFB
                 If TypeOf Feld Is DateTimePicker Then
                     Wert = DirectCast(Feld, DateTimePicker).Value
                 ElseIf TypeOf Feld Is NumericUpDown Then
-                    Wert = CDbl(DirectCast(Feld, NumericUpDown).Value)
+                    ' Monos NumericUpDown übernimmt eine getippte Zahl nicht in Value: der Text gilt.
+                    Dim Zahlfeld As NumericUpDown = DirectCast(Feld, NumericUpDown)
+                    Dim Getippt As Decimal
+                    If Decimal.TryParse(Zahlfeld.Text, Getippt) Then Zahlfeld.Value = Math.Max(Zahlfeld.Minimum, Math.Min(Zahlfeld.Maximum, Getippt))
+                    Wert = CDbl(Zahlfeld.Value)
                 ElseIf TypeOf Feld Is CheckBox Then
                     Wert = DirectCast(Feld, CheckBox).Checked
                 ElseIf TypeOf Feld Is RadioButton Then
@@ -95,13 +99,19 @@ Public Module mdlPureComponentsFB
         Next
     End Sub
 
-    ''' <summary>Die Eingabefelder mit einem bekannten Namensvorsatz.</summary>
+    ''' <summary>
+    ''' Die Eingabefelder mit einem bekannten Namensvorsatz. Felder mit dem Tag "indirekt" gehören
+    ''' nicht dazu: die Seite liest und schreibt sie selbst (z.B. die Upload-Bedingungen in
+    ''' FELDZUWEISUNGEN) oder sie zeigen nur eine Auswahl, deren Wert ein anderes Feld hält (die
+    ''' Selektionsfeld-Auswahl ComboBPARTSelFeld_WSHOPID neben txtBPARTSelFeld_WSHOPID).
+    ''' </summary>
     Private Function PureEingabefelder(ByVal Container As Control) As List(Of Control)
         Dim Felder As New List(Of Control)
         If Container Is Nothing Then Return Felder
         For Each Feld As Control In AllControls(Container)
             If Not (TypeOf Feld Is TextBoxBase OrElse TypeOf Feld Is CheckBox OrElse TypeOf Feld Is RadioButton OrElse
                     TypeOf Feld Is ComboBox OrElse TypeOf Feld Is NumericUpDown OrElse TypeOf Feld Is DateTimePicker) Then Continue For
+            If TypeOf Feld.Tag Is String AndAlso String.Equals(CStr(Feld.Tag).Trim, "indirekt", StringComparison.OrdinalIgnoreCase) Then Continue For
             If Pure_Parametername(Feld) = "" Then Continue For
             Felder.Add(Feld)
         Next

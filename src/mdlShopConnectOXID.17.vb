@@ -279,6 +279,7 @@ Partial Module mdlShopConnectOXID
         ' already have position 100.
         sqlstring = "Update Ablaufbestellstatus set pos=ablaufbestellstatus.id where ablaufbestellstatus.pos is null;"
         FBExecuteSQLNonQuery(sqlstring)
+        Return True
 
     End Function
 

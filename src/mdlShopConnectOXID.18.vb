@@ -197,6 +197,18 @@ Wiedereinsprung:
 
     Public Sub MediaQueueFormularupdate(ByVal Anzeigebild As System.Drawing.Image, ByVal Prozent As Integer)
         Dim Abbruch As Boolean = IsNothing(Anzeigebild) Or Prozent = 0
+        ' Shows the file being uploaded on the open queue page (FrmEinstReorgFTPBPQueue); without
+        ' a picture or progress the display is cleared. The worker calls it from its own thread.
+        Dim Seite As FrmEinstReorgFTPBPQueue = TryCast(MediaQueueFormular, FrmEinstReorgFTPBPQueue)
+        If Seite Is Nothing OrElse Seite.IsDisposed OrElse Not Seite.IsHandleCreated Then Exit Sub
+        Try
+            If Seite.InvokeRequired Then
+                Seite.BeginInvoke(New Action(Of System.Drawing.Image, Integer)(AddressOf MediaQueueFormularupdate), Anzeigebild, Prozent)
+            Else
+                Seite.MediumAnzeigen(If(Abbruch, Nothing, Anzeigebild), If(Abbruch, 0, Prozent))
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>

@@ -265,3 +265,73 @@ END^
 SET TERM ; ^
 
 COMMIT;
+
+/* ---------------------------------------------------------------------------------------- */
+/* Vorbelegte Feldzuweisungen der Artikelseiten. Diese Zeilen legt das Programm nicht selbst */
+/* an, die Seiten lesen und aendern sie nur: Attribute, Cross-Selling (Referenz), Dokumente */
+/* und Links (oxmediaurls) und die Staffelpreise (oxprice2article, Preisgruppe A ist die    */
+/* Vorlage, aus der die Seite jede weitere Preisgruppe anlegt).                             */
+/* ---------------------------------------------------------------------------------------- */
+INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+  VALUES ('artikattributeuebernehmen', 'STRING', 'Attribute (Artikelfilter) uebernehmen', 'ARTIKEL', 'oxobject2attribute', '', '', 'UP');
+INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+  VALUES ('artikreferenzuebernehmen', 'BOOLEAN', 'Referenz (Cross-Selling) uebernehmen', 'ARTIKEL', 'oxobject2article', '', 'if(contains(lower$(ARTIKELZUSAETZE.GrpBez),"cross")=true,true,false)', 'UP');
+INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+  VALUES ('artikdokumentuebernehmen', 'BOOLEAN', 'Dokument uebernehmen', 'ARTIKEL', 'oxmediaurls', '', 'DOKUMENTE.WShopKz', 'UP');
+INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+  VALUES ('artiklinkuebernehmen', 'BOOLEAN', 'Links uebernehmen', 'ARTIKEL', 'oxmediaurls', '', '', 'UP');
+
+SET TERM ^ ;
+EXECUTE BLOCK AS
+  DECLARE I INTEGER = 0;
+  DECLARE N VARCHAR(20);
+BEGIN
+  FOR SELECT F FROM (SELECT 'OXURL' AS F FROM RDB$DATABASE UNION ALL SELECT 'OXDESC' FROM RDB$DATABASE
+      UNION ALL SELECT 'OXDESC_1' FROM RDB$DATABASE UNION ALL SELECT 'OXDESC_2' FROM RDB$DATABASE
+      UNION ALL SELECT 'OXDESC_3' FROM RDB$DATABASE) INTO :N DO
+  BEGIN
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+      VALUES (:N, 'STRING', 'Dokument: ' || :N, 'ARTIKEL', 'oxmediaurls', '', '', 'UP');
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN)
+      VALUES (IIF(:N = 'OXURL', 'OXURLLINK', REPLACE(:N, 'OXDESC', 'OXDESCLINK')), 'STRING', 'Link: ' || :N, 'ARTIKEL', 'oxmediaurls', '', '', 'UP');
+  END
+  WHILE (I <= 9) DO
+  BEGIN
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN, PRICEGROUP)
+      VALUES ('oxamount' || :I, 'DOUBLE', 'Staffelpreis ' || :I || ' Menge ab', 'ARTIKEL', 'oxprice2article', '', '', 'UP', 'A');
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN, PRICEGROUP)
+      VALUES ('oxamountto' || :I, 'DOUBLE', 'Staffelpreis ' || :I || ' Menge bis', 'ARTIKEL', 'oxprice2article', '', '', 'UP', 'A');
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN, PRICEGROUP)
+      VALUES ('oxaddabs' || :I, 'DOUBLE', 'Staffelpreis ' || :I, 'ARTIKEL', 'oxprice2article', '', '', 'UP', 'A');
+    INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, UPORDOWN, PRICEGROUP)
+      VALUES ('oxaddperc' || :I, 'DOUBLE', 'Staffelpreis ' || :I || ' in Prozent', 'ARTIKEL', 'oxprice2article', '', '', 'UP', 'A');
+    I = I + 1;
+  END
+END^
+SET TERM ; ^
+
+COMMIT;
+
+/* ---------------------------------------------------------------------------------------- */
+/* Vorbelegungen der Seite "Adresse Allgemein" und der Seite "OXID MySQL".                  */
+/* adresse_upload_bedingung: die Seite liest und aendert die Zeile nur (die Zeile           */
+/* ansprechpartner_upload_bedingung legt sie bei Bedarf selbst an, mit derselben Vorgabe    */
+/* True = alle uebertragen).                                                                */
+/* MYSQLPORT: Mysql_CheckTableState wandelt den Port ohne Pruefung in eine Zahl; die Seite  */
+/* nennt 3306 als den ueblichen Port.                                                       */
+/* ---------------------------------------------------------------------------------------- */
+INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, VORGABEBEZ, UPORDOWN, FELDLAENGE)
+  VALUES ('adresse_upload_bedingung', 'BOOLEAN', 'Adresse in den Shop synchronisieren?', 'ADRESSEN', 'allgemein', 'True', 'True', 'True bedeutet alle uebertragen', 'UP', 1);
+INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('MYSQLPORT', '3306');
+
+COMMIT;
+
+/* ---------------------------------------------------------------------------------------- */
+/* Vorbelegung der Seite "Vorgang -> Versand": Voraussetzungen pruefen und der              */
+/* Versandabgleich wandeln VERSANDVORGANGARTARCHIV ohne Pruefung in eine Zahl. 0 ist der    */
+/* Anfangswert der Seite (keine Vorgangsart gewaehlt); der Versandabgleich meldet ihn als   */
+/* nicht vorhandene Vorgangsart.                                                            */
+/* ---------------------------------------------------------------------------------------- */
+INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('VERSANDVORGANGARTARCHIV', '0');
+
+COMMIT;

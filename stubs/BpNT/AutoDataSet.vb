@@ -28,6 +28,10 @@ Namespace BpNT
         Private NotInheritable Class Feldliste
             Public Felder As New List(Of FeldDef)
             Public Typen As New List(Of String)
+            ' Rows still to be read, fixed at the first read after First(): moving the cursor
+            ' between two reads (GotoKey, Edit/Post) does not change what the next read returns.
+            Public Zeilen As List(Of DataRow)
+            Public Pos As Integer
         End Class
 
         Friend ReadOnly Bestand As Datenbestand
@@ -56,6 +60,9 @@ Namespace BpNT
         Private _filter As String = ""
         Private _filtered As Boolean
         Private _ltzAend As Date?
+        ' The record just posted stays current (and visible) until the cursor moves, even when it
+        ' no longer fits the filter or range; so Next goes on with the record after it.
+        Private _haltZeile As DataRow
         Private _satzErstDat As Date?
         Private _satzErstBzr As String
         Private _satzLtzAend As Date?
@@ -169,9 +176,13 @@ Namespace BpNT
 
         Public Sub First() Implements IAutoDataSet14.First
             BrowseHerstellen()
+            HaltLoesen()
             SichtPruefen()
             _pos = 0
             _eof = (_sicht.Count = 0)
+            For Each liste In _feldlisten
+                liste.Zeilen = Nothing
+            Next
         End Sub
 
         Public Sub [Next]() Implements IAutoDataSet14.Next
@@ -186,12 +197,14 @@ Namespace BpNT
             Else
                 _eof = True
             End If
+            HaltLoesen()
         End Sub
 
         Friend Sub IndexWaehlen(ix As IndexDef)
             If ix Is _index Then Return
             BrowseHerstellen()
             Dim alt = AktuelleZeile()
+            HaltLoesen()
             _index = ix
             _ranged = False
             _sichtVersion = -1
@@ -217,6 +230,7 @@ Namespace BpNT
             BrowseHerstellen()
             Dim p = _schluessel
             If p Is Nothing Then Return False
+            HaltLoesen()
             SichtPruefen()
             Dim n = EffektiveAnzahl(p)
             For i = 0 To _sicht.Count - 1
@@ -329,6 +343,7 @@ Namespace BpNT
                 _geaendert = False
                 Bestand.Speichern()
             End SyncLock
+            _haltZeile = gespeichert
             SichtPruefen()
             Dim i = _sicht.IndexOf(gespeichert)
             If i >= 0 Then
@@ -500,8 +515,10 @@ Namespace BpNT
         End Function
 
         ''' <summary>
-        ''' Reads up to maxRows records from the current position on, as an array of Object() rows
-        ''' in the order of the field list, and moves the cursor past them. rowsReturned = 0 at the end.
+        ''' Reads up to maxRows records as an array of Object() rows in the order of the field list.
+        ''' The first read after First() starts at the current record; each further read goes on
+        ''' after the rows read before, wherever the cursor was moved in between. The cursor is
+        ''' put after the rows read (Eof after the last). rowsReturned = 0 at the end.
         ''' </summary>
         Public Function ReadFieldListValuesChunk(fieldListHandle As Integer, maxRows As Integer, ByRef rowsReturned As Integer) As Object
             If fieldListHandle < 1 OrElse fieldListHandle > _feldlisten.Count Then
@@ -510,16 +527,30 @@ Namespace BpNT
             Dim liste = _feldlisten(fieldListHandle - 1)
             BrowseHerstellen()
             SichtPruefen()
+            If liste.Zeilen Is Nothing Then
+                liste.Zeilen = If(_eof OrElse _sicht.Count = 0, New List(Of DataRow), _sicht.GetRange(_pos, _sicht.Count - _pos))
+                liste.Pos = 0
+            End If
             Dim zeilen As New List(Of Object())
-            Do While zeilen.Count < maxRows AndAlso Not _eof AndAlso _sicht.Count > 0
-                Dim r = _sicht(_pos)
+            Do While zeilen.Count < maxRows AndAlso liste.Pos < liste.Zeilen.Count
+                Dim r = liste.Zeilen(liste.Pos)
+                liste.Pos += 1
+                ' Rows deleted since the list was fixed are skipped.
+                If r.RowState = DataRowState.Detached OrElse r.RowState = DataRowState.Deleted Then Continue Do
                 Dim werte(liste.Felder.Count - 1) As Object
                 For i = 0 To liste.Felder.Count - 1
                     werte(i) = ListenWert(r, liste.Felder(i), liste.Typen(i))
                 Next
                 zeilen.Add(werte)
-                If _pos < _sicht.Count - 1 Then _pos += 1 Else _eof = True
             Loop
+            Dim naechste = If(liste.Pos < liste.Zeilen.Count, _sicht.IndexOf(liste.Zeilen(liste.Pos)), -1)
+            If naechste >= 0 Then
+                _pos = naechste
+                _eof = False
+            ElseIf _sicht.Count > 0 Then
+                _pos = _sicht.Count - 1
+                _eof = True
+            End If
             rowsReturned = zeilen.Count
             Return zeilen.ToArray()
         End Function
@@ -658,6 +689,12 @@ Namespace BpNT
             Return 0
         End Function
 
+        Private Sub HaltLoesen()
+            If _haltZeile Is Nothing Then Return
+            _haltZeile = Nothing
+            _sichtVersion = -1
+        End Sub
+
         Private Sub FilterAnwenden()
             If _filtered AndAlso _filter.Trim() <> "" Then
                 Try
@@ -682,6 +719,10 @@ Namespace BpNT
                 If _filtered AndAlso _filter.Trim() <> "" Then gefiltert = New HashSet(Of DataRow)(Def.Tabelle.Select(_filter))
                 For Each r As DataRow In Def.Tabelle.Rows
                     If CLng(r(Datenbestand.ElternSpalte)) <> elternId Then Continue For
+                    If r Is _haltZeile Then
+                        neu.Add(r)
+                        Continue For
+                    End If
                     If gefiltert IsNot Nothing AndAlso Not gefiltert.Contains(r) Then Continue For
                     If _ranged Then
                         If PraefixVergleich(r, _rangeStartAktiv, EffektiveAnzahl(_rangeStartAktiv)) < 0 Then Continue For

@@ -252,7 +252,9 @@ Namespace BpNT
         Public Shared Function Oeffnen(pfad As String) As Datenbestand
             SyncLock _offenSperre
                 Dim b As Datenbestand = Nothing
-                If Not _offen.TryGetValue(pfad, b) Then
+                ' A file that was replaced or changed from outside since it was read or written
+                ' here is read again (e.g. a fresh copy of the data for a new login).
+                If Not _offen.TryGetValue(pfad, b) OrElse b.DateiStand() <> b._stand Then
                     b = New Datenbestand(pfad)
                     _offen(pfad) = b
                 End If
@@ -260,8 +262,18 @@ Namespace BpNT
             End SyncLock
         End Function
 
+        ' Time and length of the data file when it was last read or written here.
+        Private _stand As String
+
+        Private Function DateiStand() As String
+            Dim fi = New FileInfo(Pfad)
+            If Not fi.Exists Then Return ""
+            Return fi.LastWriteTimeUtc.Ticks.ToString(CultureInfo.InvariantCulture) & "/" & fi.Length.ToString(CultureInfo.InvariantCulture)
+        End Function
+
         Private Sub New(pfad As String)
             Me.Pfad = pfad
+            _stand = DateiStand()
             Using s = GetType(Datenbestand).Assembly.GetManifestResourceStream("BpNT.BpNTSchema.xml")
                 SchemaLesen(XDocument.Load(s).Root, False)
             End Using
@@ -456,6 +468,7 @@ Namespace BpNT
                 End Using
                 If File.Exists(Pfad) Then File.Delete(Pfad)
                 File.Move(temp, Pfad)
+                _stand = DateiStand()
             End SyncLock
         End Sub
 

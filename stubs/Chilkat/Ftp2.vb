@@ -18,6 +18,8 @@ Namespace Chilkat
         Private _unlocked As Boolean = False
         Private _listPattern As String = "*"
         Private _listing As List(Of FtpListItem)
+        ''' <summary>Time in seconds to wait for the connection to open.</summary>
+        Private Const ConnectTimeoutSekunden As Integer = 30
 
         Public Property Hostname As String = ""
         Public Property Username As String = ""
@@ -25,8 +27,6 @@ Namespace Chilkat
         Public Property Port As Integer = 21
         ''' <summary>Idle time in milliseconds a read on the control or data connection may wait.</summary>
         Public Property IdleTimeoutMs As Integer = 60000
-        ''' <summary>Time in seconds to wait for the connection to open.</summary>
-        Public Property ConnectTimeout As Integer = 30
         Public Property Passive As Boolean = True
         ''' <summary>Implicit TLS (FTPS, usually port 990).</summary>
         Public Property Ssl As Boolean = False
@@ -102,7 +102,7 @@ Namespace Chilkat
             ' Like Chilkat's default, the server certificate is not required to verify.
             cfg.ValidateAnyCertificate = True
             cfg.DataConnectionType = If(Passive, FtpDataConnectionType.AutoPassive, FtpDataConnectionType.AutoActive)
-            Dim connectMs As Integer = Math.Max(1, ConnectTimeout) * 1000
+            Dim connectMs As Integer = ConnectTimeoutSekunden * 1000
             Dim idleMs As Integer = If(IdleTimeoutMs > 0, IdleTimeoutMs, 60000)
             cfg.ConnectTimeout = connectMs
             cfg.DataConnectionConnectTimeout = connectMs
@@ -164,11 +164,6 @@ Namespace Chilkat
             Return Command("CreateRemoteDir", "MKD " & dir)
         End Function
 
-        ''' <summary>Removes one empty remote folder (RMD).</summary>
-        Public Function RemoveRemoteDir(dir As String) As Boolean
-            Return Command("RemoveRemoteDir", "RMD " & dir)
-        End Function
-
         Public Function DeleteRemoteFile(remotePath As String) As Boolean
             Return Command("DeleteRemoteFile", "DELE " & remotePath)
         End Function
@@ -215,17 +210,6 @@ Namespace Chilkat
             End Try
         End Function
 
-        ''' <summary>Downloads a remote file to a local path, overwriting it.</summary>
-        Public Function GetFile(remotePath As String, localPath As String) As Boolean
-            If Not RequireConnection("GetFile") Then Return False
-            Try
-                Return _client.DownloadFile(localPath, remotePath, FtpLocalExists.Overwrite, FtpVerify.None, Nothing) = FtpStatus.Success
-            Catch ex As Exception
-                SetError("GetFile " & remotePath & " -> " & localPath, ex)
-                Return False
-            End Try
-        End Function
-
         ''' <summary>Size of a remote file in bytes, -1 if it does not exist or cannot be read.</summary>
         Public Function GetSizeByName64(remotePath As String) As Long
             If Not RequireConnection("GetSizeByName") Then Return -1
@@ -237,12 +221,6 @@ Namespace Chilkat
                 SetError("GetSizeByName " & remotePath, ex)
                 Return -1
             End Try
-        End Function
-
-        Public Function GetSizeByName(remotePath As String) As Integer
-            Dim size As Long = GetSizeByName64(remotePath)
-            If size > Integer.MaxValue Then Return Integer.MaxValue
-            Return CInt(size)
         End Function
 
         ''' <summary>Reads the listing of ListPattern (relative to the current remote folder) and
@@ -286,12 +264,6 @@ Namespace Chilkat
         Public Function GetSize64(index As Integer) As Long
             Dim it As FtpListItem = ListItem(index)
             Return If(it Is Nothing, -1L, it.Size)
-        End Function
-
-        Public Function GetSize(index As Integer) As Integer
-            Dim size As Long = GetSize64(index)
-            If size > Integer.MaxValue Then Return Integer.MaxValue
-            Return CInt(size)
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

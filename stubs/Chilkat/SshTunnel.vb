@@ -25,7 +25,7 @@ Namespace Chilkat
         ''' <summary>Local address the listen port binds to; empty means the loopback address.</summary>
         Public Property ListenBindIpAddress As String = ""
         ''' <summary>Time in milliseconds to wait for the SSH server.</summary>
-        Public Property ConnectTimeoutMs As Integer = 30000
+        Private Const ConnectTimeoutMs As Integer = 30000
 
         Public ReadOnly Property LastErrorText As String
             Get
@@ -128,7 +128,7 @@ Namespace Chilkat
             End Try
         End Function
 
-        Public Function StopAccepting(Optional waitForThread As Boolean = True) As Boolean
+        Private Function StopAccepting(Optional waitForThread As Boolean = True) As Boolean
             If _forward Is Nothing Then Return True
             Try
                 If _forward.IsStarted Then _forward.Stop()

@@ -1,8 +1,6 @@
 ' Stand-in for SautinSoft RTF-to-HTML (class SautinSoft.RtfToHtml). This is not SautinSoft: it
 ' turns RTF text into HTML through RtfPipe. The program imports the class itself
 ' (Imports SautinSoft.RtfToHtml), so this class declares no Shared members and no nested types.
-Imports System.IO
-Imports System.Text
 Imports System.Text.RegularExpressions
 
 Namespace SautinSoft
@@ -18,35 +16,7 @@ Namespace SautinSoft
 
     Public Class RtfToHtml
 
-        Private _rtf As String
-
         Public Property Options As New RtfToHtmlOptions()
-
-        ''' <summary>Takes RTF text, or the path of an RTF file, for ToHtml. False if a given file
-        ''' cannot be read.</summary>
-        Public Function OpenRtf(rtfOrFile As String) As Boolean
-            _rtf = Nothing
-            If rtfOrFile Is Nothing Then Return False
-            If Not rtfOrFile.TrimStart().StartsWith("{\rtf", StringComparison.OrdinalIgnoreCase) _
-               AndAlso rtfOrFile.Length < 260 AndAlso rtfOrFile.IndexOfAny(Path.GetInvalidPathChars()) < 0 _
-               AndAlso File.Exists(rtfOrFile) Then
-                Try
-                    ' RTF is 7-bit text; Latin-1 keeps any 8-bit bytes as they are.
-                    _rtf = File.ReadAllText(rtfOrFile, Encoding.GetEncoding(28591))
-                    Return True
-                Catch
-                    Return False
-                End Try
-            End If
-            _rtf = rtfOrFile
-            Return True
-        End Function
-
-        ''' <summary>Converts what OpenRtf took; Nothing if nothing was opened.</summary>
-        Public Function ToHtml() As String
-            If _rtf Is Nothing Then Return Nothing
-            Return ConvertString(_rtf)
-        End Function
 
         ''' <summary>Converts RTF text to HTML. Text that is not RTF is HTML-encoded with its line
         ''' breaks kept. Returns an empty string when the RTF cannot be read.</summary>
