@@ -3,38 +3,33 @@ Namespace Conversive.PHPSerializationLibrary
     ''' <summary>
     ''' Liest Werte im Format von PHP serialize(), wie sie der Shop in oxconfig ablegt:
     ''' N; (Nothing), b:0; / b:1; (Boolean), i:123; (Integer, bei großen Zahlen Long),
-    ''' d:1.5; (Double, auch INF / -INF / NAN), s:Länge:"Text"; (String; die Länge zählt Bytes im
-    ''' Zeichensatz, Vorgabe UTF-8) und a:Anzahl:{Schlüssel;Wert;...} (Hashtable, Schlüssel
-    ''' Integer oder String).
+    ''' d:1.5; (Double, auch INF / -INF / NAN), s:Länge:"Text"; (String; die Länge zählt Bytes) und
+    ''' a:Anzahl:{Schlüssel;Wert;...} (Hashtable, Schlüssel Integer oder String).
     ''' </summary>
     Public Class Serializer
 
-        Private mZeichensatz As System.Text.Encoding = New System.Text.UTF8Encoding(False)
         Private Daten As Byte()
+        Private Lesezeichensatz As System.Text.Encoding
         Private Pos As Integer
 
-        ''' <summary>Der Zeichensatz, in dem die Längen der Strings gezählt werden.</summary>
-        Public Property Zeichensatz As System.Text.Encoding
-            Get
-                Return mZeichensatz
-            End Get
-            Set(value As System.Text.Encoding)
-                mZeichensatz = value
-            End Set
-        End Property
-
         ''' <summary>
-        ''' Liefert den gelesenen Wert; Nothing bei leerem oder fehlerhaftem Text.
+        ''' Liefert den gelesenen Wert (N; ergibt Nothing). Ein leerer oder fehlerhafter Text ergibt
+        ''' eine leere Hashtable: die Aufrufer lesen Arrays und melden "keine Werte" (Count = 0).
         ''' </summary>
         Public Function Deserialize(ByVal Text As String) As Object
-            If String.IsNullOrEmpty(Text) Then Return Nothing
-            Daten = mZeichensatz.GetBytes(Text)
-            Pos = 0
-            Try
-                Return Wert_Lesen()
-            Catch ex As Exception
-                Return Nothing
-            End Try
+            If String.IsNullOrEmpty(Text) Then Return New Hashtable
+            ' Die Längen zählen Bytes: zuerst in UTF-8, dann in ISO-8859-1 (ein Shop mit
+            ' latin1-Tabellen zählt einen Umlaut als ein Byte).
+            For Each Versuch As System.Text.Encoding In {New System.Text.UTF8Encoding(False), System.Text.Encoding.GetEncoding(28591)}
+                Lesezeichensatz = Versuch
+                Daten = Versuch.GetBytes(Text)
+                Pos = 0
+                Try
+                    Return Wert_Lesen()
+                Catch ex As Exception
+                End Try
+            Next
+            Return New Hashtable
         End Function
 
         Private Function Wert_Lesen() As Object
@@ -64,7 +59,7 @@ Namespace Conversive.PHPSerializationLibrary
                     Erwarten("s:")
                     Dim Laenge As Integer = Integer.Parse(Lesen_bis(":"c), System.Globalization.CultureInfo.InvariantCulture)
                     Erwarten("""")
-                    Dim Wert As String = mZeichensatz.GetString(Daten, Pos, Laenge)
+                    Dim Wert As String = Lesezeichensatz.GetString(Daten, Pos, Laenge)
                     Pos += Laenge
                     Erwarten(""";")
                     Return Wert

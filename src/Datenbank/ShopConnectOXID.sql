@@ -327,11 +327,13 @@ INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('MYSQLPORT', '3306');
 COMMIT;
 
 /* ---------------------------------------------------------------------------------------- */
-/* Vorbelegung der Seite "Vorgang -> Versand": Voraussetzungen pruefen und der              */
-/* Versandabgleich wandeln VERSANDVORGANGARTARCHIV ohne Pruefung in eine Zahl. 0 ist der    */
-/* Anfangswert der Seite (keine Vorgangsart gewaehlt); der Versandabgleich meldet ihn als   */
-/* nicht vorhandene Vorgangsart.                                                            */
+/* Werte, die Voraussetzungen pruefen, der Versandabgleich und der FTP-Verbindungsaufbau    */
+/* ohne Pruefung in eine Zahl wandeln, noch bevor die Seiten einmal gespeichert wurden:     */
+/* VERSANDVORGANGARTARCHIV (Seite "Vorgang -> Versand"): 0 ist der Anfangswert der Seite    */
+/* (keine Vorgangsart gewaehlt), gemeldet als nicht vorhandene Vorgangsart.                 */
+/* FTPPORT (Seite "FTP Server"): 21, der uebliche FTP-Port.                                 */
 /* ---------------------------------------------------------------------------------------- */
 INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('VERSANDVORGANGARTARCHIV', '0');
+INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('FTPPORT', '21');
 
 COMMIT;

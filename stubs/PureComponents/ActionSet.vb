@@ -114,12 +114,6 @@ Namespace PureComponents.ActionSet.Navigators
             End Get
         End Property
 
-        ''' <summary>
-        ''' Kept only: the settings window's designer sets False and nothing sets it back, yet that
-        ''' window is navigated through its groups and trees; a disabled Panel would lock them.
-        ''' </summary>
-        Public Shadows Property Enabled As Boolean = True
-
         Public Property AllowAnimations As Boolean
         Public Property Maximalized As Boolean
         Public Property NavigatorMinimalizable As Boolean

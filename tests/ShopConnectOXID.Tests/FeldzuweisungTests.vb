@@ -120,9 +120,9 @@ Public Class FeldzuweisungTests
 
             ' "ID = ?": the order number typed into the input box finds the order's oxid.
             Form.ComboVorschauDemoNr.Text = "gibt es nicht"
-            Dim Texte = Antworten(Sub() Form.CmdSearchID.PerformClick(), {"98001"}, Form)
+            Dim Texte = Antworten(Sub() Form.CmdSearchID.PerformClick(), {CStr(Bestellnummer)}, Form)
             Assert.Contains(Texte, Function(t) t.Contains("Ordernumber -> ID = ?"))
-            Assert.StartsWith("scot8order - Anna Tester - Köln", Form.ComboVorschauDemoNr.Text)
+            Assert.StartsWith(Bestellung & " - Anna Tester - Köln", Form.ComboVorschauDemoNr.Text)
             Antworten(Sub() Warten(1400), {}, Form)
             Assert.Equal(Color.LightGreen, Form.ComboVorschauDemoNr.BackColor)
 
@@ -130,7 +130,7 @@ Public Class FeldzuweisungTests
             Zeile_anklicken(Form, "BEZ")
             Form.CmdVorgabe.PerformClick()
             Form.CmdVorgabeUebernehmen.PerformClick()
-            Assert.Equal("Shopbestellung vom: 14.12.2026 10:11:12 Bestellnummer: 98001", Form.LblVorschau.Text)
+            Assert.Equal("Shopbestellung vom: 14.12.2026 10:11:12 Bestellnummer: " & Bestellnummer, Form.LblVorschau.Text)
             Assert.Equal(Color.LightGreen, Form.LblVorschau.BackColor)
         Finally
             If Not IsNothing(Form) Then Schliessen(Form)
@@ -147,7 +147,7 @@ Public Class FeldzuweisungTests
         Try
             Form = EinstSync_mit_Feldliste(EinstFormluarAufrufName.VORGANGDOWNLOAD)
             Alt = FB_Wert("select FELDZUWEISUNG from FELDZUWEISUNGEN where ZIELTABELLE='VORGANG' and FELDNAME='ZAHLBED'")
-            Vorschaunummer_setzen(Form, "scot8order")
+            Vorschaunummer_setzen(Form, Bestellung)
             Zeile_anklicken(Form, "ZAHLBED")
             Assert.True(Form.CmdMagic.Visible)
             Assert.True(Form.CmdRelations.Visible)
@@ -186,9 +186,9 @@ Public Class FeldzuweisungTests
     <InlineData("ADRESSEUPLOAD", "oxuser", "10001", "OXCITY", "ADRESSEN_RE_ANSCHRIFT.Ort + ' / ' + ADRESSEN.Suchbeg", "Köln / MEIER ANNA")>
     <InlineData("ARTIKELKATEGORIENUPLOAD", "oxcategories", "2", "OXTITLE", "ARTIKELKATEGORIEN.Bez", "Kaffee")>
     <InlineData("HERSTELLERUPLOAD", "oxmanufacturers", "70002", "OXTITLE", "ADRESSEN_RE_ANSCHRIFT.Na1", "Mühlenbau GmbH")>
-    <InlineData("ADRESSEDOWNLOAD", "ADRESSE", "scot8user", "SUCHBEG", "upper$(oxuser.oxuser_OXLNAME_RE) + ' ' + oxuser.oxcountry_OXISOALPHA2_RE", "TESTER DE")>
-    <InlineData("ADRESSEDOWNLOADOHNEKK", "ADRESSE_OHNEKK", "scot8user", "SUCHBEG", "oxorder.oxorder_OXBILLCITY", "Köln")>
-    <InlineData("VORGANGPOSITIONDOWNLOAD", "VORGANGPOSITION", "scot8pos", "ARTNR", "oxorderarticles.oxorderarticles_OXARTNUM + ' x ' + str$(oxorderarticles.oxorderarticles_OXAMOUNT,0,0)", "KB-500 x 2")>
+    <InlineData("ADRESSEDOWNLOAD", "ADRESSE", "{Kunde}", "SUCHBEG", "upper$(oxuser.oxuser_OXLNAME_RE) + ' ' + oxuser.oxcountry_OXISOALPHA2_RE", "TESTER DE")>
+    <InlineData("ADRESSEDOWNLOADOHNEKK", "ADRESSE_OHNEKK", "{Kunde}", "SUCHBEG", "oxorder.oxorder_OXBILLCITY", "Köln")>
+    <InlineData("VORGANGPOSITIONDOWNLOAD", "VORGANGPOSITION", "{Position}", "ARTNR", "oxorderarticles.oxorderarticles_OXARTNUM + ' x ' + str$(oxorderarticles.oxorderarticles_OXAMOUNT,0,0)", "KB-500 x 2")>
     Public Sub Feldliste_und_Vorschau_in_jedem_Modus(ByVal Modus As String, ByVal Zieltabelle As String, ByVal Demonummer As String, ByVal Feldname As String, ByVal Formel As String, ByVal Erwartet As String)
         Shopdaten_anlegen()
         Dim Form As FrmEinstSync = Nothing
@@ -198,7 +198,7 @@ Public Class FeldzuweisungTests
             Assert.True(CInt(FB_Wert("select count(*) from FELDZUWEISUNGEN where ZIELTABELLE=@p0 and INVISIBLE=0", Zieltabelle)) > 3, Zieltabelle)
             Alt = FB_Wert("select FELDZUWEISUNG from FELDZUWEISUNGEN where ZIELTABELLE=@p0 and FELDNAME=@p1", Zieltabelle, Feldname)
 
-            Vorschaunummer_setzen(Form, Demonummer)
+            Vorschaunummer_setzen(Form, Demo(Demonummer))
             Assert.Equal(Color.LightGreen, Form.ComboVorschauDemoNr.BackColor)
             Zeile_anklicken(Form, Feldname)
             Form.TxtFeldzuweisung.Text = Formel
@@ -369,15 +369,15 @@ Public Class FeldzuweisungTests
         Dim Form As New FrmEinstSyncVorgangSonderArtNr()
         Try
             Seite_oeffnen(Form)
-            Assert.Contains(Form.ComboOXVorschauDemoOrderNr.Items.Cast(Of Object)(), Function(i) CStr(i).StartsWith("scot8order - Anna Tester"))
-            Form.ComboOXVorschauDemoOrderNr.Text = "scot8order"
+            Assert.Contains(Form.ComboOXVorschauDemoOrderNr.Items.Cast(Of Object)(), Function(i) CStr(i).StartsWith(Bestellung & " - Anna Tester"))
+            Form.ComboOXVorschauDemoOrderNr.Text = Bestellung
             Antworten(Sub() Warten(1400), {}, Form)
             Assert.Equal(Color.LightGreen, Form.ComboOXVorschauDemoOrderNr.BackColor)
 
             Form.txtSonderArtNr1.Text = "'SO-' + str$(oxorder.oxorder_OXORDERNR,0,0) + '-' + oxcountry_OXISOALPHA2_RE"
             Assert.Equal(Color.Pink, Form.lblVorschau.Style.BackColor)
             Formeldialog_beantworten(Sub() Form.cmdLL_FX.PerformClick(), "'SO-' + str$(oxorder.oxorder_OXORDERNR,0,0) + '-' + oxorder.oxcountry_OXISOALPHA2_RE", Form)
-            Assert.Equal("SO-98001-DE", Form.lblVorschau.Text)
+            Assert.Equal("SO-" & Bestellnummer & "-DE", Form.lblVorschau.Text)
             Assert.Equal(Color.LightGreen, Form.lblVorschau.Style.BackColor)
         Finally
             Schliessen(Form)
@@ -396,6 +396,21 @@ End Class
 
 ''' <summary>Opening the settings pages as the navigator does, answering their dialogs, and test data in the settings database and the shop database.</summary>
 Friend Module FeldzuweisungTestHilfen
+
+    ''' <summary>
+    ''' The shop demo records of this test run: their keys carry the process number, so a run
+    ''' in another process (the same tests started elsewhere) neither finds nor deletes them.
+    ''' </summary>
+    Friend ReadOnly Lauf As Integer = Process.GetCurrentProcess().Id Mod 100000
+    Friend ReadOnly Kunde As String = "s8u" & Lauf.ToString
+    Friend ReadOnly Bestellung As String = "s8o" & Lauf.ToString
+    Friend ReadOnly Position As String = "s8p" & Lauf.ToString
+    Friend ReadOnly Bestellnummer As Integer = 900000 + Lauf
+
+    ''' <summary>A demo number of a test case: {Kunde}, {Bestellung} or {Position}, else as it is.</summary>
+    Friend Function Demo(ByVal Nummer As String) As String
+        Return Nummer.Replace("{Kunde}", Kunde).Replace("{Bestellung}", Bestellung).Replace("{Position}", Position)
+    End Function
 
 
     ''' <summary>Opens FrmEinstSync in a mode, as FrmEinstAllgemein.Open_MDIForm_by_Name does, and waits for Shown.</summary>
@@ -545,17 +560,17 @@ Friend Module FeldzuweisungTestHilfen
     Friend Sub Shopdaten_anlegen()
         Shopdaten_loeschen()
         MySQL_Ausfuehren("insert into oxuser (OXID,OXUSERNAME,OXFNAME,OXLNAME,OXCITY,OXCOUNTRYID) values (@a,@b,@c,@d,@e,@f)",
-                         "scot8user", "anna.tester8@example.org", "Anna", "Tester", "Köln", "a7c40f631fc920687.20179984")
+                         Kunde, Kunde & "@example.org", "Anna", "Tester", "Köln", "a7c40f631fc920687.20179984")
         MySQL_Ausfuehren("insert into oxorder (OXID,OXUSERID,OXORDERDATE,OXORDERNR,OXBILLFNAME,OXBILLLNAME,OXBILLCITY,OXBILLCOUNTRYID,OXPAYMENTTYPE,OXDELTYPE) values (@a,@b,@c,@d,@e,@f,@g,@h,@i,@j)",
-                         "scot8order", "scot8user", New Date(2026, 12, 14, 10, 11, 12), 98001, "Anna", "Tester", "Köln", "a7c40f631fc920687.20179984", "oxidinvoice", "oxidstandard")
+                         Bestellung, Kunde, New Date(2026, 12, 14, 10, 11, 12), Bestellnummer, "Anna", "Tester", "Köln", "a7c40f631fc920687.20179984", "oxidinvoice", "oxidstandard")
         MySQL_Ausfuehren("insert into oxorderarticles (OXID,OXORDERID,OXARTNUM,OXTITLE,OXAMOUNT,OXBPRICE,OXNPRICE) values (@a,@b,@c,@d,@e,@f,@g)",
-                         "scot8pos", "scot8order", "KB-500", "Kaffeebohnen 500 g", 2, 12.9, 12.06)
+                         Position, Bestellung, "KB-500", "Kaffeebohnen 500 g", 2, 12.9, 12.06)
     End Sub
 
     Friend Sub Shopdaten_loeschen()
-        MySQL_Ausfuehren("delete from oxorderarticles where OXID=@a", "scot8pos")
-        MySQL_Ausfuehren("delete from oxorder where OXID=@a", "scot8order")
-        MySQL_Ausfuehren("delete from oxuser where OXID=@a", "scot8user")
+        MySQL_Ausfuehren("delete from oxorderarticles where OXID=@a", Position)
+        MySQL_Ausfuehren("delete from oxorder where OXID=@a", Bestellung)
+        MySQL_Ausfuehren("delete from oxuser where OXID=@a", Kunde)
     End Sub
 
     ''' <summary>

@@ -12,8 +12,8 @@ Public Class FormelTests
     ''' mode must evaluate; the listed ones to the given values.
     ''' </summary>
     <Theory>
-    <InlineData("VORGANGDOWNLOAD", "scot8order", "BEZ=Shopbestellung vom: 14.12.2026 10:11:12 Bestellnummer: 98001|RELAND=276|LILAND=276|GSPKZ=False")>
-    <InlineData("VORGANGPOSITIONDOWNLOAD", "scot8pos", "PREIS=12.9|PRNT=12.06")>
+    <InlineData("VORGANGDOWNLOAD", "{Bestellung}", "BEZ=Shopbestellung vom: 14.12.2026 10:11:12 Bestellnummer: {Nr}|RELAND=276|LILAND=276|GSPKZ=False")>
+    <InlineData("VORGANGPOSITIONDOWNLOAD", "{Position}", "PREIS=12.9|PRNT=12.06")>
     <InlineData("ARTIKELUPLOAD", "KB-500", "OXHIDDEN=0|OXSHOWCUSTOMAGREEMENT=1|OXMAPID=2|OXID=KB500-SHOP|OXDELIVERY=NULL")>
     Public Sub Vorgaben_des_Programms_ergeben_die_erwarteten_Werte(ByVal Modus As String, ByVal Demonummer As String, ByVal Erwartet As String)
         Shopdaten_anlegen()
@@ -36,7 +36,7 @@ Public Class FormelTests
             BPArtikel.Edit()
             BPArtikel.Fields("Sel1").AsString = "KB500-SHOP"
             BPArtikel.Post()
-            Vorschaunummer_setzen(Form, Demonummer)
+            Vorschaunummer_setzen(Form, Demo(Demonummer))
             Assert.Equal(Color.LightGreen, Form.ComboVorschauDemoNr.BackColor)
 
             Dim Werte As New Dictionary(Of String, String)
@@ -52,7 +52,7 @@ Public Class FormelTests
                 End Try
             Next
             Assert.Empty(Fehler)
-            For Each Paar As String In Erwartet.Split("|"c)
+            For Each Paar As String In Erwartet.Replace("{Nr}", CStr(Bestellnummer)).Split("|"c)
                 Dim Teile As String() = Paar.Split({"="c}, 2)
                 Assert.True(Werte.ContainsKey(Teile(0)), "keine Vorgabe für " & Teile(0))
                 Assert.Equal(Teile(1), Werte(Teile(0)))
@@ -147,28 +147,29 @@ Public Class FormelTests
     <Fact>
     Public Sub Benoetigte_Variablen_und_Feldzuweisung_einer_Zieltabelle()
         TestUmgebung.Einstellungen_vorbereiten()
-        FB_Ausfuehren("delete from FELDZUWEISUNGEN where ZIELTABELLE='scot8tab' or FELDNAME='scot8basis_upload_bedingung'")
+        Dim Tabelle As String = "s8t" & Lauf.ToString
+        FB_Ausfuehren("delete from FELDZUWEISUNGEN where ZIELTABELLE=@p0 or FELDNAME=@p1", Tabelle, Tabelle & "basis_upload_bedingung")
         Try
-            Zuweisung_anlegen("scot8tab", "FELD_A", "ARTIKEL.Bez", "ARTIKEL.BEZ", "UP", "False")
-            Zuweisung_anlegen("scot8tab", "FELD_B", "ARTIKEL.ArtNr + WARENGRUPPEN.Bez", Nothing, "UP", "False")
-            Zuweisung_anlegen("scot8tab", "FELD_INAKTIV", "ARTIKEL.Gew", "ARTIKEL.GEW", "UP", "True")
-            Zuweisung_anlegen("scot8tab", "FELD_DOWN", "oxorder.oxorder_OXORDERNR", "OXORDER.OXORDER_OXORDERNR", "DOWN", "False")
-            Zuweisung_anlegen("allgemein", "scot8basis_upload_bedingung", "ARTIKEL.WShopKz", "ARTIKEL.WSHOPKZ", "UP", "False")
+            Zuweisung_anlegen(Tabelle, "FELD_A", "ARTIKEL.Bez", "ARTIKEL.BEZ", "UP", "False")
+            Zuweisung_anlegen(Tabelle, "FELD_B", "ARTIKEL.ArtNr + WARENGRUPPEN.Bez", Nothing, "UP", "False")
+            Zuweisung_anlegen(Tabelle, "FELD_INAKTIV", "ARTIKEL.Gew", "ARTIKEL.GEW", "UP", "True")
+            Zuweisung_anlegen(Tabelle, "FELD_DOWN", "oxorder.oxorder_OXORDERNR", "OXORDER.OXORDER_OXORDERNR", "DOWN", "False")
+            Zuweisung_anlegen("allgemein", Tabelle & "basis_upload_bedingung", "ARTIKEL.WShopKz", "ARTIKEL.WSHOPKZ", "UP", "False")
 
-            Dim Tabellen As New HashSet(Of String)({"scot8tab"})
+            Dim Tabellen As New HashSet(Of String)({Tabelle})
             Dim Vorhanden As New HashSet(Of String)({"ARTIKEL.ID"})
-            Dim Variablen As HashSet(Of String) = GetBenötigteZuweisungsVariablen(Tabellen, Vorhanden, "SCOT8BASIS", "UP", False, Nothing)
+            Dim Variablen As HashSet(Of String) = GetBenötigteZuweisungsVariablen(Tabellen, Vorhanden, Tabelle.ToUpper & "BASIS", "UP", False, Nothing)
             Assert.Equal({"ARTIKEL.BEZ", "ARTIKEL.ID", "ARTIKEL.ARTNR", "ARTIKEL.WSHOPKZ", "WARENGRUPPEN.BEZ"}.OrderBy(Function(x) x), Variablen.OrderBy(Function(x) x))
             Assert.Same(Vorhanden, Variablen)
             Variablen = GetBenötigteZuweisungsVariablen(Tabellen, Nothing, "", "", False, Nothing)
             Assert.Contains("OXORDER.OXORDER_OXORDERNR", Variablen)
             Assert.DoesNotContain("ARTIKEL.WSHOPKZ", Variablen)
 
-            Assert.Equal("ARTIKEL.Bez", GetFeldzuweisung("SCOT8TAB", "feld_a", -100, Nothing))
-            Assert.Equal("", GetFeldzuweisung("scot8tab", "FELD_INAKTIV", -100, Nothing))
-            Assert.Equal("", GetFeldzuweisung("scot8tab", "GIBT_ES_NICHT", -100, Nothing))
+            Assert.Equal("ARTIKEL.Bez", GetFeldzuweisung(Tabelle.ToUpper, "feld_a", -100, Nothing))
+            Assert.Equal("", GetFeldzuweisung(Tabelle, "FELD_INAKTIV", -100, Nothing))
+            Assert.Equal("", GetFeldzuweisung(Tabelle, "GIBT_ES_NICHT", -100, Nothing))
         Finally
-            FB_Ausfuehren("delete from FELDZUWEISUNGEN where ZIELTABELLE='scot8tab' or FELDNAME='scot8basis_upload_bedingung'")
+            FB_Ausfuehren("delete from FELDZUWEISUNGEN where ZIELTABELLE=@p0 or FELDNAME=@p1", Tabelle, Tabelle & "basis_upload_bedingung")
         End Try
     End Sub
 

@@ -324,6 +324,8 @@ Public Class FormulareTests
         FBSetProgrammParameter("MySQLPassword", FBProgramParameterType.PASSWORD, "oxid", "APPPARAMETER", Nothing)
         FBSetProgrammParameter("MySQLDataBase", FBProgramParameterType.STRING, "oxid", "APPPARAMETER", Nothing)
         FBSetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN, False, "APPPARAMETER", Nothing)
+        ' The settings window's navigator opens only after the OXID MySQL page's steps succeeded.
+        FBSetProgrammParameter("OXIDAutoConnectOnOpenSettings", FBProgramParameterType.BOOLEAN, True, "APPPARAMETER", Nothing)
     End Sub
 
     ''' <summary>Opens the sync window from the main menu, without the automatic syncs.</summary>

@@ -7,12 +7,20 @@ Public Class StartTests
     Public Sub StartParameterCheck_ohne_Parameter_legt_das_Protokoll_an()
         Dim Ordner As String = Path.Combine(Path.GetTempPath(), "sco-start-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Ordner)
+        Dim BisherigerOrdner As String = mdlAllgemein.CommonAppDataFolder
+        Dim BisherigesProtokoll As Protokolldatei = mdlAllgemein.Protokoll
         mdlAllgemein.CommonAppDataFolder = Ordner
         mdlGlobal.ProgrammStartParameter = "vorher"
 
-        Using Splash As New FrmSplashScreen()
-            Splash.StartParameterCheck()
-        End Using
+        Try
+            Using Splash As New FrmSplashScreen()
+                Splash.StartParameterCheck()
+            End Using
+        Finally
+            ' The other tests go on with their own data folder and log.
+            mdlAllgemein.CommonAppDataFolder = BisherigerOrdner
+            mdlAllgemein.Protokoll = BisherigesProtokoll
+        End Try
 
         ' The test runner's own arguments name no program parameter.
         Assert.Equal("", mdlGlobal.ProgrammStartParameter)
