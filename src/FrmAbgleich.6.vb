@@ -533,6 +533,8 @@ Partial Public Class FrmAbgleich
                                             Protokoll.WriteErrorEntry(Meldung)
                                             GoTo FeldFertig            ' Falls hier ein Fehler passiert, dann wird das Feld übersprungen
                                         End Try
+                                        ' Ohne IDCrypto ist die OXID der Kategorie die der Feldzuweisung (Baum, SEO, Vergleichstabelle).
+                                        If Feldname.ToUpper = "OXID" Then ArtKatOXID = SQLValue
                                     End If
 
                                     ' Umwandlung von RTF nach HTML, falls für das Feld gewünscht

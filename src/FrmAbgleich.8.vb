@@ -797,6 +797,14 @@ nächster_durchgang:
                 End If
                 LL_GetVariables_From_BP("ARTIKEL_BESTELLEINGANG", "ARTIKEL_BESTELLEINGANG", False, BenötigteVariablen_1, DummyDaten, False)
             End If
+            ' Artikelzusätze: die Formeln für Referenzen und Zubehör (z.B. ARTIKELZUSAETZE.GrpBez)
+            ' werden auch beim Artikel selbst ausgewertet - mit dem ersten Zusatz, in dem er steht.
+            BPArtikelZusaetze.Indices("ZArtNr").Select()
+            BPArtikelZusaetze.SetKey()
+            BPArtikelZusaetze.Fields("ZArtNr").AsString = Artikelnummer
+            BPArtikelZusaetze.KeyFieldCount = 1
+            LL_GetVariables_From_BP("ARTIKELZUSAETZE", "ARTIKELZUSAETZE", False, Nothing, Not BPArtikelZusaetze.GotoKey, False)
+
             If BenötigteVariablen.Contains("ARTIKEL_LAGER") Then
                 For Each Stammlagerliste As String In BPLager_Stammlagerliste
                     If BenötigteVariablen.Contains("ARTIKEL_LAGER_" & Stammlagerliste) Then

@@ -45,8 +45,14 @@ Public Module mdlBP_LL_Felder
             If Not IsNothing(Benötigt) AndAlso Not Benötigt.Contains(Feldname) Then Continue For
             Dim Feldtyp As String = BPFeld.FieldInfo.FieldType.ToString.ToUpper
             Select Case Feldtyp
-                Case "TABLE", "BLOBTABLE", "BILD", "BLOB", "ARRAY"
-                    ' Nested tables, pictures and binary data are no formula values.
+                Case "BILD", "BLOB"
+                    ' As büro+ shows such a field: "(BLOB)" when it holds data. The picture
+                    ' formulas append the file name to it (e.g. ARTIKEL.Bild + ARTIKEL.ArtNr).
+                    LL.Variables.Add(Praefix & "." & Feldname, If(Dummydaten OrElse BPFeld.IsNull, "", "(BLOB)"))
+                    Anzahl += 1
+                    Continue For
+                Case "TABLE", "BLOBTABLE", "ARRAY"
+                    ' Nested tables and binary data are no formula values.
                     Continue For
             End Select
 
