@@ -143,7 +143,8 @@ Module mdlFTPBPQueue
         ' field name. This key decides whether a call refreshes a queued entry or adds a new one.
         Select Case BPTabelle
             Case BPTabellenname_Auswahl.DOKUMENTE
-                SQl = "Select FTPID from FTPQUEUE where nr='" & SQLText(DocArtNr) & "';"
+                ' NR alone is not unique: picture entries hold their picture number there.
+                SQl = "Select FTPID from FTPQUEUE where nr='" & SQLText(DocArtNr) & "' and TABLENAME='DOKUMENTE';"
                 Sort_sCol &= "Tabelle: Dokumente" & vbNewLine
             Case Else
                 SQl = "Select FTPID from FTPQUEUE where artnr='" & SQLText(BPArtNr) & "' and Fieldname='" & SQLText(Feldname) & "';"
