@@ -40,7 +40,7 @@ Public Class FrmEinstAllgBPFelder
     End Function
 
     ''' <summary>Füllt die Liste mit den Feldern der Tabelle.</summary>
-    Public Sub FelderAnzeigen(ByVal Tabelle As String)
+    Private Sub FelderAnzeigen(ByVal Tabelle As String)
         Dim Felder As New DataTable(Tabellenname & "_ANZEIGE")
         Felder.Columns.Add("Feld", GetType(String))
         Felder.Columns.Add("Typ", GetType(String))

@@ -31,7 +31,7 @@ Public Class FrmEinstReorgBPSpeedtest
     End Sub
 
     ''' <summary>Führt die drei Messungen mit höchstens AnzahlArtikel Artikeln (0 = alle) aus.</summary>
-    Public Sub Speedtest()
+    Private Sub Speedtest()
         Dim Ergebnis As DataTable = NeueErgebnistabelle()
         Dim Hoechstens As Integer = CInt(AnzahlArtikel.Value)
         If Hoechstens <= 0 Then Hoechstens = Integer.MaxValue

@@ -14,7 +14,7 @@ Public Class FrmEinstReorgBPTabellen
     End Sub
 
     ''' <summary>Liest alle Tabellen und zählt ihre Datensätze über einen eigenen Datenzeiger.</summary>
-    Public Sub TabellenZaehlen()
+    Private Sub TabellenZaehlen()
         Dim Tabellen As New DataTable("BPTABELLEN")
         Tabellen.Columns.Add("Nr", GetType(Integer))
         Tabellen.Columns.Add("Tabelle", GetType(String))

@@ -17,7 +17,7 @@ Public Class FrmEinstReorgDiag
     End Sub
 
     ''' <summary>Die Angaben, die die Seite zeigt und ins Protokoll oder in die E-Mail schreibt.</summary>
-    Public Function Diagnosetext() As String
+    Private Function Diagnosetext() As String
         Dim Text As New System.Text.StringBuilder
         Text.AppendLine("Programm: " & Application.ProductName & " " & GetProgrammversion(True) & If(CSProgrammLizenz.IST_DEMOVERSION, " (Demoversion)", ""))
         Text.AppendLine("Programmdatei: " & Application.ExecutablePath)

@@ -33,12 +33,7 @@ Public Class FrmEinstReorgFBSql
                     LblErgebnis.Text = "Die Abfrage konnte nicht ausgeführt werden. " & Meldung
                 End If
             Else
-                If PanelSQLFreischaltung.BackColor <> System.Drawing.Color.LightGreen Then
-                    LblErgebnis.Text = "Ändernde Befehle sind erst nach der Freischaltung möglich."
-                    Exit Try
-                End If
-                If MessageBox.Show("Soll dieser Befehl wirklich in der Einstellungsdatenbank ausgeführt werden?" & vbNewLine & vbNewLine & SQL, "ACHTUNG",
-                                   MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Try
+                If Not FrmEinstReorgMySql.AenderungErlaubt(PanelSQLFreischaltung, LblErgebnis, "Einstellungsdatenbank", SQL) Then Exit Try
                 Protokoll.WriteEntry("FBSql Befehl: " & SQL, 999)
                 If FBExecuteSQLNonQuery(SQL, Nothing, Fehlertext) Then
                     LblErgebnis.Text = "Der Befehl wurde ausgeführt."

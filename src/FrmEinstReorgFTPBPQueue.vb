@@ -25,7 +25,7 @@ Public Class FrmEinstReorgFTPBPQueue
     End Sub
 
     ''' <summary>Liest die Warteschlange in der Reihenfolge, in der sie abgearbeitet wird (Priorität, Zeit).</summary>
-    Public Sub WarteschlangeLaden()
+    Private Sub WarteschlangeLaden()
         FBFillDataset(Tabellenname, FBDataAdapter_MEDIAQueueanzeige, "", "", "", Nothing, Nothing)
         Dim Eintraege As DataTable = FBDataset.Tables(Tabellenname)
         DGVFTPQueue.DataSource = Eintraege

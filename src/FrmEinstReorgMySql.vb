@@ -37,12 +37,7 @@ Public Class FrmEinstReorgMySql
                     LblErgebnis.Text = "Die Abfrage konnte nicht ausgeführt werden - siehe Protokoll."
                 End If
             Else
-                If PanelSQLFreischaltung.BackColor <> System.Drawing.Color.LightGreen Then
-                    LblErgebnis.Text = "Ändernde Befehle sind erst nach der Freischaltung möglich."
-                    Exit Try
-                End If
-                If MessageBox.Show("Soll dieser Befehl wirklich in der OXID Datenbank ausgeführt werden?" & vbNewLine & vbNewLine & SQL, "ACHTUNG",
-                                   MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Try
+                If Not AenderungErlaubt(PanelSQLFreischaltung, LblErgebnis, "OXID Datenbank", SQL) Then Exit Try
                 Protokoll.WriteEntry("MySql Befehl: " & SQL, 999)
                 If MySQLExecuteSQLNonQuery(SQL) Then
                     LblErgebnis.Text = "Der Befehl wurde ausgeführt."
@@ -68,5 +63,18 @@ Public Class FrmEinstReorgMySql
             Case Else
                 Return False
         End Select
+    End Function
+
+    ''' <summary>
+    ''' A changing statement runs only while the page is unlocked (Freischaltung green) and after
+    ''' the user has confirmed it for the Datenbank named; otherwise Ergebnis tells why not.
+    ''' </summary>
+    Friend Shared Function AenderungErlaubt(ByVal Freischaltung As Panel, ByVal Ergebnis As Label, ByVal Datenbank As String, ByVal SQL As String) As Boolean
+        If Freischaltung.BackColor <> System.Drawing.Color.LightGreen Then
+            Ergebnis.Text = "Ändernde Befehle sind erst nach der Freischaltung möglich."
+            Return False
+        End If
+        Return MessageBox.Show("Soll dieser Befehl wirklich in der " & Datenbank & " ausgeführt werden?" & vbNewLine & vbNewLine & SQL, "ACHTUNG",
+                               MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes
     End Function
 End Class

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Lesen und Schreiben von INI-Dateien ([Abschnitt] und Schlüssel=Wert), z.B.
+''' Lesen von INI-Dateien ([Abschnitt] und Schlüssel=Wert), z.B.
 ''' CommonAppDataFolder\Datenbank\ShopConnectOXID.INI mit [Database] FBServer / DATABASEALIAS.
 ''' Abschnitte und Schlüssel werden ohne Beachtung der Groß-/Kleinschreibung gesucht, Zeilen mit
 ''' ; oder # am Anfang sind Kommentare. Fehlt die Datei, der Abschnitt oder der Schlüssel, liefert
@@ -26,45 +26,6 @@ Public Class INIAccess
         Next
         Return Vorgabe
     End Function
-
-    ''' <summary>
-    ''' Setzt Schluessel=Wert im Abschnitt. Fehlen Datei, Abschnitt oder Schlüssel, werden sie
-    ''' angelegt; alle anderen Zeilen bleiben unverändert.
-    ''' </summary>
-    Public Sub INIWrite(ByVal INIDatei As String, ByVal Abschnitt As String, ByVal Schluessel As String, ByVal Wert As String)
-        Dim Zeilen As New List(Of String)
-        If System.IO.File.Exists(INIDatei) Then Zeilen.AddRange(System.IO.File.ReadAllLines(INIDatei))
-
-        Dim AktuellerAbschnitt As String = ""
-        Dim AbschnittEnde As Integer = -1
-        For i As Integer = 0 To Zeilen.Count - 1
-            Dim z As String = Zeilen(i).Trim
-            If z.StartsWith("[") AndAlso z.EndsWith("]") Then
-                AktuellerAbschnitt = z.Substring(1, z.Length - 2).Trim
-                If String.Equals(AktuellerAbschnitt, Abschnitt, StringComparison.OrdinalIgnoreCase) Then AbschnittEnde = i + 1
-                Continue For
-            End If
-            If Not String.Equals(AktuellerAbschnitt, Abschnitt, StringComparison.OrdinalIgnoreCase) Then Continue For
-            If z <> "" Then AbschnittEnde = i + 1
-            Dim Gleich As Integer = z.IndexOf("="c)
-            If Gleich > 0 AndAlso Not z.StartsWith(";") AndAlso String.Equals(z.Substring(0, Gleich).Trim, Schluessel, StringComparison.OrdinalIgnoreCase) Then
-                Zeilen(i) = Schluessel & "=" & Wert
-                System.IO.File.WriteAllLines(INIDatei, Zeilen)
-                Exit Sub
-            End If
-        Next
-
-        If AbschnittEnde = -1 Then
-            If Zeilen.Count > 0 AndAlso Zeilen(Zeilen.Count - 1).Trim <> "" Then Zeilen.Add("")
-            Zeilen.Add("[" & Abschnitt & "]")
-            Zeilen.Add(Schluessel & "=" & Wert)
-        Else
-            Zeilen.Insert(AbschnittEnde, Schluessel & "=" & Wert)
-        End If
-        Dim Ordner As String = System.IO.Path.GetDirectoryName(INIDatei)
-        If Ordner <> "" AndAlso Not System.IO.Directory.Exists(Ordner) Then System.IO.Directory.CreateDirectory(Ordner)
-        System.IO.File.WriteAllLines(INIDatei, Zeilen)
-    End Sub
 
     Private Shared Function Anfuehrungszeichen_Entfernen(ByVal Wert As String) As String
         If Wert.Length >= 2 AndAlso Wert.StartsWith("""") AndAlso Wert.EndsWith("""") Then

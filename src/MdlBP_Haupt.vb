@@ -9,10 +9,6 @@ Module MdlBP_Haupt
     ''' </summary>
     Public BPapp As Object = Nothing
 
-    ''' <summary>Mandant und Benutzer der bestehenden Anmeldung.</summary>
-    Public BPAngemeldeterMandant As String = ""
-    Public BPAngemeldeterBenutzer As String = ""
-
     '=====================================================================
     'Meldet das Programm an büro+ an: erzeugt das Anwendungsobjekt und meldet den
     'Benutzer mit seinem Kennwort am Mandanten an. Eine bestehende Anmeldung wird
@@ -56,8 +52,6 @@ Module MdlBP_Haupt
             Return False
         End If
 
-        BPAngemeldeterMandant = Mandant
-        BPAngemeldeterBenutzer = Benutzer
         BPAnmeldungProtokollieren("Anmeldung an " & BPProgrammversion & ": Mandant " & Mandant & ", Benutzer " & Benutzer & " - erfolgreich.", False)
         Meldung = ""
         Return True
@@ -126,12 +120,7 @@ Module MdlBP_Haupt
                 If Protokoll IsNot Nothing Then Protokoll.WriteEntry("BPAPP_ComObject_loeschen: " & ex.Message, 999)
             End Try
             BPapp = Nothing
-            If Protokoll IsNot Nothing AndAlso BPAngemeldeterBenutzer <> "" Then
-                Protokoll.WriteEntry("Abmeldung von " & BPProgrammversion & " (Mandant " & BPAngemeldeterMandant & ", Benutzer " & BPAngemeldeterBenutzer & ").", 999)
-            End If
         End If
-        BPAngemeldeterMandant = ""
-        BPAngemeldeterBenutzer = ""
 
         If MitAufraeumen Then
             GC.Collect()

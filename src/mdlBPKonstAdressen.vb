@@ -34,21 +34,14 @@ Module mdlBPKonstAdressen
     'schon geöffneter Tabelle neu, Neu=True öffnet die Tabelle neu.
     '=====================================================================
     Public Function BPAdressen_Initialisieren(Optional ByVal MitInit As Boolean = True, Optional ByVal Neu As Boolean = False) As Boolean
-        If Neu Or Not BPTabelleInitialisiert.Contains("ADRESSEN") Then
-            If Not BPTabelleOeffnen(BPAdressen, "ADRESSEN", "Adressen", "Nr", "BPAdressen_Initialisieren", Neu) Then Return False
-            BPKonstAdressen_init()
-            If Neu Then
-                ' Die Untertabellen gehören zum alten Zeiger.
-                BPTabelleInitialisiert.Remove("ADRESSEN_BNKVB")
-                BPTabelleInitialisiert.Remove("ADRESSEN_UMS")
-            End If
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("ADRESSEN_INIT") Then
-            BPKonstAdressen_init()
+        If Not BPTabelleMitFeldernOeffnen(BPAdressen, "ADRESSEN", "Adressen", "Nr", "BPAdressen_Initialisieren", AddressOf BPKonstAdressen_init, MitInit, Neu) Then Return False
+        If Neu Then
+            ' Die Untertabellen gehören zum alten Zeiger.
+            BPTabelleInitialisiert.Remove("ADRESSEN_BNKVB")
+            BPTabelleInitialisiert.Remove("ADRESSEN_UMS")
         End If
-        If MitInit Then BPTabelleInitialisiert.Add("ADRESSEN_INIT")
 
-        If Not BPTabelleOeffnen(BPAdressenFTP, "ADRESSENFTP", "Adressen", "Nr", "BPAdressen_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPAdressenFTP, "ADRESSENFTP", "Adressen", "Nr", "BPAdressen_Initialisieren")
     End Function
 
     '=====================================================================

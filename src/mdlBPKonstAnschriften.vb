@@ -24,13 +24,7 @@ Module mdlBPKonstAnschriften
     'Neu=True öffnet die Tabelle neu.
     '=====================================================================
     Public Function BPAnschriften_Initialisieren(Optional ByVal MitInit As Boolean = True, Optional ByVal Neu As Boolean = False) As Boolean
-        If Neu Or Not BPTabelleInitialisiert.Contains("ANSCHRIFTEN") Then
-            If Not BPTabelleOeffnen(BPAnschriften, "ANSCHRIFTEN", "Anschriften", "AdrNrAnsNr", "BPAnschriften_Initialisieren", Neu) Then Return False
-            BPKonstAnschriften_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("ANSCHRIFTEN_INIT") Then
-            BPKonstAnschriften_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("ANSCHRIFTEN_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPAnschriften, "ANSCHRIFTEN", "Anschriften", "AdrNrAnsNr", "BPAnschriften_Initialisieren", AddressOf BPKonstAnschriften_init, MitInit, Neu) Then Return False
         Return True
     End Function
 

@@ -30,13 +30,7 @@ Module mdlBPKonstAnsprechpartner
     'Neu=True öffnet die Tabelle neu.
     '=====================================================================
     Public Function BPAnsprechpartner_Initialisieren(Optional ByVal MitInit As Boolean = True, Optional ByVal Neu As Boolean = False) As Boolean
-        If Neu Or Not BPTabelleInitialisiert.Contains("ANSPRECHPARTNER") Then
-            If Not BPTabelleOeffnen(BPAnsprechpartner, "ANSPRECHPARTNER", "Ansprechpartner", "AdrNrAnsNrAspNr", "BPAnsprechpartner_Initialisieren", Neu) Then Return False
-            BPKonstAnsprechpartner_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("ANSPRECHPARTNER_INIT") Then
-            BPKonstAnsprechpartner_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("ANSPRECHPARTNER_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPAnsprechpartner, "ANSPRECHPARTNER", "Ansprechpartner", "AdrNrAnsNrAspNr", "BPAnsprechpartner_Initialisieren", AddressOf BPKonstAnsprechpartner_init, MitInit, Neu) Then Return False
         Return True
     End Function
 

@@ -6,13 +6,11 @@ Module mdlBPKonstArtikelLieferanten
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Artikellieferanten: der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "ArtNrAdrNr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPArtikelLieferanten_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPArtikelLieferanten, "ARTIKELLIEFERANTEN", "ArtikelLieferanten", "ArtNrAdrNr", "BPArtikelLieferanten_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELLIEFERANTEN_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPArtikelLieferanten, "ARTIKELLIEFERANTEN", "ArtikelLieferanten", "ArtNrAdrNr", "BPArtikelLieferanten_Initialisieren")
     End Function
 #End Region
 

@@ -6,13 +6,11 @@ Module mdlBPKonstArtikelStueckliste
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Artikelstücklisten: der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPArtikelStueckliste_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPArtikelStueckliste, "ARTIKELSTUECKLISTE", "ArtikelStueckliste", "Nr", "BPArtikelStueckliste_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELSTUECKLISTE_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPArtikelStueckliste, "ARTIKELSTUECKLISTE", "ArtikelStueckliste", "Nr", "BPArtikelStueckliste_Initialisieren")
     End Function
 #End Region
 

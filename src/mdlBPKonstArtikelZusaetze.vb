@@ -6,13 +6,11 @@ Module mdlBPKonstArtikelZusaetze
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Artikelzusätze (Zubehör): der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "ArtNr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPArtikelzusaetze_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPArtikelZusaetze, "ARTIKELZUSAETZE", "ArtikelZusaetze", "ArtNr", "BPArtikelzusaetze_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELZUSAETZE_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPArtikelZusaetze, "ARTIKELZUSAETZE", "ArtikelZusaetze", "ArtNr", "BPArtikelzusaetze_Initialisieren")
     End Function
 #End Region
 

@@ -32,16 +32,9 @@ Module mdlBPKonstArtikelkategorien
     'auch bei schon geöffneter Tabelle neu, Neu=True öffnet die Tabelle neu.
     '=====================================================================
     Public Function BPArtikelKategorien_Initialisieren(Optional ByVal MitInit As Boolean = True, Optional ByVal Neu As Boolean = False) As Boolean
-        If Neu Or Not BPTabelleInitialisiert.Contains("ARTIKELKATEGORIEN") Then
-            If Not BPTabelleOeffnen(BPArtikelkategorien, "ARTIKELKATEGORIEN", "ArtikelKategorien", "Nr", "BPArtikelKategorien_Initialisieren", Neu) Then Return False
-            BPKonstArtikelkategorien_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("ARTIKELKATEGORIEN_INIT") Then
-            BPKonstArtikelkategorien_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("ARTIKELKATEGORIEN_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPArtikelkategorien, "ARTIKELKATEGORIEN", "ArtikelKategorien", "Nr", "BPArtikelKategorien_Initialisieren", AddressOf BPKonstArtikelkategorien_init, MitInit, Neu) Then Return False
 
-        If Not BPTabelleOeffnen(BPArtikelkategorienFTP, "ARTIKELKATEGORIENFTP", "ArtikelKategorien", "Nr", "BPArtikelKategorien_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPArtikelkategorienFTP, "ARTIKELKATEGORIENFTP", "ArtikelKategorien", "Nr", "BPArtikelKategorien_Initialisieren")
     End Function
 
     Public Function BPArtikelKategorien2_Initialisieren(Optional ByVal MitInit As Boolean = True, Optional ByVal Neu As Boolean = False) As Boolean

@@ -6,13 +6,11 @@ Module mdlBPKonstBenutzer
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Benutzer: der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPBenutzer_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPBenutzer, "BENUTZER", "Benutzer", "Nr", "BPBenutzer_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("BENUTZER_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPBenutzer, "BENUTZER", "Benutzer", "Nr", "BPBenutzer_Initialisieren")
     End Function
 #End Region
 

@@ -11,9 +11,7 @@ Module mdlBPKonstBilder
     '=====================================================================
     Public Function BPbilder_initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
         If Not BPTabelleOeffnen(BPBilder, "BILDER", "Bilder", "ID", "BPbilder_initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("BILDER_INIT")
-        If Not BPTabelleOeffnen(BPBilderFTP, "BILDERFTP", "Bilder", "ID", "BPbilder_initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPBilderFTP, "BILDERFTP", "Bilder", "ID", "BPbilder_initialisieren")
     End Function
 #End Region
 

@@ -26,16 +26,9 @@ Module mdlBPKonstDokumente
     'Zeiger der FTP-Warteschlange (Index "ID").
     '=====================================================================
     Public Function BPDokumente_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("DOKUMENTE") Then
-            If Not BPTabelleOeffnen(BPDokumente, "DOKUMENTE", "Dokumente", "Nr", "BPDokumente_Initialisieren") Then Return False
-            BPKonstDokumente_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("DOKUMENTE_INIT") Then
-            BPKonstDokumente_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("DOKUMENTE_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPDokumente, "DOKUMENTE", "Dokumente", "Nr", "BPDokumente_Initialisieren", AddressOf BPKonstDokumente_init, MitInit) Then Return False
 
-        If Not BPTabelleOeffnen(BPDokumenteFTP, "DOKUMENTEFTP", "Dokumente", "ID", "BPDokumente_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPDokumenteFTP, "DOKUMENTEFTP", "Dokumente", "ID", "BPDokumente_Initialisieren")
     End Function
 #End Region
 #End Region

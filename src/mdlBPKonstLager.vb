@@ -26,16 +26,9 @@ Module mdlBPKonstLager
     'den zweiten Zeiger (Index "ArtNr") für die Bestände eines Artikels.
     '=====================================================================
     Public Function BPLager_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("LAGER") Then
-            If Not BPTabelleOeffnen(BPLager, "LAGER", "Lager", "LagNr", "BPLager_Initialisieren") Then Return False
-            BPKonstLager_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("LAGER_INIT") Then
-            BPKonstLager_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("LAGER_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPLager, "LAGER", "Lager", "LagNr", "BPLager_Initialisieren", AddressOf BPKonstLager_init, MitInit) Then Return False
 
-        If Not BPTabelleOeffnen(BPLager2, "LAGER2", "Lager", "ArtNr", "BPLager_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPLager2, "LAGER2", "Lager", "ArtNr", "BPLager_Initialisieren")
     End Function
 #End Region
 
@@ -70,9 +63,9 @@ Module mdlBPKonstLager
     End Function
 
     '=====================================================================
-    'Summe der Bestände eines Artikels über alle Lager (bzw. nur die Stammlager).
+    'Summe der Bestände eines Artikels über alle Lager.
     '=====================================================================
-    Public Function BPLagerBestandArtikel(ByVal Artikelnummer As String, Optional ByVal NurStammlager As Boolean = False) As Double
+    Public Function BPLagerBestandArtikel(ByVal Artikelnummer As String) As Double
         Dim Summe As Double = 0
         If Not BPLager_Initialisieren(False) Then Return 0
         With BPLager2
@@ -85,9 +78,7 @@ Module mdlBPKonstLager
             .ApplyRange()
             .First()
             Do While Not .Eof
-                If Not NurStammlager OrElse BPLager_Stammlagerliste.Contains(StringNOTDBNull(.Fields("LagNr").Text, "").Trim) Then
-                    Summe += DoubleNOTDBNull(.Fields("Bstd").Value, 0)
-                End If
+                Summe += DoubleNOTDBNull(.Fields("Bstd").Value, 0)
                 .Next()
             Loop
             .CancelRange()

@@ -6,13 +6,11 @@ Module mdlBPKonstLagerbestand
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Lagerbestand: der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPLagerbestand_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPLagerbestand, "LAGERBESTAND", "Lagerbestand", "Nr", "BPLagerbestand_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("LAGERBESTAND_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPLagerbestand, "LAGERBESTAND", "Lagerbestand", "Nr", "BPLagerbestand_Initialisieren")
     End Function
 #End Region
 

@@ -22,9 +22,7 @@ Module mdlBPKonstMandant
     'den (einzigen) Mandantensatz; dessen Untertabellen zeigen dann seine Daten.
     '=====================================================================
     Public Function BPMandant_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPMandant, "MANDANT", "Mandant", "Nr", "BPMandant_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("MANDANT_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPMandant, "MANDANT", "Mandant", "Nr", "BPMandant_Initialisieren")
     End Function
 
     ' Öffnet eine Untertabelle des Mandanten (vorher den Mandanten selbst).

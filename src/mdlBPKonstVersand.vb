@@ -8,9 +8,7 @@ Module mdlBPKonstVersand
     'Die Funktion initialisiert die Tabelle Versand (Index "Belegnr").
     '=====================================================================
     Public Function BPVersand_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPVersand, "VERSAND", "Versand", "Belegnr", "BPVersand_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("VERSAND_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPVersand, "VERSAND", "Versand", "Belegnr", "BPVersand_Initialisieren")
     End Function
 #End Region
 

@@ -18,13 +18,7 @@ Module mdlBPKonstVersandArchiv
     'Die Funktion initialisiert das Versandarchiv (Index "Belegnr").
     '=====================================================================
     Public Function BPVersandArchiv_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("VERSANDARCHIV") Then
-            If Not BPTabelleOeffnen(BPVersandArchiv, "VERSANDARCHIV", "VersandArchiv", "Belegnr", "BPVersandArchiv_Initialisieren") Then Return False
-            BPKonstVersandArchiv_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VERSANDARCHIV_INIT") Then
-            BPKonstVersandArchiv_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("VERSANDARCHIV_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPVersandArchiv, "VERSANDARCHIV", "VersandArchiv", "Belegnr", "BPVersandArchiv_Initialisieren", AddressOf BPKonstVersandArchiv_init, MitInit) Then Return False
         Return True
     End Function
 #End Region

@@ -27,16 +27,9 @@ Module mdlBPKonstVorgang
     'zweiten Zeiger für die Prüfungen des Bestellstatus.
     '=====================================================================
     Public Function BPVorgang_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("VORGANG") Then
-            If Not BPTabelleOeffnen(BPVorgang, "VORGANG", "Vorgang", "BelegNr", "BPVorgang_Initialisieren") Then Return False
-            BPKonstVorgang_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANG_INIT") Then
-            BPKonstVorgang_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("VORGANG_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPVorgang, "VORGANG", "Vorgang", "BelegNr", "BPVorgang_Initialisieren", AddressOf BPKonstVorgang_init, MitInit) Then Return False
 
-        If Not BPTabelleOeffnen(BPVorgang2, "VORGANG2", "Vorgang", "BelegNr", "BPVorgang_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPVorgang2, "VORGANG2", "Vorgang", "BelegNr", "BPVorgang_Initialisieren")
     End Function
 #End Region
 #End Region

@@ -23,16 +23,9 @@ Module mdlBPKonstVorgangArchiv
     'zweiten Zeiger für die Prüfungen des Bestellstatus.
     '=====================================================================
     Public Function BPVorgangArchiv_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("VORGANGARCHIV") Then
-            If Not BPTabelleOeffnen(BPVorgangArchiv, "VORGANGARCHIV", "VorgangArchiv", "BelegNr", "BPVorgangArchiv_Initialisieren") Then Return False
-            BPKonstVorgangArchiv_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANGARCHIV_INIT") Then
-            BPKonstVorgangArchiv_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("VORGANGARCHIV_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPVorgangArchiv, "VORGANGARCHIV", "VorgangArchiv", "BelegNr", "BPVorgangArchiv_Initialisieren", AddressOf BPKonstVorgangArchiv_init, MitInit) Then Return False
 
-        If Not BPTabelleOeffnen(BPVorgangArchiv2, "VORGANGARCHIV2", "VorgangArchiv", "BelegNr", "BPVorgangArchiv_Initialisieren") Then Return False
-        Return True
+        Return BPTabelleOeffnen(BPVorgangArchiv2, "VORGANGARCHIV2", "VorgangArchiv", "BelegNr", "BPVorgangArchiv_Initialisieren")
     End Function
 #End Region
 #End Region

@@ -20,13 +20,7 @@ Module mdlBPKonstVorgangPosition
     'Die Funktion initialisiert die Vorgangspositionen (Index "Nr": BelegNr, PosNr).
     '=====================================================================
     Public Function BPVorgangPosition_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("VORGANGPOSITION") Then
-            If Not BPTabelleOeffnen(BPVorgangPosition, "VORGANGPOSITION", "VorgangPosition", "Nr", "BPVorgangPosition_Initialisieren") Then Return False
-            BPKonstVorgangPosition_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANGPOSITION_INIT") Then
-            BPKonstVorgangPosition_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("VORGANGPOSITION_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPVorgangPosition, "VORGANGPOSITION", "VorgangPosition", "Nr", "BPVorgangPosition_Initialisieren", AddressOf BPKonstVorgangPosition_init, MitInit) Then Return False
         Return True
     End Function
 #End Region

@@ -20,13 +20,7 @@ Module mdlBPKonstVorgangPositionArchiv
     'Die Funktion initialisiert die Positionen des Vorgangsarchivs (Index "Nr").
     '=====================================================================
     Public Function BPVorgangpositionArchiv_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("VORGANGPOSITIONARCHIV") Then
-            If Not BPTabelleOeffnen(BPVorgangPositionArchiv, "VORGANGPOSITIONARCHIV", "VorgangPositionArchiv", "Nr", "BPVorgangpositionArchiv_Initialisieren") Then Return False
-            BPKonstVorgangPositionArchiv_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("VORGANGPOSITIONARCHIV_INIT") Then
-            BPKonstVorgangPositionArchiv_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("VORGANGPOSITIONARCHIV_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPVorgangPositionArchiv, "VORGANGPOSITIONARCHIV", "VorgangPositionArchiv", "Nr", "BPVorgangpositionArchiv_Initialisieren", AddressOf BPKonstVorgangPositionArchiv_init, MitInit) Then Return False
         Return True
     End Function
 #End Region

@@ -12,7 +12,6 @@ Module mdlBPKonstVorgangarten
     '=====================================================================
     Public Function BPVorgangarten_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
         If Not BPTabelleOeffnen(BPVorgangarten, "VORGANGARTEN", "Vorgangarten", "Nr", "BPVorgangarten_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("VORGANGARTEN_INIT")
 
         BPVorgangarten_Hash.Clear()
         Try

@@ -6,13 +6,11 @@ Module mdlBPKonstWarengruppen
     '=====================================================================
     'Die Funktion initialisiert die Tabelle Warengruppen: der Datenzeiger wird über das
     'büro+ Anwendungsobjekt erzeugt, der Index "Nr" gewählt und die Tabelle in
-    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen,
-    'MitInit wird nur vermerkt.
+    'BPTabelleInitialisiert eingetragen. Die Tabelle hat keine eigenen Feldvariablen
+    '(MitInit bleibt ohne Wirkung).
     '=====================================================================
     Public Function BPWarengruppen_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleOeffnen(BPWarengruppen, "WARENGRUPPEN", "Warengruppen", "Nr", "BPWarengruppen_Initialisieren") Then Return False
-        If MitInit Then BPTabelleInitialisiert.Add("WARENGRUPPEN_INIT")
-        Return True
+        Return BPTabelleOeffnen(BPWarengruppen, "WARENGRUPPEN", "Warengruppen", "Nr", "BPWarengruppen_Initialisieren")
     End Function
 #End Region
 

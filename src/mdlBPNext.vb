@@ -244,6 +244,25 @@ Public Module mdlBPNext
         Return True
     End Function
 
+    ''' <summary>
+    ''' Öffnet eine büro+ Tabelle wie BPTabelleOeffnen und ermittelt ihre Feldvariablen
+    ''' (FelderErmitteln) beim Öffnen; MitInit = True ermittelt sie auch bei schon geöffneter
+    ''' Tabelle einmal (Schlüssel &lt;Schluessel&gt;_INIT), Neu = True öffnet die Tabelle neu.
+    ''' </summary>
+    Public Function BPTabelleMitFeldernOeffnen(ByRef Tabelle As BpNT.AutoDataSet, ByVal Schluessel As String, ByVal Tabellenname As String,
+                                               ByVal Indexname As String, ByVal Aufrufer As String, ByVal FelderErmitteln As Action,
+                                               ByVal MitInit As Boolean, Optional ByVal Neu As Boolean = False) As Boolean
+        Schluessel = Schluessel.ToUpper
+        If Neu Or Not BPTabelleInitialisiert.Contains(Schluessel) Then
+            If Not BPTabelleOeffnen(Tabelle, Schluessel, Tabellenname, Indexname, Aufrufer, Neu) Then Return False
+            FelderErmitteln()
+        ElseIf MitInit And Not BPTabelleInitialisiert.Contains(Schluessel & "_INIT") Then
+            FelderErmitteln()
+        End If
+        If MitInit Then BPTabelleInitialisiert.Add(Schluessel & "_INIT")
+        Return True
+    End Function
+
     ''' <summary>Meldet einen Fehler beim Öffnen einer Tabelle (Protokoll und Meldungsfenster).</summary>
     Public Sub BPTabellenFehler(ByVal Aufrufer As String, ByVal Tabellenname As String, ByVal ex As Exception)
         Meldung = "Fehler beim Versuch die Tabelle " & Tabellenname & " zu initialisieren." & vbCrLf

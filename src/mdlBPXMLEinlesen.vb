@@ -10,7 +10,7 @@ Module mdlBPXMLEinlesen
     Public BPXMLDataset As New DataSet("BPXML")
 
     ''' <summary>Anzahl der Zeilen, die ein Aufruf höchstens liest.</summary>
-    Public Const BPXMLBlockgroesse As Integer = 1000
+    Private Const BPXMLBlockgroesse As Integer = 1000
 
     ' Ein Lesevorgang je Tabelle: eigener Datenzeiger (bewegt die Tabellen des Programms nicht),
     ' die Feldliste und die Spaltennamen in der Reihenfolge der Feldliste.

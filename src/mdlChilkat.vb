@@ -44,8 +44,6 @@ Public Module mdlChilkat
     ''' <summary>Ein Eintrag eines FTP-Verzeichnisses.</summary>
     Public Structure Chilkat_FTPDatei_struktur
         Public Dateiname As String
-        Public Groesse As Long
-        Public IstOrdner As Boolean
     End Structure
 
     ''' <summary>Die FTP-Verbindung zum Shop.</summary>
@@ -80,13 +78,13 @@ Public Module mdlChilkat
             Dim Glob As New Chilkat.Global
             If Glob.UnlockBundle(ChilkatFreischaltcode) Then
                 ChilkatGlobalFreigeschaltet = True
-                ChilkatHinweis("Chilkat freigeschaltet, Status: " & Glob.UnlockStatus.ToString)
+                Protokoll?.WriteEntryProcedure("Chilkat freigeschaltet, Status: " & Glob.UnlockStatus.ToString, 10)
                 Return True
             End If
-            ChilkatFehler("ChilkatGLOB_Unlock_and_initialize: " & Glob.LastErrorText)
+            Protokoll?.WriteErrorEntry("ChilkatGLOB_Unlock_and_initialize: " & Glob.LastErrorText)
             Return False
         Catch ex As Exception
-            ChilkatFehler("ChilkatGLOB_Unlock_and_initialize: " & ex.Message)
+            Protokoll?.WriteErrorEntry("ChilkatGLOB_Unlock_and_initialize: " & ex.Message)
             Return False
         End Try
     End Function
@@ -102,11 +100,11 @@ Public Module mdlChilkat
                 If ChilkatFTP Is Nothing Then ChilkatFTP = New Chilkat.Ftp2
                 If Not ChilkatFTP.IsUnlocked Then
                     If Not ChilkatFTP.UnlockComponent(ChilkatFreischaltcode) Then
-                        ChilkatFehler("ChilkatFTP_Unlock_and_initialize: " & ChilkatFTP.LastErrorText)
+                        Protokoll?.WriteErrorEntry("ChilkatFTP_Unlock_and_initialize: " & ChilkatFTP.LastErrorText)
                     End If
                 End If
             Catch ex As Exception
-                ChilkatFehler("ChilkatFTP_Unlock_and_initialize: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatFTP_Unlock_and_initialize: " & ex.Message)
             End Try
         End SyncLock
     End Sub
@@ -121,7 +119,7 @@ Public Module mdlChilkat
         If ChilkatFTP.IsConnected Then Return True
         Dim Fehlertext As String = ChilkatFtp_Verbindung_Aufbauen(False)
         If Fehlertext <> "" Then
-            ChilkatFehler("FTP Verbindung: " & Fehlertext)
+            Protokoll?.WriteErrorEntry("FTP Verbindung: " & Fehlertext)
             Return False
         End If
         Return ChilkatFTP.IsConnected
@@ -135,12 +133,12 @@ Public Module mdlChilkat
     ''' </summary>
     Public Function ChilkatFTP_Uploadfile(ByVal LokaleDatei As String, ByVal Zieldatei As String, ByVal GroesseVergleichen As Boolean, ByVal OrdnerAnlegen As Boolean) As Chilkat_Upload_Result
         If String.IsNullOrWhiteSpace(LokaleDatei) OrElse Not System.IO.File.Exists(LokaleDatei) Then
-            ChilkatFehler("ChilkatFTP_Uploadfile: Die Datei " & LokaleDatei & " gibt es nicht.")
+            Protokoll?.WriteErrorEntry("ChilkatFTP_Uploadfile: Die Datei " & LokaleDatei & " gibt es nicht.")
             Return Chilkat_Upload_Result.sourcenotfound
         End If
         Dim Ziel As String = FTPPfad(Zieldatei)
         If Ziel = "" OrElse Ziel.EndsWith("/") Then
-            ChilkatFehler("ChilkatFTP_Uploadfile: kein Dateiname im Ziel " & Zieldatei)
+            Protokoll?.WriteErrorEntry("ChilkatFTP_Uploadfile: kein Dateiname im Ziel " & Zieldatei)
             Return Chilkat_Upload_Result.error
         End If
 
@@ -164,7 +162,7 @@ Public Module mdlChilkat
                         Return Chilkat_Upload_Result.uploaded
                     End If
                     FTPStatusMelden("FEHLER beim Hochladen nach " & Ziel)
-                    ChilkatFehler("ChilkatFTP_Uploadfile: " & LokaleDatei & " -> " & Ziel & vbNewLine & ChilkatFTP.LastErrorText)
+                    Protokoll?.WriteErrorEntry("ChilkatFTP_Uploadfile: " & LokaleDatei & " -> " & Ziel & vbNewLine & ChilkatFTP.LastErrorText)
                     If Versuch = 1 AndAlso Not ChilkatFTP.CheckConnection() Then
                         ' Verbindung verloren: nach der eingestellten Pause neu verbinden.
                         System.Threading.Thread.Sleep(Math.Max(1, Math.Min(FTPRetryConnectWaitTimeInSeconds, 60)) * 1000)
@@ -174,7 +172,7 @@ Public Module mdlChilkat
                     End If
                 Next
             Catch ex As Exception
-                ChilkatFehler("ChilkatFTP_Uploadfile: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatFTP_Uploadfile: " & ex.Message)
             End Try
         End SyncLock
         Return Chilkat_Upload_Result.error
@@ -187,14 +185,14 @@ Public Module mdlChilkat
                 If Not FTPVerbunden() Then Return False
                 Return FTPOrdnerDa(FTPPfad(Ordner))
             Catch ex As Exception
-                ChilkatFehler("ChilKatFTP_ExistsDir: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilKatFTP_ExistsDir: " & ex.Message)
                 Return False
             End Try
         End SyncLock
     End Function
 
     ''' <summary>Legt einen Ordner samt fehlender übergeordneter Ordner an; True, wenn er danach da ist.</summary>
-    Public Function ChilkatFTP_CreateDir(ByVal Ordner As String) As Boolean
+    Private Function ChilkatFTP_CreateDir(ByVal Ordner As String) As Boolean
         SyncLock FTPSperre
             Try
                 If Not FTPVerbunden() Then Return False
@@ -207,14 +205,14 @@ Public Module mdlChilkat
                     If Aktuell.StartsWith("./") Then Aktuell = Aktuell.Substring(2)
                     If Not FTPOrdnerDa(Aktuell) Then
                         If Not ChilkatFTP.CreateRemoteDir(Aktuell) AndAlso Not FTPOrdnerDa(Aktuell) Then
-                            ChilkatFehler("ChilkatFTP_CreateDir: " & Aktuell & vbNewLine & ChilkatFTP.LastErrorText)
+                            Protokoll?.WriteErrorEntry("ChilkatFTP_CreateDir: " & Aktuell & vbNewLine & ChilkatFTP.LastErrorText)
                             Return False
                         End If
                     End If
                 Next
                 Return True
             Catch ex As Exception
-                ChilkatFehler("ChilkatFTP_CreateDir: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatFTP_CreateDir: " & ex.Message)
                 Return False
             End Try
         End SyncLock
@@ -227,17 +225,14 @@ Public Module mdlChilkat
                 If Not FTPVerbunden() Then Return -1
                 Return CDbl(ChilkatFTP.GetSizeByName64(FTPPfad(Datei)))
             Catch ex As Exception
-                ChilkatFehler("ChilkatFTP_GetFileSize: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatFTP_GetFileSize: " & ex.Message)
                 Return -1
             End Try
         End SyncLock
     End Function
 
-    ''' <summary>
-    ''' Die Einträge (Dateien und Ordner) eines Ordners auf dem FTP-Server; Nothing, wenn er nicht
-    ''' zu lesen ist.
-    ''' </summary>
-    Public Function ChilkatFTP_GetDirList(ByVal Ordner As String) As List(Of Chilkat_FTPDatei_struktur)
+    ''' <summary>Die Namen der Unterordner eines Ordners; Nothing, wenn er nicht zu lesen ist.</summary>
+    Public Function ChilKatFTP_GetSubDirsList(ByVal Ordner As String) As List(Of String)
         SyncLock FTPSperre
             Try
                 If Not FTPVerbunden() Then Return Nothing
@@ -246,33 +241,19 @@ Public Module mdlChilkat
                 ChilkatFTP.ListPattern = Pfad & "*"
                 Dim Anzahl As Integer = ChilkatFTP.GetDirCount()
                 If Anzahl < 0 Then
-                    ChilkatFehler("ChilkatFTP_GetDirList: " & Pfad & vbNewLine & ChilkatFTP.LastErrorText)
+                    Protokoll?.WriteErrorEntry("ChilKatFTP_GetSubDirsList: " & Pfad & vbNewLine & ChilkatFTP.LastErrorText)
                     Return Nothing
                 End If
-                Dim Liste As New List(Of Chilkat_FTPDatei_struktur)
+                Dim Namen As New List(Of String)
                 For i As Integer = 0 To Anzahl - 1
-                    Liste.Add(New Chilkat_FTPDatei_struktur With {
-                        .Dateiname = ChilkatFTP.GetFilename(i),
-                        .Groesse = ChilkatFTP.GetSize64(i),
-                        .IstOrdner = ChilkatFTP.GetIsDirectory(i)})
+                    If ChilkatFTP.GetIsDirectory(i) Then Namen.Add(ChilkatFTP.GetFilename(i))
                 Next
-                Return Liste
+                Return Namen
             Catch ex As Exception
-                ChilkatFehler("ChilkatFTP_GetDirList: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilKatFTP_GetSubDirsList: " & ex.Message)
                 Return Nothing
             End Try
         End SyncLock
-    End Function
-
-    ''' <summary>Die Namen der Unterordner eines Ordners; Nothing, wenn er nicht zu lesen ist.</summary>
-    Public Function ChilKatFTP_GetSubDirsList(ByVal Ordner As String) As List(Of String)
-        Dim Eintraege As List(Of Chilkat_FTPDatei_struktur) = ChilkatFTP_GetDirList(Ordner)
-        If Eintraege Is Nothing Then Return Nothing
-        Dim Namen As New List(Of String)
-        For Each Eintrag As Chilkat_FTPDatei_struktur In Eintraege
-            If Eintrag.IstOrdner Then Namen.Add(Eintrag.Dateiname)
-        Next
-        Return Namen
     End Function
 
     ''' <summary>Prüft einen Ordner durch Hineinwechseln; das aktuelle Verzeichnis bleibt danach wie vorher.</summary>
@@ -306,7 +287,7 @@ Public Module mdlChilkat
                 My.Forms.FrmChilkat.FTPStatus_Eintragen(Statustext)
             End If
         Catch ex As Exception
-            ChilkatHinweis("FTP Status: " & ex.Message)
+            Protokoll?.WriteEntryProcedure("FTP Status: " & ex.Message, 10)
         End Try
     End Sub
 
@@ -371,11 +352,11 @@ Public Module mdlChilkat
                     Return SSHFehler("Der SSH Tunnel kann keine Verbindungen annehmen.", Tunnel)
                 End If
                 ChilkatSSHTunnel = Tunnel
-                ChilkatHinweis("SSH Tunnel steht: " & Tunnel.ListenBindIpAddress & ":" & Zugangsdaten.MySQLPort.ToString & " -> " &
-                               Zugangsdaten.SSHHostname & " -> " & Tunnel.DestHostname & ":" & Tunnel.DestPort.ToString)
+                Protokoll?.WriteEntryProcedure("SSH Tunnel steht: " & Tunnel.ListenBindIpAddress & ":" & Zugangsdaten.MySQLPort.ToString & " -> " &
+                               Zugangsdaten.SSHHostname & " -> " & Tunnel.DestHostname & ":" & Tunnel.DestPort.ToString, 10)
                 Return ""
             Catch ex As Exception
-                ChilkatFehler("ChilkatSSHTunnel_Verbindung_Aufbauen: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatSSHTunnel_Verbindung_Aufbauen: " & ex.Message)
                 Return ex.Message
             End Try
         End SyncLock
@@ -389,7 +370,7 @@ Public Module mdlChilkat
                 ChilkatSSHTunnel.CloseTunnel(True)
                 ChilkatSSHTunnel.Dispose()
             Catch ex As Exception
-                ChilkatFehler("ChilkatSSHTunnel_Verbindung_Trennen: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ChilkatSSHTunnel_Verbindung_Trennen: " & ex.Message)
             End Try
             ChilkatSSHTunnel = Nothing
         End SyncLock
@@ -397,7 +378,7 @@ Public Module mdlChilkat
 
     Private Function SSHFehler(ByVal Text As String, ByVal Tunnel As Chilkat.SshTunnel) As String
         Dim Details As String = Tunnel.LastErrorText
-        ChilkatFehler("SSH Tunnel: " & Text & vbNewLine & Details)
+        Protokoll?.WriteErrorEntry("SSH Tunnel: " & Text & vbNewLine & Details)
         Try
             Tunnel.CloseTunnel(True)
             Tunnel.Dispose()
@@ -407,19 +388,5 @@ Public Module mdlChilkat
     End Function
 
 #End Region
-
-    Private Sub ChilkatFehler(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteErrorEntry(Text)
-        Catch ex As Exception
-        End Try
-    End Sub
-
-    Private Sub ChilkatHinweis(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteEntryProcedure(Text, 10)
-        Catch ex As Exception
-        End Try
-    End Sub
 
 End Module

@@ -48,29 +48,20 @@ Module mdlConnectProgramme
     Private Sub FeldzuweisungHashLaden()
         FeldzuweisungHash.Clear()
         FeldzuweisungHashZeit = Now
-        Try
-            Using Verbindung As New FirebirdSql.Data.FirebirdClient.FbConnection(FBcsb.ToString)
-                Verbindung.Open()
-                Using Befehl As New FirebirdSql.Data.FirebirdClient.FbCommand(
-                    "select ZIELTABELLE, FELDNAME, PRICEGROUP, FELDZUWEISUNG, UPORDOWN from FELDZUWEISUNGEN " &
-                    "where FELDZUWEISUNG is not null and FELDZUWEISUNG <> '' and (INAKTIV is null or upper(INAKTIV) <> 'TRUE') " &
-                    "order by UPORDOWN", Verbindung)
-                    Using Leser As FirebirdSql.Data.FirebirdClient.FbDataReader = Befehl.ExecuteReader
-                        Do While Leser.Read
-                            Dim Schluessel As String = StringNOTDBNull(Leser("ZIELTABELLE"), "").Trim & "." &
-                                                       StringNOTDBNull(Leser("FELDNAME"), "").Trim & "|" &
-                                                       StringNOTDBNull(Leser("PRICEGROUP"), "").Trim
-                            Dim IstUpload As Boolean = StringNOTDBNull(Leser("UPORDOWN"), "").Trim.ToUpper = "UP"
-                            If IstUpload OrElse Not FeldzuweisungHash.ContainsKey(Schluessel) Then
-                                FeldzuweisungHash(Schluessel) = StringNOTDBNull(Leser("FELDZUWEISUNG"), "")
-                            End If
-                        Loop
-                    End Using
-                End Using
-            End Using
-        Catch ex As Exception
-            Protokoll.WriteErrorEntry("HashGetFeldzuweisung: Die Feldzuweisungen können nicht gelesen werden: " & ex.Message)
-        End Try
+        Dim Zeilen As DataTable = Feldzuweisungen_Lesen(
+            "select ZIELTABELLE, FELDNAME, PRICEGROUP, FELDZUWEISUNG, UPORDOWN from FELDZUWEISUNGEN " &
+            "where FELDZUWEISUNG is not null and FELDZUWEISUNG <> '' and (INAKTIV is null or upper(INAKTIV) <> 'TRUE') " &
+            "order by UPORDOWN", Nothing, Nothing)
+        If Zeilen Is Nothing Then Exit Sub
+        For Each Zeile As DataRow In Zeilen.Rows
+            Dim Schluessel As String = StringNOTDBNull(Zeile("ZIELTABELLE"), "").Trim & "." &
+                                       StringNOTDBNull(Zeile("FELDNAME"), "").Trim & "|" &
+                                       StringNOTDBNull(Zeile("PRICEGROUP"), "").Trim
+            Dim IstUpload As Boolean = StringNOTDBNull(Zeile("UPORDOWN"), "").Trim.ToUpper = "UP"
+            If IstUpload OrElse Not FeldzuweisungHash.ContainsKey(Schluessel) Then
+                FeldzuweisungHash(Schluessel) = StringNOTDBNull(Zeile("FELDZUWEISUNG"), "")
+            End If
+        Next
     End Sub
 #End Region
 

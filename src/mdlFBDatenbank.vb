@@ -93,7 +93,7 @@ Public Module mdlFBDatenbank
                 FB_EXECUTE = False
             Catch ex As Exception
                 Meldung = "Die Verbindung zur Datenbank kann nicht hergestellt werden: " & ex.Message
-                FBFehler("FBConnectToDatabase: " & Meldung)
+                Protokoll?.WriteErrorEntry("FBConnectToDatabase: " & Meldung)
             End Try
         End SyncLock
     End Sub
@@ -107,13 +107,13 @@ Public Module mdlFBDatenbank
         Try
             Verbindungstext = FBVerbindungszeichenfolge()
         Catch ex As Exception
-            FBFehler("ReCheckFBConnection: " & ex.Message)
+            Protokoll?.WriteErrorEntry("ReCheckFBConnection: " & ex.Message)
             Return False
         End Try
 
         SyncLock FBTabellenSperre
             If Not FBVerbindungLebt(FB_Tabellen) Then
-                FBHinweis("ReCheckFBConnection: Die Datenbankverbindung wird neu aufgebaut.")
+                Protokoll?.WriteEntryProcedure("ReCheckFBConnection: Die Datenbankverbindung wird neu aufgebaut.", 10)
                 FBTabellenVerbindungstext = ""
                 FBConnectToDatabase(Verbindungstext)
                 If Not FBVerbindungLebt(FB_Tabellen) Then Return False
@@ -126,7 +126,7 @@ Public Module mdlFBDatenbank
             Try
                 FBVerbindungHolen(Nothing)
             Catch ex As Exception
-                FBFehler("ReCheckFBConnection: " & ex.Message)
+                Protokoll?.WriteErrorEntry("ReCheckFBConnection: " & ex.Message)
                 Return False
             End Try
         End If
@@ -189,11 +189,6 @@ Public Module mdlFBDatenbank
         End Try
     End Sub
 
-    ''' <summary>Ein Befehl auf der Verbindung dieses Threads (oder der übergebenen).</summary>
-    Private Function FBBefehl(ByVal SQL As String, ByVal Verbindung As Object) As FirebirdSql.Data.FirebirdClient.FbCommand
-        Return New FirebirdSql.Data.FirebirdClient.FbCommand(SQL, FBVerbindungHolen(Verbindung))
-    End Function
-
     ''' <summary>
     ''' Führt einen Befehl aus; bricht die Verbindung dabei weg, wird sie einmal neu aufgebaut und der
     ''' Befehl wiederholt.
@@ -203,7 +198,7 @@ Public Module mdlFBDatenbank
         Try
             Return Aktion(Con)
         Catch ex As FirebirdSql.Data.FirebirdClient.FbException When Verbindung Is Nothing AndAlso Not FBVerbindungLebt(Con)
-            FBHinweis("Datenbankverbindung unterbrochen - neuer Versuch: " & ex.Message)
+            Protokoll?.WriteEntryProcedure("Datenbankverbindung unterbrochen - neuer Versuch: " & ex.Message, 10)
             FBVerbindungSchliessen(FBThreadVerbindung)
             FBThreadVerbindung = Nothing
             Return Aktion(FBVerbindungHolen(Nothing))
@@ -290,7 +285,7 @@ Public Module mdlFBDatenbank
                     End Using
                 End Function, Verbindung)
         Catch ex As Exception
-            FBFehler("FBSetProgrammParameter(" & Name & "): " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBSetProgrammParameter(" & Name & "): " & ex.Message)
         End Try
         FBHashProgrammParameter.Remove(Name)
     End Sub
@@ -322,7 +317,7 @@ Public Module mdlFBDatenbank
                     End Using
                 End Function, Verbindung)
         Catch ex As Exception
-            FBFehler("FBGetProgrammParameter(" & Name & "): " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBGetProgrammParameter(" & Name & "): " & ex.Message)
             Return Nothing
         End Try
         If Zeile Is Nothing Then Return Nothing
@@ -339,7 +334,7 @@ Public Module mdlFBDatenbank
             Dim Klartext As String = Text_Entschluesseln(FBKennwortSchluessel(Name), CStr(Geheim), True)
             If Klartext = "" Then
                 ' Nicht mit diesem Verfahren verschlüsselt: so verwenden, wie es steht.
-                FBHinweis("Das Kennwort " & Name & " ist nicht verschlüsselt gespeichert.")
+                Protokoll?.WriteEntryProcedure("Das Kennwort " & Name & " ist nicht verschlüsselt gespeichert.", 10)
                 Return CStr(Geheim)
             End If
             Return Klartext
@@ -469,7 +464,7 @@ Public Module mdlFBDatenbank
             Return True
         Catch ex As Exception
             strHinweis = ex.Message
-            FBFehler("FBExecuteSQLNonQuery: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("FBExecuteSQLNonQuery: " & ex.Message & vbNewLine & SQL)
             Return False
         End Try
     End Function
@@ -494,7 +489,7 @@ Public Module mdlFBDatenbank
             Ergebnis.Result = True
         Catch ex As Exception
             Ergebnis.Fehlertext = ex.Message
-            FBFehler("FBExecuteQueryWithParameter: " & ex.Message & vbNewLine & Befehl.CommandText)
+            Protokoll?.WriteErrorEntry("FBExecuteQueryWithParameter: " & ex.Message & vbNewLine & Befehl.CommandText)
         End Try
         Return Ergebnis
     End Function
@@ -536,7 +531,7 @@ Public Module mdlFBDatenbank
         Catch ex As Exception
             Tabelle = New DataTable(Tabellenname)
             Meldung = "Fehler beim Lesen von " & Tabellenname & ": " & ex.Message
-            FBFehler("FBFillDataset(" & Tabellenname & ", " & Tabellencode.ToString & "): " & ex.Message & vbNewLine & Abfrage)
+            Protokoll?.WriteErrorEntry("FBFillDataset(" & Tabellenname & ", " & Tabellencode.ToString & "): " & ex.Message & vbNewLine & Abfrage)
         End Try
         DatasetTabelleErsetzen(FBDataset, Tabellenname, Tabelle)
         Return Erfolg
@@ -616,7 +611,7 @@ Public Module mdlFBDatenbank
             If Wert Is Nothing OrElse IsDBNull(Wert) Then Return Vorgabe
             Return Wert.ToString
         Catch ex As Exception
-            FBFehler("FBGetOneStringValue: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("FBGetOneStringValue: " & ex.Message & vbNewLine & SQL)
             Return Vorgabe
         End Try
     End Function
@@ -628,7 +623,7 @@ Public Module mdlFBDatenbank
             If Wert Is Nothing OrElse IsDBNull(Wert) Then Return Vorgabe
             Return CInt(FBParameterWert(Wert, FBProgramParameterType.INTEGER))
         Catch ex As Exception
-            FBFehler("FBGetOneIntegerValue: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("FBGetOneIntegerValue: " & ex.Message & vbNewLine & SQL)
             Return Vorgabe
         End Try
     End Function
@@ -647,7 +642,7 @@ Public Module mdlFBDatenbank
             If Wert Is Nothing OrElse IsDBNull(Wert) Then Return 0
             Return CLng(Math.Round(FBAlsDouble(Wert)))
         Catch ex As Exception
-            FBFehler("FBGetLongVALUE: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("FBGetLongVALUE: " & ex.Message & vbNewLine & SQL)
             Return -1
         End Try
     End Function
@@ -665,7 +660,7 @@ Public Module mdlFBDatenbank
             If Wert Is Nothing OrElse IsDBNull(Wert) Then Return 0
             Return CInt(Wert)
         Catch ex As Exception
-            FBFehler("FBGetRecordcount(" & Tabellenname & "): " & ex.Message & vbNewLine & Abfrage)
+            Protokoll?.WriteErrorEntry("FBGetRecordcount(" & Tabellenname & "): " & ex.Message & vbNewLine & Abfrage)
             Return -1
         End Try
     End Function
@@ -718,7 +713,7 @@ Public Module mdlFBDatenbank
             Dim Wert As Object = FBErsterWert(SQL, Verbindung, Parameter)
             Return Wert IsNot Nothing AndAlso Not IsDBNull(Wert) AndAlso CLng(Wert) > 0
         Catch ex As Exception
-            FBFehler(Aufrufer & ": " & ex.Message)
+            Protokoll?.WriteErrorEntry(Aufrufer & ": " & ex.Message)
             Return False
         End Try
     End Function
@@ -765,7 +760,7 @@ Public Module mdlFBDatenbank
             k = FBBezeichner(Kuerzel, "").ToUpper
             id = FBBezeichner(IDFeld, "ID").ToUpper
         Catch ex As Exception
-            FBFehler("FBCreateTable: " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBCreateTable: " & ex.Message)
             Exit Sub
         End Try
         Dim Generator As String = FBNameKuerzen("G" & k & "_" & id)
@@ -795,7 +790,7 @@ Public Module mdlFBDatenbank
             t = FBBezeichner(Tabellenname, "").ToUpper
             f = FBBezeichner(Feldname, "").ToUpper
         Catch ex As Exception
-            FBFehler("FBCreateTableField: " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBCreateTableField: " & ex.Message)
             Return False
         End Try
         If FBExistsField(t, f, Verbindung, True) Then Return False
@@ -828,7 +823,7 @@ Public Module mdlFBDatenbank
             If FBExistsIndex(t, i, Verbindung) Then Exit Sub
             FBExecuteSQLNonQuery("CREATE " & If(Eindeutig, "UNIQUE ", "") & "INDEX " & i & " ON " & t & " (" & f & ")", Verbindung)
         Catch ex As Exception
-            FBFehler("FBCreateTableFieldIndex: " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBCreateTableFieldIndex: " & ex.Message)
         End Try
     End Sub
 
@@ -837,7 +832,7 @@ Public Module mdlFBDatenbank
         Try
             FBExecuteSQLNonQuery("DELETE FROM " & FBBezeichner(Tabellenname, ""), Verbindung)
         Catch ex As Exception
-            FBFehler("FBDeleteTableContent: " & ex.Message)
+            Protokoll?.WriteErrorEntry("FBDeleteTableContent: " & ex.Message)
         End Try
     End Sub
 
@@ -884,7 +879,7 @@ Public Module mdlFBDatenbank
                     End Using
                 End Function, Verbindung)
         Catch ex As Exception
-            FBFehler("FBSQL_UpdateOrInsert_Hash: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("FBSQL_UpdateOrInsert_Hash: " & ex.Message & vbNewLine & SQL)
         End Try
     End Sub
 
@@ -893,24 +888,6 @@ Public Module mdlFBDatenbank
         If Name.Length <= 31 Then Return Name
         Return Name.Substring(0, 31)
     End Function
-
-#End Region
-
-#Region "Protokoll"
-
-    Private Sub FBFehler(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteErrorEntry(Text)
-        Catch ex As Exception
-        End Try
-    End Sub
-
-    Private Sub FBHinweis(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteEntryProcedure(Text, 10)
-        Catch ex As Exception
-        End Try
-    End Sub
 
 #End Region
 

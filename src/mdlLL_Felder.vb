@@ -142,7 +142,7 @@ Public Module mdlLL_Felder
     End Function
 
     ''' <summary>Reads from the settings database with parameters; Nothing on an error (logged).</summary>
-    Private Function Feldzuweisungen_Lesen(ByVal SQL As String, ByVal Parameter As Dictionary(Of String, Object), ByVal FBVerbindung As Object) As DataTable
+    Public Function Feldzuweisungen_Lesen(ByVal SQL As String, ByVal Parameter As Dictionary(Of String, Object), ByVal FBVerbindung As Object) As DataTable
         Dim Verbindung As FirebirdSql.Data.FirebirdClient.FbConnection = TryCast(FBVerbindung, FirebirdSql.Data.FirebirdClient.FbConnection)
         Dim Eigene As Boolean = IsNothing(Verbindung)
         Dim Ergebnis As New DataTable("FELDZUWEISUNGEN")

@@ -37,12 +37,6 @@ Public Module mdlMySQLDatenbank
     Public Structure MySQLEQWP_Struktur
         ''' <summary>True, wenn der Befehl ohne Fehler ausgeführt wurde.</summary>
         Public Result As Boolean
-        ''' <summary>Anzahl der geänderten Zeilen (-1 bei Fehler).</summary>
-        Public AnzahlZeilen As Integer
-        ''' <summary>Der von einem INSERT erzeugte AUTO_INCREMENT-Wert.</summary>
-        Public LetzteID As Long
-        ''' <summary>Fehlermeldung, leer bei Erfolg.</summary>
-        Public Fehlertext As String
     End Structure
 
     ''' <summary>Gemeinsames DataSet für alle mit MySQLFillDataset gelesenen Tabellen.</summary>
@@ -107,7 +101,7 @@ Public Module mdlMySQLDatenbank
                 MySQLVerbindungSteht = "JA"
                 Return ""
             Catch ex As Exception
-                MySQLFehler("MySQLConnectToDatabase: " & ex.Message)
+                Protokoll?.WriteErrorEntry("MySQLConnectToDatabase: " & ex.Message)
                 Return ex.Message
             End Try
         End SyncLock
@@ -146,12 +140,12 @@ Public Module mdlMySQLDatenbank
                 Dim SSH As Boolean = CBool(FBHashGetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN))
                 Dim Fehlertext As String = MySQLConnectToDatabase(Mysqlcsb, SSH)
                 If Fehlertext = "" Then
-                    MySQLHinweis("Die MySQL Verbindung wurde neu aufgebaut.")
+                    Protokoll?.WriteEntryProcedure("Die MySQL Verbindung wurde neu aufgebaut.", 10)
                     Return True
                 End If
-                MySQLFehler("MySQL Verbindungsaufbau (" & i.ToString & ". Versuch): " & Fehlertext)
+                Protokoll?.WriteErrorEntry("MySQL Verbindungsaufbau (" & i.ToString & ". Versuch): " & Fehlertext)
             Catch ex As Exception
-                MySQLFehler("MySQL Verbindungsaufbau: " & ex.Message)
+                Protokoll?.WriteErrorEntry("MySQL Verbindungsaufbau: " & ex.Message)
             End Try
             If i < Versuche Then System.Threading.Thread.Sleep(Pause * 1000)
         Next
@@ -177,7 +171,7 @@ Public Module mdlMySQLDatenbank
                 Return Aktion(MySQLVerbindung)
             Catch ex As MySql.Data.MySqlClient.MySqlException When MySQLVerbindung Is Nothing OrElse MySQLVerbindung.State <> ConnectionState.Open OrElse Not MySQLVerbindungPing()
                 MYSQL_EXECUTE = False
-                MySQLHinweis("MySQL Verbindung unterbrochen - neuer Versuch: " & ex.Message)
+                Protokoll?.WriteEntryProcedure("MySQL Verbindung unterbrochen - neuer Versuch: " & ex.Message, 10)
                 Try
                     If MySQLVerbindung IsNot Nothing Then MySQLVerbindung.Close()
                 Catch ex2 As Exception
@@ -232,7 +226,7 @@ Public Module mdlMySQLDatenbank
             Return True
         Catch ex As Exception
             Meldung = "Fehler beim Ausführen des MySQL Befehls: " & ex.Message
-            MySQLFehler("MySQLExecuteSQLNonQuery: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLExecuteSQLNonQuery: " & ex.Message & vbNewLine & SQL)
             If FehlerAnzeigen Then MessageBox.Show(Meldung & vbNewLine & vbNewLine & SQL, "MySQL Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
@@ -243,23 +237,18 @@ Public Module mdlMySQLDatenbank
     ''' offene Verbindung hat). Das Ergebnis steht in .Result.
     ''' </summary>
     Public Function MySQLExecuteQueryWithParameter(ByVal Befehl As MySql.Data.MySqlClient.MySqlCommand, Optional ByVal FehlerAnzeigen As Boolean = False) As MySQLEQWP_Struktur
-        Dim Ergebnis As New MySQLEQWP_Struktur With {.Result = False, .AnzahlZeilen = -1, .LetzteID = 0, .Fehlertext = ""}
-        If Befehl Is Nothing Then
-            Ergebnis.Fehlertext = "Kein Befehl übergeben."
-            Return Ergebnis
-        End If
+        Dim Ergebnis As New MySQLEQWP_Struktur With {.Result = False}
+        If Befehl Is Nothing Then Return Ergebnis
         Try
-            Ergebnis.AnzahlZeilen = MySQLAusfuehren(Of Integer)(
+            MySQLAusfuehren(Of Integer)(
                 Function(Con)
                     If Befehl.Connection Is Nothing OrElse Befehl.Connection.State <> ConnectionState.Open Then Befehl.Connection = Con
                     If Befehl.CommandTimeout < MySQLBefehlZeitlimit Then Befehl.CommandTimeout = MySQLBefehlZeitlimit
                     Return Befehl.ExecuteNonQuery()
                 End Function)
-            Ergebnis.LetzteID = Befehl.LastInsertedId
             Ergebnis.Result = True
         Catch ex As Exception
-            Ergebnis.Fehlertext = ex.Message
-            MySQLFehler("MySQLExecuteQueryWithParameter: " & ex.Message & vbNewLine & Befehl.CommandText)
+            Protokoll?.WriteErrorEntry("MySQLExecuteQueryWithParameter: " & ex.Message & vbNewLine & Befehl.CommandText)
             If FehlerAnzeigen Then MessageBox.Show(ex.Message & vbNewLine & vbNewLine & Befehl.CommandText, "MySQL Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Return Ergebnis
@@ -292,7 +281,7 @@ Public Module mdlMySQLDatenbank
             Return True
         Catch ex As Exception
             Meldung = "Fehler beim Lesen von " & Tabellenname & ": " & ex.Message
-            MySQLFehler("MySQLFillDataset(" & Tabellenname & ", " & Tabellencode.ToString & "): " & ex.Message & vbNewLine & Abfrage)
+            Protokoll?.WriteErrorEntry("MySQLFillDataset(" & Tabellenname & ", " & Tabellencode.ToString & "): " & ex.Message & vbNewLine & Abfrage)
             Return False
         End Try
     End Function
@@ -337,7 +326,7 @@ Public Module mdlMySQLDatenbank
         Try
             Return MySQLWertAlsText(MySQLErsterWert(SQL))
         Catch ex As Exception
-            MySQLFehler("MySQLGetStringVALUE: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLGetStringVALUE: " & ex.Message & vbNewLine & SQL)
             Return ""
         End Try
     End Function
@@ -347,7 +336,7 @@ Public Module mdlMySQLDatenbank
         Try
             Return MySQLWertAlsText(MySQLErsterWert(SQL, Parameterliste))
         Catch ex As Exception
-            MySQLFehler("MySQLGetStringValue_With_Parameter: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLGetStringValue_With_Parameter: " & ex.Message & vbNewLine & SQL)
             Return ""
         End Try
     End Function
@@ -357,7 +346,7 @@ Public Module mdlMySQLDatenbank
         Try
             Return MySQLWertAlsLong(MySQLErsterWert(SQL), 0)
         Catch ex As Exception
-            MySQLFehler("MySQLGetLongVALUE: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLGetLongVALUE: " & ex.Message & vbNewLine & SQL)
             Return -1
         End Try
     End Function
@@ -367,7 +356,7 @@ Public Module mdlMySQLDatenbank
         Try
             Return MySQLWertAlsLong(MySQLErsterWert(SQL, Parameterliste), Vorgabe)
         Catch ex As Exception
-            MySQLFehler("MySQLGetLongValue_With_Parameter: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLGetLongValue_With_Parameter: " & ex.Message & vbNewLine & SQL)
             Return Vorgabe
         End Try
     End Function
@@ -400,7 +389,7 @@ Public Module mdlMySQLDatenbank
             If Date.TryParse(Text, Datum) Then Return Datum
             Return #1/1/1900#
         Catch ex As Exception
-            MySQLFehler("MySQLGetDateVALUE: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLGetDateVALUE: " & ex.Message & vbNewLine & SQL)
             Return #1/1/1900#
         End Try
     End Function
@@ -422,7 +411,7 @@ Public Module mdlMySQLDatenbank
                     Return Liste.Count
                 End Function)
         Catch ex As Exception
-            MySQLFehler("MySQLFetchArray: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQLFetchArray: " & ex.Message & vbNewLine & SQL)
         End Try
         Return Liste
     End Function
@@ -438,7 +427,7 @@ Public Module mdlMySQLDatenbank
             Abfrage = ZaehlAbfrage(MySQLBezeichner(Tabellenname), FBOhneSemikolon(If(SQL, "")), "AS ")
             Return CInt(MySQLWertAlsLong(MySQLErsterWert(Abfrage), 0))
         Catch ex As Exception
-            MySQLFehler("MySQLGetRecordcount(" & Tabellenname & "): " & ex.Message & vbNewLine & Abfrage)
+            Protokoll?.WriteErrorEntry("MySQLGetRecordcount(" & Tabellenname & "): " & ex.Message & vbNewLine & Abfrage)
             Return -1
         End Try
     End Function
@@ -510,7 +499,7 @@ Public Module mdlMySQLDatenbank
                     End Using
                 End Function)
         Catch ex As Exception
-            MySQLFehler("MySQL_UpdateOrInsert_Hash: " & ex.Message & vbNewLine & SQL)
+            Protokoll?.WriteErrorEntry("MySQL_UpdateOrInsert_Hash: " & ex.Message & vbNewLine & SQL)
         End Try
     End Sub
 
@@ -541,7 +530,7 @@ Public Module mdlMySQLDatenbank
                     Return Namen.Count
                 End Function)
         Catch ex As Exception
-            MySQLFehler("MySQLGetFieldnames(" & Tabellenname & "): " & ex.Message)
+            Protokoll?.WriteErrorEntry("MySQLGetFieldnames(" & Tabellenname & "): " & ex.Message)
         End Try
         Return Namen
     End Function
@@ -550,7 +539,7 @@ Public Module mdlMySQLDatenbank
         Try
             Return MySQLWertAlsLong(MySQLErsterWert(SQL, Parameter), 0) > 0
         Catch ex As Exception
-            MySQLFehler(Aufrufer & ": " & ex.Message)
+            Protokoll?.WriteErrorEntry(Aufrufer & ": " & ex.Message)
             Return False
         End Try
     End Function
@@ -579,7 +568,7 @@ Public Module mdlMySQLDatenbank
             Return MySQLWertAlsText(MySQLErsterWert("SELECT TABLE_COLLATION FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND LOWER(TABLE_NAME) = LOWER(@TABELLE)",
                                                     New Hashtable From {{"@TABELLE", If(Tabellenname, "").Trim}}))
         Catch ex As Exception
-            MySQLFehler("MySQLGetCollationTable: " & ex.Message)
+            Protokoll?.WriteErrorEntry("MySQLGetCollationTable: " & ex.Message)
             Return ""
         End Try
     End Function
@@ -610,7 +599,7 @@ Public Module mdlMySQLDatenbank
             If Indexieren Then MySQLCreateTableFieldIndex(Tabellenname, Feldname, Tabellenname & "_" & Feldname, False)
             Return True
         Catch ex As Exception
-            MySQLFehler("MySQLCreateTableField: " & ex.Message)
+            Protokoll?.WriteErrorEntry("MySQLCreateTableField: " & ex.Message)
             Return False
         End Try
     End Function
@@ -621,7 +610,7 @@ Public Module mdlMySQLDatenbank
             If MySQLIndexExists(Tabellenname, Indexname) Then Exit Sub
             MySQLExecuteSQLNonQuery("CREATE " & If(Eindeutig, "UNIQUE ", "") & "INDEX " & MySQLBezeichner(Indexname) & " ON " & MySQLBezeichner(Tabellenname) & " (" & MySQLBezeichner(Feldname) & ")", False)
         Catch ex As Exception
-            MySQLFehler("MySQLCreateTableFieldIndex: " & ex.Message)
+            Protokoll?.WriteErrorEntry("MySQLCreateTableFieldIndex: " & ex.Message)
         End Try
     End Sub
 
@@ -657,20 +646,6 @@ Public Module mdlMySQLDatenbank
             Return Vorgabe
         End Try
     End Function
-
-    Private Sub MySQLFehler(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteErrorEntry(Text)
-        Catch ex As Exception
-        End Try
-    End Sub
-
-    Private Sub MySQLHinweis(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteEntryProcedure(Text, 10)
-        Catch ex As Exception
-        End Try
-    End Sub
 
 #End Region
 

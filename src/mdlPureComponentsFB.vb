@@ -61,7 +61,7 @@ Public Module mdlPureComponentsFB
                     Feld.Text = CStr(Wert)
                 End If
             Catch ex As Exception
-                PureFehler("Pure_Formularfelder_Laden (" & Feld.Name & "): " & ex.Message)
+                Protokoll?.WriteErrorEntry("Pure_Formularfelder_Laden (" & Feld.Name & "): " & ex.Message)
             End Try
         Next
     End Sub
@@ -94,7 +94,7 @@ Public Module mdlPureComponentsFB
                 End If
                 FBSetProgrammParameter(Name, Typ, Wert, Tabelle, Verbindung)
             Catch ex As Exception
-                PureFehler("Pure_Formularfelder_Schreiben (" & Feld.Name & "): " & ex.Message)
+                Protokoll?.WriteErrorEntry("Pure_Formularfelder_Schreiben (" & Feld.Name & "): " & ex.Message)
             End Try
         Next
     End Sub
@@ -220,7 +220,7 @@ Public Module mdlPureComponentsFB
                 Next
             End Try
         Catch ex As Exception
-            PureFehler("LightGrid_LoadColumnLayoutOrder (" & Grid.Name & "): " & ex.Message)
+            Protokoll?.WriteErrorEntry("LightGrid_LoadColumnLayoutOrder (" & Grid.Name & "): " & ex.Message)
         End Try
     End Sub
 
@@ -282,7 +282,7 @@ Public Module mdlPureComponentsFB
                 End If
             Next
         Catch ex As Exception
-            PureFehler("LightGrid_Unterschiede_einfaerben: " & ex.Message)
+            Protokoll?.WriteErrorEntry("LightGrid_Unterschiede_einfaerben: " & ex.Message)
         End Try
     End Sub
 
@@ -302,7 +302,7 @@ Public Module mdlPureComponentsFB
             LightGrid.CurrentRow = LightGrid.Rows(Neu)
             Return Neu
         Catch ex As Exception
-            PureFehler("PureLightGridMouseScroll: " & ex.Message)
+            Protokoll?.WriteErrorEntry("PureLightGridMouseScroll: " & ex.Message)
             Return -1
         End Try
     End Function
@@ -394,7 +394,7 @@ Public Module mdlPureComponentsFB
             Formular.DGVTabellenfelderClick(New PureComponents.EntrySet.Lists.LightGrid.CellClickEventArgs(Formular.DGVFelder.Rows(0).Cells(1)))
             Return True
         Catch ex As Exception
-            PureFehler("Formular_DGVShowFirstRow: " & ex.Message)
+            Protokoll?.WriteErrorEntry("Formular_DGVShowFirstRow: " & ex.Message)
             Return False
         End Try
     End Function
@@ -512,7 +512,7 @@ Public Module mdlPureComponentsFB
                 Formular.FeldzuweisungSpeichern()
             End If
         Catch ex As Exception
-            PureFehler("Formular_LL_FX_Click: " & ex.Message)
+            Protokoll?.WriteErrorEntry("Formular_LL_FX_Click: " & ex.Message)
         End Try
     End Sub
 
@@ -544,12 +544,5 @@ Public Module mdlPureComponentsFB
     End Sub
 
 #End Region
-
-    Private Sub PureFehler(ByVal Text As String)
-        Try
-            If Protokoll IsNot Nothing Then Protokoll.WriteErrorEntry(Text)
-        Catch ex As Exception
-        End Try
-    End Sub
 
 End Module

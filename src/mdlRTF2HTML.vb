@@ -15,7 +15,6 @@ Public Module mdlRTF2HTML
         Try
             Dim Umwandler As New SautinSoft.RtfToHtml
             Umwandler.Options.KeepFonts = String.Equals(If(Schriftart, "").Trim, "TRUE", StringComparison.OrdinalIgnoreCase)
-            Umwandler.Options.BodyOnly = True
             Dim HTML As String = Umwandler.ConvertString(RTFText)
             If HTML = "" AndAlso RTFText.Trim <> "" Then
                 If Protokoll IsNot Nothing Then Protokoll.WriteErrorEntry("ConvertRTF2HTML: Der RTF Text kann nicht gelesen werden - er bleibt unverändert.")

@@ -41,13 +41,7 @@ Module mdlbpkonstArtikel
     'ermittelt; MitInit=True ermittelt sie auch bei schon geöffneter Tabelle neu.
     '=====================================================================
     Public Function BPArtikel_Initialisieren(Optional ByVal MitInit As Boolean = True) As Boolean
-        If Not BPTabelleInitialisiert.Contains("ARTIKEL") Then
-            If Not BPTabelleOeffnen(BPArtikel, "ARTIKEL", "Artikel", "Nr", "BPArtikel_Initialisieren") Then Return False
-            BPKonstArtikel_init()
-        ElseIf MitInit And Not BPTabelleInitialisiert.Contains("ARTIKEL_INIT") Then
-            BPKonstArtikel_init()
-        End If
-        If MitInit Then BPTabelleInitialisiert.Add("ARTIKEL_INIT")
+        If Not BPTabelleMitFeldernOeffnen(BPArtikel, "ARTIKEL", "Artikel", "Nr", "BPArtikel_Initialisieren", AddressOf BPKonstArtikel_init, MitInit) Then Return False
 
         If Not BPTabelleOeffnen(BPArtikelFTP, "ARTIKELFTP", "Artikel", "Nr", "BPArtikel_Initialisieren") Then Return False
         Return True

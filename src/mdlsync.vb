@@ -2,7 +2,6 @@ Imports ShopConnectOXID.mdlAllgemein
 Imports ShopConnectOXID.mdlGlobal
 Imports ShopConnectOXID.mdlFBDatenbank
 Imports ShopConnectOXID.mdlLL_Felder
-Imports ShopConnectOXID.frmLogin
 Imports ShopConnectOXID.mdlBPNext
 
 Imports System.Threading
@@ -258,7 +257,7 @@ Module mdlSync
                     ' batch of a chunk carries 121 rows (i = 0 to 120) and each later batch 120;
                     ' the rest is sent after the For loop.
                     If i Mod 120 = 0 And i > 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                        SQL = Left(SQL, SQL.Length - 11) & ";"
 
                         If Not FBExecuteSQLNonQuery(SQL) Then
                             Protokoll.WriteErrorEntry("Der SQL Befehl zum Füllen der internen Artikeldatenbank hat einen Fehler zurückgegeben (Mehr Info bei maximaler Protokollierung!)")
@@ -282,7 +281,7 @@ Module mdlSync
                 Next
                 '    'jede Iteration durch FBReadListChunk und Inhaltsauswertung sofort ausführen
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                    SQL = Left(SQL, SQL.Length - 11) & ";"
                     If Not FBExecuteSQLNonQuery(SQL) Then
                         Protokoll.WriteErrorEntry("Der SQL Befehl zum Füllen der internen Artikeldatenbank hat einen Fehler zurückgegeben (Mehr Info bei maximaler Protokollierung!)")
                     End If
@@ -404,7 +403,7 @@ Module mdlSync
 
                     ' RekCount is not reset, so every batch holds exactly 100 rows.
                     If RekCount Mod 100 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                        SQL = Left(SQL, SQL.Length - 11) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -418,7 +417,7 @@ Module mdlSync
                 Next
             End With
             If SQL <> SQLKopf Then 'nicht leer
-                SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                SQL = Left(SQL, SQL.Length - 11) & ";"
                 FBExecuteSQLNonQuery(SQL)
             End If
             AnzSätzeEingelesen = FBGetRecordcount("SYNC_N_ARTIKELKATEGORIEN")
@@ -553,7 +552,7 @@ Module mdlSync
                                     ' indCounter restarts with every chunk; it counts staging
                                     ' rows, not büro+ rows.
                                     If indCounter Mod 120 = 0 Then
-                                        SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                                        SQL = Left(SQL, SQL.Length - 11) & ";"
                                         If Not FBExecuteSQLNonQuery(SQL) Then
                                             Protokoll.WriteErrorEntry("Der SQL Befehl zum Füllen der internen abweichende Preise Tabelle hat einen Fehler zurückgegeben")
                                         End If
@@ -578,7 +577,7 @@ lbl_naechster_satz:
                 Next
 
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                    SQL = Left(SQL, SQL.Length - 11) & ";"
                     Protokoll.WriteEntryProcedure(SQL, 10)
                     If Not FBExecuteSQLNonQuery(SQL) Then
                         Protokoll.WriteErrorEntry("Der SQL Befehl zum Füllen der internen abweichende Preise Tabelle hat einen Fehler zurückgegeben (Mehr Info bei maximaler Protokollierung!)")
@@ -714,7 +713,7 @@ lbl_naechster_satz:
 
                     ' Batches of 50 rows; progress is reported only at each flush.
                     If Satzzähler Mod 50 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                        SQL = Left(SQL, SQL.Length - 11) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
 
@@ -728,7 +727,7 @@ lbl_naechster_satz:
                     End If
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 11) & ";"
+                    SQL = Left(SQL, SQL.Length - 11) & ";"
                     FBExecuteSQLNonQuery(SQL)
                 End If
                 MySQLZeilenReader.Close()
@@ -787,7 +786,7 @@ lbl_naechster_satz:
                     ' flushes in this pass cut 10, not 11.
                     SQL = SQL & " FROM RDB$DATABASE UNION ALL"
                     If Satzzähler Mod 100 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                        SQL = Left(SQL, SQL.Length - 10) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -800,7 +799,7 @@ lbl_naechster_satz:
                     End If
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                    SQL = Left(SQL, SQL.Length - 10) & ";"
                     FBExecuteSQLNonQuery(SQL)
                 End If
                 MySQLZeilenReader.Close()
@@ -855,7 +854,7 @@ lbl_naechster_satz:
                     SQL = SQL & "'0'"
                     SQL = SQL & " FROM RDB$DATABASE UNION ALL"
                     If Satzzähler Mod 100 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                        SQL = Left(SQL, SQL.Length - 10) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -868,7 +867,7 @@ lbl_naechster_satz:
                     End If
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                    SQL = Left(SQL, SQL.Length - 10) & ";"
                     FBExecuteSQLNonQuery(SQL)
                 End If
                 MySQLZeilenReader.Close()
@@ -961,7 +960,7 @@ lbl_naechster_satz:
                         SQL = SQL & Replacestr(MySQLZeilenReader("B2BPRICE").ToString, ",", ".")
                         SQL = SQL & " FROM RDB$DATABASE UNION ALL"
                         If Satzzähler Mod 100 = 0 Then
-                            SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                            SQL = Left(SQL, SQL.Length - 10) & ";"
                             FBExecuteSQLNonQuery(SQL)
                             Protokoll.WriteEntry(SQL, 10)
                             SQL = SQLKopf
@@ -979,7 +978,7 @@ lbl_naechster_satz:
                     End If
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 10) & ";"
+                    SQL = Left(SQL, SQL.Length - 10) & ";"
                     FBExecuteSQLNonQuery(SQL)
                     Protokoll.WriteEntry(SQL, 10)
                 End If
@@ -1204,7 +1203,7 @@ lbl_naechster_satz:
                     ' Each batch of 250 OR terms is sent as one UPDATE. Cutting 3 characters
                     ' removes the "or " of the last term and leaves a space before the semicolon.
                     If i Mod 250 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                        SQL = Left(SQL, SQL.Length - 3) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -1215,7 +1214,7 @@ lbl_naechster_satz:
                     End If
                 End While
                 If SQL <> SQLKopf Then 'nicht leer
-                    SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                    SQL = Left(SQL, SQL.Length - 3) & ";"
                     FBExecuteSQLNonQuery(SQL)
                     SQL = SQLKopf
                 End If
@@ -1293,7 +1292,7 @@ lbl_neue_gemeldet:
                     i += 1
 
                     If i Mod 250 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                        SQL = Left(SQL, SQL.Length - 3) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -1305,7 +1304,7 @@ lbl_neue_gemeldet:
 
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                    SQL = Left(SQL, SQL.Length - 3) & ";"
                     FBExecuteSQLNonQuery(SQL)
                     SQL = SQLKopf
                 End If
@@ -1375,7 +1374,7 @@ lbl_shopvergleich:
                     i += 1
 
                     If i Mod 250 = 0 Then
-                        SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                        SQL = Left(SQL, SQL.Length - 3) & ";"
                         FBExecuteSQLNonQuery(SQL)
                         SQL = SQLKopf
                     End If
@@ -1387,7 +1386,7 @@ lbl_shopvergleich:
 
                 End While
                 If SQL <> SQLKopf Then
-                    SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                    SQL = Left(SQL, SQL.Length - 3) & ";"
                     FBExecuteSQLNonQuery(SQL)
                     SQL = SQLKopf
                 End If
@@ -1438,7 +1437,7 @@ lbl_loeschen:
                 i += 1
 
                 If i Mod 250 = 0 Then
-                    SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                    SQL = Left(SQL, SQL.Length - 3) & ";"
                     FBExecuteSQLNonQuery(SQL)
                     SQL = SQLKopf
                 End If
@@ -1450,7 +1449,7 @@ lbl_loeschen:
 
             End While
             If SQL <> SQLKopf Then
-                SQL = Strings.Left(SQL, SQL.Length - 3) & ";"
+                SQL = Left(SQL, SQL.Length - 3) & ";"
                 FBExecuteSQLNonQuery(SQL)
                 SQL = SQLKopf
             End If

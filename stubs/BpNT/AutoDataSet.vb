@@ -100,13 +100,6 @@ Namespace BpNT
             End Get
         End Property
 
-        ''' <summary>Name of the selected index.</summary>
-        Public ReadOnly Property IndexName As String
-            Get
-                Return If(_index Is Nothing, "", _index.Name)
-            End Get
-        End Property
-
         Public ReadOnly Property Eof As Boolean Implements IAutoDataSet14.Eof
             Get
                 SichtPruefen()

@@ -2,6 +2,7 @@
 ' (DataSetInfos) of the stand-in. A field object stays bound to its dataset: reading gives the
 ' value of the current record (of the record being edited, of the key being set), writing goes
 ' to the record being edited or to the key/range being set, as in büro+.
+Imports System.Collections.ObjectModel
 Imports System.Globalization
 
 Namespace BpNT
@@ -85,9 +86,7 @@ Namespace BpNT
 
         Public Property AsInteger As Integer
             Get
-                Dim v = DS.FeldLesen(Def)
-                If Wandler.IstLeer(v) Then Return 0
-                Return CInt(Wandler.ZuSpalte(v, New FeldDef With {.Name = Def.Name, .Typ = AutoFieldType.Integer}))
+                Return CInt(LesenAls(AutoFieldType.Integer, 0))
             End Get
             Set(value As Integer)
                 DS.FeldSchreiben(Def, value)
@@ -96,9 +95,7 @@ Namespace BpNT
 
         Public Property AsFloat As Double
             Get
-                Dim v = DS.FeldLesen(Def)
-                If Wandler.IstLeer(v) Then Return 0
-                Return CDbl(Wandler.ZuSpalte(v, New FeldDef With {.Name = Def.Name, .Typ = AutoFieldType.Double}))
+                Return CDbl(LesenAls(AutoFieldType.Double, 0))
             End Get
             Set(value As Double)
                 DS.FeldSchreiben(Def, value)
@@ -107,9 +104,7 @@ Namespace BpNT
 
         Public Property AsBoolean As Boolean
             Get
-                Dim v = DS.FeldLesen(Def)
-                If Wandler.IstLeer(v) Then Return False
-                Return CBool(Wandler.ZuSpalte(v, New FeldDef With {.Name = Def.Name, .Typ = AutoFieldType.Boolean}))
+                Return CBool(LesenAls(AutoFieldType.Boolean, False))
             End Get
             Set(value As Boolean)
                 DS.FeldSchreiben(Def, value)
@@ -119,9 +114,7 @@ Namespace BpNT
         ''' <summary>Date value; an empty field gives 30.12.1899 (date 0 of büro+).</summary>
         Public Property AsDateTime As Date
             Get
-                Dim v = DS.FeldLesen(Def)
-                If Wandler.IstLeer(v) Then Return DateTime.FromOADate(0)
-                Return CDate(Wandler.ZuSpalte(v, New FeldDef With {.Name = Def.Name, .Typ = AutoFieldType.DateTime}))
+                Return CDate(LesenAls(AutoFieldType.DateTime, DateTime.FromOADate(0)))
             End Get
             Set(value As Date)
                 DS.FeldSchreiben(Def, value)
@@ -154,6 +147,13 @@ Namespace BpNT
                 Return _unter
             End Get
         End Property
+
+        ''' <summary>Value converted to the given type; the given empty value for an empty field.</summary>
+        Private Function LesenAls(typ As AutoFieldType, leer As Object) As Object
+            Dim v = DS.FeldLesen(Def)
+            If Wandler.IstLeer(v) Then Return leer
+            Return Wandler.ZuSpalte(v, New FeldDef With {.Name = Def.Name, .Typ = typ})
+        End Function
 
         Friend Function Bytes() As Byte()
             Dim v = DS.FeldLesen(Def)
@@ -237,7 +237,7 @@ Namespace BpNT
     End Class
 
     Public Class AutoIndices
-        Implements IAutoIndices
+        Implements IEnumerable
 
         Private ReadOnly _ds As AutoDataSet
 
@@ -245,14 +245,14 @@ Namespace BpNT
             _ds = ds
         End Sub
 
-        Public ReadOnly Property Count As Integer Implements IAutoIndices.Count
+        Public ReadOnly Property Count As Integer
             Get
                 Return _ds.Def.Indizes.Count
             End Get
         End Property
 
         ''' <summary>Index by name (case does not matter) or by position.</summary>
-        Default Public ReadOnly Property Item(index As Object) As AutoIndex Implements IAutoIndices.Item
+        Default Public ReadOnly Property Item(index As Object) As AutoIndex
             Get
                 If TypeOf index Is String OrElse index Is Nothing Then
                     Return New AutoIndex(_ds, _ds.IndexSuchen(CStr(index)))
@@ -307,38 +307,11 @@ Namespace BpNT
     End Class
 
     Public Class AutoFieldInfos
-        Implements IEnumerable
-
-        Private ReadOnly _def As TabellenDef
+        Inherits ReadOnlyCollection(Of AutoFieldInfo)
 
         Friend Sub New(def As TabellenDef)
-            _def = def
+            MyBase.New(def.Felder.Select(Function(f) New AutoFieldInfo(f)).ToList())
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _def.Felder.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Object) As AutoFieldInfo
-            Get
-                If TypeOf index Is String Then
-                    Dim f = _def.Feld(CStr(index))
-                    If f Is Nothing Then Throw BpFehler.Neu("Feld '" & CStr(index) & "' in Tabelle " & _def.VollerName & " nicht gefunden.")
-                    Return New AutoFieldInfo(f)
-                End If
-                Return New AutoFieldInfo(_def.Felder(Convert.ToInt32(index, CultureInfo.InvariantCulture)))
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim liste As New List(Of AutoFieldInfo)
-            For Each f In _def.Felder
-                liste.Add(New AutoFieldInfo(f))
-            Next
-            Return liste.GetEnumerator()
-        End Function
     End Class
 
     Public Class AutoIndexInfo
@@ -354,63 +327,20 @@ Namespace BpNT
             End Get
         End Property
 
-        Public ReadOnly Property Info As String
-            Get
-                Return _def.Info
-            End Get
-        End Property
-
         ''' <summary>Key fields of the index, separated by ";".</summary>
         Public ReadOnly Property Felder As String
             Get
-                Dim namen As New List(Of String)
-                For Each f In _def.Felder
-                    namen.Add(f.Name)
-                Next
-                Return String.Join(";", namen)
-            End Get
-        End Property
-
-        Public ReadOnly Property FieldCount As Integer
-            Get
-                Return _def.Felder.Count
+                Return String.Join(";", _def.Felder.Select(Function(f) f.Name))
             End Get
         End Property
     End Class
 
     Public Class AutoIndexInfos
-        Implements IEnumerable
-
-        Private ReadOnly _def As TabellenDef
+        Inherits ReadOnlyCollection(Of AutoIndexInfo)
 
         Friend Sub New(def As TabellenDef)
-            _def = def
+            MyBase.New(def.Indizes.Select(Function(ix) New AutoIndexInfo(ix)).ToList())
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _def.Indizes.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Object) As AutoIndexInfo
-            Get
-                If TypeOf index Is String Then
-                    Dim ix = _def.Index(CStr(index))
-                    If ix Is Nothing Then Throw BpFehler.Neu("Index '" & CStr(index) & "' in Tabelle " & _def.VollerName & " nicht gefunden.")
-                    Return New AutoIndexInfo(ix)
-                End If
-                Return New AutoIndexInfo(_def.Indizes(Convert.ToInt32(index, CultureInfo.InvariantCulture)))
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Dim liste As New List(Of AutoIndexInfo)
-            For Each ix In _def.Indizes
-                liste.Add(New AutoIndexInfo(ix))
-            Next
-            Return liste.GetEnumerator()
-        End Function
     End Class
 
     Public Class AutoDataSetInfo

@@ -17,13 +17,6 @@ Namespace BpNT
             _bestand = Datenbestand.Oeffnen(Datenbestand.StandardPfad())
         End Sub
 
-        ''' <summary>Full path of the data file in use.</summary>
-        Public ReadOnly Property DataFile As String
-            Get
-                Return _bestand.Pfad
-            End Get
-        End Property
-
         ''' <summary>Descriptions of all tables; Item(name).CreateDataSet opens a cursor on one.</summary>
         Public ReadOnly Property DataSetInfos As AutoDataSetInfos
             Get

@@ -27,7 +27,6 @@ Namespace BpNT
     Friend NotInheritable Class IndexDef
         Public Name As String
         Public Felder As New List(Of FeldDef)
-        Public Info As String
     End Class
 
     Friend NotInheritable Class TabellenDef
@@ -367,7 +366,7 @@ Namespace BpNT
             For Each xi In xt.Elements("Index")
                 Dim name = CStr(xi.Attribute("Name"))
                 t.IndexRoh.RemoveAll(Function(r) String.Equals(r(0), name, StringComparison.OrdinalIgnoreCase))
-                t.IndexRoh.Add(New String() {name, CStr(xi.Attribute("Felder")), If(CStr(xi.Attribute("Info")), name)})
+                t.IndexRoh.Add(New String() {name, CStr(xi.Attribute("Felder"))})
             Next
         End Sub
 
@@ -388,7 +387,7 @@ Namespace BpNT
         Private Sub IndizesAufloesen(t As TabellenDef)
             t.Indizes.Clear()
             For Each r In t.IndexRoh
-                Dim ix = New IndexDef With {.Name = r(0), .Info = r(2)}
+                Dim ix = New IndexDef With {.Name = r(0)}
                 For Each fn In r(1).Split(";"c)
                     If fn.Trim() = "" Then Continue For
                     Dim f = t.Feld(fn.Trim())

@@ -105,12 +105,6 @@ Namespace BpNT
         Sub [Select]()
     End Interface
 
-    Public Interface IAutoIndices
-        Inherits IEnumerable
-        ReadOnly Property Count As Integer
-        Default ReadOnly Property Item(index As Object) As AutoIndex
-    End Interface
-
     Public Interface IAutoImage
         ''' <summary>-1 empty, 0 unknown, 1 BMP, 2 JPEG, 3 PNG, 4 GIF, 5 TIFF, 6 icon, 7 metafile.</summary>
         ReadOnly Property ImageType As Integer
@@ -137,13 +131,6 @@ Namespace BpNT
         Function Buchen() As Boolean
         ReadOnly Property DataSet As AutoDataSet
         ReadOnly Property Positionen As IAutoVorgangPositionen
-    End Interface
-
-    Public Interface IAutoDoublette
-        Function FindFirstDoublette(lkz As Object, plz As Object, ort As Object, strasse As Object) As Boolean
-        Function FindNextDoublette(lkz As Object, ort As Object, strasse As Object) As Boolean
-        ReadOnly Property LastAdrNr As String
-        ReadOnly Property LastAnsNr As String
     End Interface
 
 End Namespace

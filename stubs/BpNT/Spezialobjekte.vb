@@ -283,7 +283,6 @@ Namespace BpNT
 
     ''' <summary>Duplicate search: addresses whose Anschrift has the same country, postcode, city and street.</summary>
     Public Class AutoDoublette
-        Implements IAutoDoublette
 
         Private ReadOnly _bestand As Datenbestand
         Private ReadOnly _treffer As New List(Of DataRow)
@@ -293,7 +292,7 @@ Namespace BpNT
             _bestand = bestand
         End Sub
 
-        Public Function FindFirstDoublette(lkz As Object, plz As Object, ort As Object, strasse As Object) As Boolean Implements IAutoDoublette.FindFirstDoublette
+        Public Function FindFirstDoublette(lkz As Object, plz As Object, ort As Object, strasse As Object) As Boolean
             _treffer.Clear()
             _nr = -1
             Dim land = If(Wandler.IstLeer(lkz) OrElse CStr(lkz).Trim() = "", 0, CInt(Val(CStr(lkz))))
@@ -319,19 +318,19 @@ Namespace BpNT
             Return FindNextDoublette(lkz, ort, strasse)
         End Function
 
-        Public Function FindNextDoublette(lkz As Object, ort As Object, strasse As Object) As Boolean Implements IAutoDoublette.FindNextDoublette
+        Public Function FindNextDoublette(lkz As Object, ort As Object, strasse As Object) As Boolean
             If _nr < _treffer.Count Then _nr += 1
             Return _nr < _treffer.Count
         End Function
 
-        Public ReadOnly Property LastAdrNr As String Implements IAutoDoublette.LastAdrNr
+        Public ReadOnly Property LastAdrNr As String
             Get
                 If _nr < 0 OrElse _nr >= _treffer.Count Then Return ""
                 Return Convert.ToString(_treffer(_nr)("AdrNr"), CultureInfo.InvariantCulture)
             End Get
         End Property
 
-        Public ReadOnly Property LastAnsNr As String Implements IAutoDoublette.LastAnsNr
+        Public ReadOnly Property LastAnsNr As String
             Get
                 If _nr < 0 OrElse _nr >= _treffer.Count Then Return ""
                 Return Convert.ToString(_treffer(_nr)("AnsNr"), CultureInfo.InvariantCulture)

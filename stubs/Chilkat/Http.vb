@@ -10,7 +10,6 @@ Namespace Chilkat
     Public Class Http
 
         Private _lastError As String = ""
-        Private _unlocked As Boolean = False
 
         Public Property Login As String = ""
         Public Property Password As String = ""
@@ -21,16 +20,6 @@ Namespace Chilkat
                 Return _lastError
             End Get
         End Property
-
-        ''' <summary>The library's own unlock call; any non-empty code is taken (no licensing here).</summary>
-        Public Function UnlockComponent(unlockCode As String) As Boolean
-            _unlocked = Not String.IsNullOrEmpty(unlockCode)
-            Return _unlocked
-        End Function
-
-        Public Function IsUnlocked() As Boolean
-            Return _unlocked
-        End Function
 
         ''' <summary>GETs the URL and returns the response body as text, or Nothing when the request
         ''' fails or the server answers with status 400 or higher.</summary>

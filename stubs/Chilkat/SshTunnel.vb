@@ -16,7 +16,6 @@ Namespace Chilkat
         Private _client As SshClient
         Private _forward As ForwardedPortLocal
         Private _lastError As String = ""
-        Private _unlocked As Boolean = False
 
         ''' <summary>Host the tunnel leads to, seen from the SSH server (e.g. the MySQL host).</summary>
         Public Property DestHostname As String = ""
@@ -41,12 +40,7 @@ Namespace Chilkat
 
         ''' <summary>The library's own unlock call; any non-empty code is taken (no licensing here).</summary>
         Public Function UnlockComponent(unlockCode As String) As Boolean
-            _unlocked = Not String.IsNullOrEmpty(unlockCode)
-            Return _unlocked
-        End Function
-
-        Public Function IsUnlocked() As Boolean
-            Return _unlocked
+            Return Not String.IsNullOrEmpty(unlockCode)
         End Function
 
         ''' <summary>Remembers the SSH server and checks that it accepts a TCP connection.</summary>
@@ -113,7 +107,7 @@ Namespace Chilkat
                 _lastError = "BeginAccepting: DestHostname/DestPort fehlen."
                 Return False
             End If
-            StopAccepting(True)
+            StopAccepting()
             Dim bindIp As String = If(String.IsNullOrWhiteSpace(ListenBindIpAddress), IPAddress.Loopback.ToString(), ListenBindIpAddress.Trim())
             Try
                 Dim fw As New ForwardedPortLocal(bindIp, CUInt(listenPort), DestHostname.Trim(), CUInt(DestPort))
@@ -128,7 +122,7 @@ Namespace Chilkat
             End Try
         End Function
 
-        Private Function StopAccepting(Optional waitForThread As Boolean = True) As Boolean
+        Private Function StopAccepting() As Boolean
             If _forward Is Nothing Then Return True
             Try
                 If _forward.IsStarted Then _forward.Stop()
@@ -144,8 +138,8 @@ Namespace Chilkat
         End Function
 
         ''' <summary>Stops listening and closes the SSH session.</summary>
-        Public Function CloseTunnel(Optional waitForThreads As Boolean = True) As Boolean
-            Dim ok As Boolean = StopAccepting(waitForThreads)
+        Public Function CloseTunnel(waitForThreads As Boolean) As Boolean
+            Dim ok As Boolean = StopAccepting()
             CloseSession()
             Return ok
         End Function

@@ -34,16 +34,7 @@ Namespace PureComponents.EntrySet
 
     ''' <summary>Left/right mark of an entry control; only its style is set by the forms.</summary>
     Public Class Mark
-        Private mStyle As MarkStyle = New MarkStyle()
-
-        Public Property Style As MarkStyle
-            Get
-                Return mStyle
-            End Get
-            Set(value As MarkStyle)
-                mStyle = If(value, New MarkStyle())
-            End Set
-        End Property
+        Public Property Style As MarkStyle = New MarkStyle()
     End Class
 
 End Namespace

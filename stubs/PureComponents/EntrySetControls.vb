@@ -23,25 +23,9 @@ Namespace PureComponents.EntrySet.Controls
                 Return mStyle
             End Get
             Set(value As LabelStyle)
-                If mStyle IsNot Nothing Then mStyle.Besitzer = Nothing
-                mStyle = If(value, New LabelStyle())
-                mStyle.Besitzer = AddressOf StilAnwenden
-                StilAnwenden()
+                mStyle = AngezeigterStil.Zuweisen(mStyle, value, Me)
             End Set
         End Property
-
-        Private Sub StilAnwenden()
-            If mStyle.Font IsNot Nothing Then Me.Font = mStyle.Font
-            If Not mStyle.BackColor.IsEmpty Then Me.BackColor = mStyle.BackColor
-            If Not mStyle.ForeColor.IsEmpty Then Me.ForeColor = mStyle.ForeColor
-            If mStyle.BorderStyleGesetzt Then
-                If mStyle.BorderStyle = PureComponents.EntrySet.BorderStyle.None Then
-                    MyBase.BorderStyle = System.Windows.Forms.BorderStyle.None
-                Else
-                    MyBase.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-                End If
-            End If
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -56,8 +40,6 @@ Namespace PureComponents.EntrySet.Controls
         Implements ISupportInitialize
 
         Private mStyle As EditBoxStyle
-        Private mLeftMark As PureComponents.EntrySet.Mark = New PureComponents.EntrySet.Mark()
-        Private mRightMark As PureComponents.EntrySet.Mark = New PureComponents.EntrySet.Mark()
 
         Public Sub New()
             MyBase.New()
@@ -69,40 +51,17 @@ Namespace PureComponents.EntrySet.Controls
         Public Property ScreenTip As ScreenTip
         Public Property StickyLabel As StickyLabel
 
-        Public Property LeftMark As PureComponents.EntrySet.Mark
-            Get
-                Return mLeftMark
-            End Get
-            Set(value As PureComponents.EntrySet.Mark)
-                mLeftMark = If(value, New PureComponents.EntrySet.Mark())
-            End Set
-        End Property
-
-        Public Property RightMark As PureComponents.EntrySet.Mark
-            Get
-                Return mRightMark
-            End Get
-            Set(value As PureComponents.EntrySet.Mark)
-                mRightMark = If(value, New PureComponents.EntrySet.Mark())
-            End Set
-        End Property
+        Public Property LeftMark As PureComponents.EntrySet.Mark = New PureComponents.EntrySet.Mark()
+        Public Property RightMark As PureComponents.EntrySet.Mark = New PureComponents.EntrySet.Mark()
 
         Public Property Style As EditBoxStyle
             Get
                 Return mStyle
             End Get
             Set(value As EditBoxStyle)
-                If mStyle IsNot Nothing Then mStyle.Besitzer = Nothing
-                mStyle = If(value, New EditBoxStyle())
-                mStyle.Besitzer = AddressOf StilAnwenden
-                StilAnwenden()
+                mStyle = AngezeigterStil.Zuweisen(mStyle, value, Me)
             End Set
         End Property
-
-        Private Sub StilAnwenden()
-            If mStyle.Font IsNot Nothing Then Me.Font = mStyle.Font
-            If Not mStyle.BackColor.IsEmpty Then Me.BackColor = mStyle.BackColor
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -129,17 +88,9 @@ Namespace PureComponents.EntrySet.Controls
                 Return mStyle
             End Get
             Set(value As ButtonStyle)
-                If mStyle IsNot Nothing Then mStyle.Besitzer = Nothing
-                mStyle = If(value, New ButtonStyle())
-                mStyle.Besitzer = AddressOf StilAnwenden
-                StilAnwenden()
+                mStyle = AngezeigterStil.Zuweisen(mStyle, value, Me)
             End Set
         End Property
-
-        Private Sub StilAnwenden()
-            If mStyle.Font IsNot Nothing Then Me.Font = mStyle.Font
-            If Not mStyle.BackColor.IsEmpty Then Me.BackColor = mStyle.BackColor
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -161,7 +112,7 @@ Namespace PureComponents.EntrySet.Controls
             End Get
             Set(value As CheckBoxStyle)
                 mStyle = If(value, New CheckBoxStyle())
-                If mStyle.LabelStyle IsNot Nothing AndAlso mStyle.LabelStyle.Font IsNot Nothing Then Me.Font = mStyle.LabelStyle.Font
+                mStyle.Anwenden(Me)
             End Set
         End Property
     End Class
@@ -180,7 +131,7 @@ Namespace PureComponents.EntrySet.Controls
             End Get
             Set(value As CheckBoxStyle)
                 mStyle = If(value, New CheckBoxStyle())
-                If mStyle.LabelStyle IsNot Nothing AndAlso mStyle.LabelStyle.Font IsNot Nothing Then Me.Font = mStyle.LabelStyle.Font
+                mStyle.Anwenden(Me)
             End Set
         End Property
 
@@ -235,16 +186,9 @@ Namespace PureComponents.EntrySet.Controls
                 Return mStyle
             End Get
             Set(value As ComboBoxStyle)
-                If mStyle IsNot Nothing Then mStyle.Besitzer = Nothing
-                mStyle = If(value, New ComboBoxStyle())
-                mStyle.Besitzer = AddressOf StilAnwenden
-                StilAnwenden()
+                mStyle = AngezeigterStil.Zuweisen(mStyle, value, Me)
             End Set
         End Property
-
-        Private Sub StilAnwenden()
-            If Not mStyle.BackColor.IsEmpty Then Me.BackColor = mStyle.BackColor
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub

@@ -10,8 +10,6 @@ Namespace SautinSoft
         ''' <summary>True keeps the RTF's font face and size in the HTML; False drops them, so the
         ''' text takes the page's own font.</summary>
         Public Property KeepFonts As Boolean = True
-        ''' <summary>True writes only the converted content (no html/head/body frame).</summary>
-        Public Property BodyOnly As Boolean = True
     End Class
 
     Public Class RtfToHtml
@@ -35,8 +33,7 @@ Namespace SautinSoft
             Else
                 html = System.Net.WebUtility.HtmlEncode(rtf).Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Replace(vbLf, "<br>")
             End If
-            If opt.BodyOnly Then Return html
-            Return "<!DOCTYPE html>" & vbCrLf & "<html><head><meta charset=""utf-8""></head><body>" & html & "</body></html>"
+            Return html
         End Function
 
         ' Removes font-family and font-size from every style attribute, and style attributes that

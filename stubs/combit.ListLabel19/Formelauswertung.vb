@@ -68,13 +68,6 @@ Namespace combit.ListLabel19
             Return wurzel.Auswerten(suche)
         End Function
 
-        ''' <summary>Checks the syntax only; throws ListLabelException on an error.</summary>
-        Friend Shared Sub Pruefen(text As String)
-            If text Is Nothing OrElse text.Trim() = "" Then Exit Sub
-            Dim f As New Formel(text)
-            f.Analysieren()
-        End Sub
-
         Friend Shared Function Fehler(pos As Integer, meldung As String) As ListLabelException
             If pos >= 0 Then
                 Return New ListLabelException("Formelfehler (Position " & (pos + 1).ToString() & "): " & meldung)
@@ -95,11 +88,7 @@ Namespace combit.ListLabel19
         ''' <summary>Key under which a field or variable name is found: upper case, every character
         ''' that cannot stand in a formula name turned into "_".</summary>
         Friend Shared Function Schluessel(name As String) As String
-            Dim sb As New StringBuilder(name.Length)
-            For Each c As Char In name.Trim()
-                sb.Append(If(IstNamenszeichen(c), c, "_"c))
-            Next
-            Return sb.ToString().ToUpperInvariant()
+            Return Formelname(name).ToUpperInvariant()
         End Function
 
         ''' <summary>The name as it is written into a formula (case kept).</summary>

@@ -36,9 +36,6 @@ Namespace combit.ListLabel19
         Public Sub New(message As String)
             MyBase.New(message)
         End Sub
-        Public Sub New(message As String, innerException As Exception)
-            MyBase.New(message, innerException)
-        End Sub
     End Class
 
     ''' <summary>Raised by the formula dialog when a field or variable is selected; a handler
@@ -107,11 +104,6 @@ Namespace combit.ListLabel19
                 Return _namen.Count
             End Get
         End Property
-
-        Public Function Contains(name As String) As Boolean
-            If name Is Nothing Then Return False
-            Return _werte.ContainsKey(Formel.Schluessel(name))
-        End Function
 
         Friend Function TryGetValue(name As String, ByRef value As Object) As Boolean
             Return _werte.TryGetValue(Formel.Schluessel(name), value)

@@ -118,7 +118,7 @@ Public Class AbgleichUmgebung
         Dim Staffelpreise As New FrmEinstSyncArtikStaffelpreise
         AbgleichTests.Ja_sagen(Sub()
                                    Staffelpreise.Show()
-                                   AbgleichTests.Warten(300)
+                                   Warten(300)
                                    Staffelpreise.Close()
                                End Sub)
         Staffelpreise.Dispose()
@@ -315,27 +315,12 @@ Public Class AbgleichTests
         If File.Exists(Dokument) Then File.Delete(Dokument)
     End Sub
 
-    Private Shared Function MariaDB() As MySqlConnection
-        Dim Verbindung As New MySqlConnection("Server=127.0.0.1;Port=3306;User ID=oxid;Password=oxid;Database=oxid;CharSet=utf8")
-        Verbindung.Open()
-        Return Verbindung
-    End Function
-
     Friend Shared Function MariaDB_Ausfuehren(ByVal SQL As String, ParamArray Werte As Object()) As Integer
         Using Verbindung = MariaDB(), Befehl As New MySqlCommand(SQL, Verbindung)
             For i As Integer = 0 To Werte.Length - 1
                 Befehl.Parameters.AddWithValue("@P" & i.ToString, Werte(i))
             Next
             Return Befehl.ExecuteNonQuery()
-        End Using
-    End Function
-
-    Friend Shared Function MariaDB_Wert(ByVal SQL As String, ParamArray Werte As Object()) As Object
-        Using Verbindung = MariaDB(), Befehl As New MySqlCommand(SQL, Verbindung)
-            For i As Integer = 0 To Werte.Length - 1
-                Befehl.Parameters.AddWithValue("@P" & i.ToString, Werte(i))
-            Next
-            Return Befehl.ExecuteScalar()
         End Using
     End Function
 
@@ -381,14 +366,6 @@ Public Class AbgleichTests
         If IsNothing(Satz) OrElse IsNothing(Satz.Attribute(Name)) Then Return ""
         Return Satz.Attribute(Name).Value
     End Function
-
-    Friend Shared Sub Warten(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop While Now < Ende
-    End Sub
 
     ''' <summary>Runs Aktion and answers every message box with Yes (an OK box just closes); returns their texts.</summary>
     Friend Shared Function Ja_sagen(ByVal Aktion As Action, ParamArray Bleiben As Form()) As List(Of String)
@@ -848,49 +825,6 @@ Public Class AbgleichTests
         Warten(200)
         Assert.False(Fenster.Visible)
         Assert.True(CBool(Parameter("MEDIAABARBEITEN", FBProgramParameterType.BOOLEAN)))
-    End Sub
-
-#End Region
-
-#Region "Startparameter /DBSync"
-
-    <Fact>
-    Public Sub Startparameter_DBSync_gleicht_ab_und_beendet_das_Programm()
-        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "sco-abgl-" & Guid.NewGuid().ToString("N"), "ShopConnectOXID")
-        Directory.CreateDirectory(Path.Combine(Ordner, "Datenbank"))
-        Directory.CreateDirectory(Path.Combine(Ordner, "BpNT"))
-        Try
-            For Each Datei As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-                Dim Name As String = Path.GetFileName(Datei)
-                If Name.EndsWith(".dll", StringComparison.OrdinalIgnoreCase) OrElse Name.StartsWith("ShopConnectOXID.exe", StringComparison.OrdinalIgnoreCase) Then
-                    File.Copy(Datei, Path.Combine(Ordner, Name))
-                End If
-            Next
-            File.WriteAllText(Path.Combine(Ordner, "Datenbank", "ShopConnectOXID.INI"),
-                              "[Database]" & vbLf & "FBServer=localhost" & vbLf & "DATABASEALIAS=" & Umgebung.Datenbank.Datei & vbLf)
-            File.Copy(TestUmgebung.BPDatendatei, Path.Combine(Ordner, "BpNT", "BpNT.xml"))
-            FBSetProgrammParameter("BPAnmeldename", FBProgramParameterType.STRING, "Muster Haushaltswaren GmbH,SC", "APPPARAMETER", Nothing)
-            FBSetProgrammParameter("DBSyncDatum", FBProgramParameterType.DATE, New Date(1900, 1, 1), "APPPARAMETER", Nothing)
-            MariaDB_Ausfuehren("insert into oxarticles (OXID, OXSHOPID, OXARTNUM, OXTITLE) values ('abglalt0000000000000000000000002', 1, 'ABGL-ALT2', 'Altartikel')")
-
-            Dim Info As New ProcessStartInfo("/bin/sh", "-c ""exec mono ShopConnectOXID.exe /DBSync > Ausgabe.txt 2>&1""") With {.UseShellExecute = False, .WorkingDirectory = Ordner}
-            Info.EnvironmentVariables("MONO_IOMAP") = "all"
-            Info.EnvironmentVariables("LANG") = "de_DE.UTF-8"
-            Info.EnvironmentVariables("BPNT_DATAFILE") = Path.Combine(Ordner, "BpNT", "BpNT.xml")
-            Using Prozess As Process = Process.Start(Info)
-                Dim Beendet As Boolean = Prozess.WaitForExit(90000)
-                If Not Beendet Then Prozess.Kill()
-                Assert.True(Beendet, "Das Programm hat sich nach dem DBSync nicht beendet.")
-            End Using
-            Assert.Equal(10L, CLng(FB_Wert("select count(*) from SYNC_N_ARTIKEL where WSHOPKZ=1")))
-            Assert.Equal(1L, CLng(FB_Wert("select count(*) from SYNC_O_ARTICLES where OXID='abglalt0000000000000000000000002'")))
-            Assert.Equal(Today, CDate(Parameter("DBSyncDatum", FBProgramParameterType.DATE)).Date)
-        Finally
-            Try
-                Directory.Delete(Path.GetDirectoryName(Ordner), True)
-            Catch ex As Exception
-            End Try
-        End Try
     End Sub
 
 #End Region

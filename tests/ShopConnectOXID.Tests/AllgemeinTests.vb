@@ -1,7 +1,5 @@
 Imports System.Drawing
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports FirebirdSql.Data.FirebirdClient
 Imports MySql.Data.MySqlClient
 
@@ -22,14 +20,6 @@ Public Class AllgemeinTests
     End Sub
 
 #Region "Hilfen"
-
-    Private Shared Sub Warten(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop While Now < Ende
-    End Sub
 
     ''' <summary>A PNG picture of one colour.</summary>
     Private Shared Function Bild(ByVal Breite As Integer, ByVal Hoehe As Integer, ByVal Farbe As Color) As Byte()
@@ -95,94 +85,6 @@ Public Class AllgemeinTests
             End Using
         End Using
     End Function
-
-    Private Shared Function MariaDB_Wert(ByVal SQL As String, ParamArray Werte As Object()) As Object
-        Using Verbindung As New MySqlConnection("server=127.0.0.1;port=3306;user id=oxid;password=oxid;database=oxid"), Befehl As New MySqlCommand(SQL, Verbindung)
-            Verbindung.Open()
-            For i As Integer = 0 To Werte.Length - 1
-                Befehl.Parameters.AddWithValue("@P" & i.ToString, Werte(i))
-            Next
-            Return Befehl.ExecuteScalar()
-        End Using
-    End Function
-
-    ''' <summary>A small SMTP server on 127.0.0.1 that takes one mail and keeps what it was sent.</summary>
-    Private Class SmtpPostfach
-        Implements IDisposable
-
-        Private ReadOnly Lauscher As New TcpListener(IPAddress.Loopback, 0)
-        Private ReadOnly Mitschrift As New System.Text.StringBuilder
-        Public ReadOnly Angekommen As New Threading.ManualResetEvent(False)
-        Public ReadOnly Port As Integer
-
-        Public Sub New()
-            Lauscher.Start()
-            Port = CType(Lauscher.LocalEndpoint, IPEndPoint).Port
-            Dim Faden As New Threading.Thread(AddressOf Bedienen) With {.IsBackground = True}
-            Faden.Start()
-        End Sub
-
-        Private Sub Bedienen()
-            Try
-                Using Client As TcpClient = Lauscher.AcceptTcpClient(), Strom As NetworkStream = Client.GetStream(),
-                      Leser As New StreamReader(Strom), Schreiber As New StreamWriter(Strom) With {.NewLine = vbCrLf, .AutoFlush = True}
-                    Schreiber.WriteLine("220 localhost ESMTP")
-                    Dim ImText As Boolean = False
-                    Do
-                        Dim Zeile As String = Leser.ReadLine()
-                        If Zeile Is Nothing Then Exit Do
-                        SyncLock Mitschrift
-                            Mitschrift.AppendLine(Zeile)
-                        End SyncLock
-                        If ImText Then
-                            If Zeile = "." Then
-                                ImText = False
-                                Schreiber.WriteLine("250 OK")
-                                Angekommen.Set()
-                            End If
-                        ElseIf Zeile.StartsWith("DATA", StringComparison.OrdinalIgnoreCase) Then
-                            ImText = True
-                            Schreiber.WriteLine("354 Ende mit <CRLF>.<CRLF>")
-                        ElseIf Zeile.StartsWith("QUIT", StringComparison.OrdinalIgnoreCase) Then
-                            Schreiber.WriteLine("221 Tschuess")
-                            Exit Do
-                        Else
-                            Schreiber.WriteLine("250 OK")
-                        End If
-                    Loop
-                End Using
-            Catch ex As Exception
-            End Try
-        End Sub
-
-        Public ReadOnly Property Text As String
-            Get
-                SyncLock Mitschrift
-                    Return Mitschrift.ToString
-                End SyncLock
-            End Get
-        End Property
-
-        ''' <summary>The decoded content of the attachment with this file name.</summary>
-        Public Function Anhang(ByVal Dateiname As String) As String
-            Dim Zeilen As String() = Text.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
-            Dim i As Integer = Array.FindIndex(Zeilen, Function(z) z.Contains("filename") AndAlso z.Contains(Dateiname))
-            If i < 0 Then Return ""
-            Do While i < Zeilen.Length AndAlso Zeilen(i).Trim <> ""
-                i += 1
-            Loop
-            Dim Inhalt As New System.Text.StringBuilder
-            For i = i + 1 To Zeilen.Length - 1
-                If Zeilen(i).StartsWith("--") OrElse Zeilen(i) = "." Then Exit For
-                Inhalt.Append(Zeilen(i).Trim)
-            Next
-            Return System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Inhalt.ToString))
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Lauscher.Stop()
-        End Sub
-    End Class
 
 #End Region
 

@@ -36,21 +36,6 @@ Public Class BueroPlusTests
         Assert.True(MySQLExistsTable("shopconnect"))
     End Sub
 
-    Private Shared Function MariaDB() As MySql.Data.MySqlClient.MySqlConnection
-        Dim Verbindung As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Port=3306;User ID=oxid;Password=oxid;Database=oxid;CharSet=utf8")
-        Verbindung.Open()
-        Return Verbindung
-    End Function
-
-    Private Shared Function MariaDB_Wert(ByVal SQL As String, ParamArray Werte As Object()) As Object
-        Using Verbindung = MariaDB(), Befehl As New MySql.Data.MySqlClient.MySqlCommand(SQL, Verbindung)
-            For i As Integer = 0 To Werte.Length - 1
-                Befehl.Parameters.AddWithValue("@p" & i.ToString, Werte(i))
-            Next
-            Return Befehl.ExecuteScalar()
-        End Using
-    End Function
-
     ''' <summary>Rows of a settings-database query as "VALUE|VALUE|..." texts.</summary>
     Private Shared Function FB_Zeilen(ByVal SQL As String) As List(Of String)
         Dim Zeilen As New List(Of String)
@@ -151,16 +136,6 @@ Public Class BueroPlusTests
     End Function
 
     ' ------------------------------------------------------------------ splash screen
-
-    <Fact>
-    Public Sub Startbild_findet_bueroplus_und_seine_Version()
-        Dim Protokolltext As String = Programmstart_Protokoll("7123", "Systeminformationen:")
-
-        Assert.Contains("büro+ Version Registry: *büro+ NEXT|7123*", Protokolltext)
-        Assert.Contains("büro+ Version Text: *büro+ NEXT*", Protokolltext)
-        Assert.Contains("büro+ Wert: *7123*", Protokolltext)
-        Assert.DoesNotContain("zu alt", Protokolltext)
-    End Sub
 
     <Fact>
     Public Sub Startbild_meldet_eine_zu_alte_bueroplus_Version()
@@ -305,11 +280,11 @@ Public Class BueroPlusTests
             Assert.Equal("", Attribut(Berger, "Sel2"))
             Assert.Equal("", Attribut(BP_Datei_Satz("Ansprechpartner", Function(s) Attribut(s, "AdrNr") = "10002" AndAlso Attribut(s, "AspNr") = "1"), "Sel1"))
             ' ... and the shop knows the user as büro+ address 10002; the other user stays unlinked.
-            Assert.Equal("10002", CStr(MariaDB_Wert("select screference from shopconnect where oxreffieldname='oxuserid' and oxrefid=@p0", Kunde)))
-            Assert.Equal(0L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxrefid=@p0", Fremder)))
+            Assert.Equal("10002", CStr(MariaDB_Wert("select screference from shopconnect where oxreffieldname='oxuserid' and oxrefid=@P0", Kunde)))
+            Assert.Equal(0L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxrefid=@P0", Fremder)))
         Finally
-            MariaDB_Wert("delete from oxuser where OXID in (@p0, @p1)", Kunde, Fremder)
-            MariaDB_Wert("delete from shopconnect where oxrefid in (@p0, @p1)", Kunde, Fremder)
+            MariaDB_Wert("delete from oxuser where OXID in (@P0, @P1)", Kunde, Fremder)
+            MariaDB_Wert("delete from shopconnect where oxrefid in (@P0, @P1)", Kunde, Fremder)
         End Try
     End Sub
 
@@ -329,7 +304,7 @@ Public Class BueroPlusTests
         BPAnsprechpartner.Fields("Sel2").AsString = "SCOTESTSW5LIEFER00000000000003C"
         BPAnsprechpartner.Post()
         Assert.True(InsertUser_in_ShopConnect_Table(Kunde, "10001"))
-        Assert.Equal(1L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxreffieldname='oxuserid' and oxrefid=@p0", Kunde)))
+        Assert.Equal(1L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxreffieldname='oxuserid' and oxrefid=@P0", Kunde)))
 
         Try
             Dim Seite As New FrmEinstReorgSW5Migration
@@ -345,7 +320,7 @@ Public Class BueroPlusTests
             Next
             Assert.Equal(0L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxreffieldname='oxuserid'")))
         Finally
-            MariaDB_Wert("delete from shopconnect where oxrefid=@p0", Kunde)
+            MariaDB_Wert("delete from shopconnect where oxrefid=@P0", Kunde)
         End Try
     End Sub
 

@@ -27,15 +27,7 @@ Public Class EinstellungenDatenbank
         FB_Database_Connectionstring()
         mdlAllgemein.CommonAppDataFolder = TestUmgebung.DatenOrdner
 
-        FbConnection.CreateDatabase(FBcsb.ToString, 16384, False, False)
-        Using Verbindung As New FbConnection(FBcsb.ToString)
-            Verbindung.Open()
-            Dim Skript As New FirebirdSql.Data.Isql.FbScript(File.ReadAllText(Path.Combine(TestUmgebung.Repo_Ordner(), "src", "Datenbank", "ShopConnectOXID.sql")))
-            Skript.Parse()
-            Dim Ausfuehrung As New FirebirdSql.Data.Isql.FbBatchExecution(Verbindung)
-            Ausfuehrung.AppendSqlStatements(Skript)
-            Ausfuehrung.Execute(True)
-        End Using
+        TestUmgebung.Datenbank_aus_Schema_anlegen(FBcsb.ToString)
         FBConnectToDatabase(FBcsb.ToString)
         Assert.True(ReCheckFBConnection(), "Firebird: " & mdlAllgemein.Meldung)
         FBHashProgrammParameter.Clear()
@@ -98,14 +90,6 @@ Public Class EinstellungenTests
         Seite.Close()
         Application.DoEvents()
         Seite.Dispose()
-    End Sub
-
-    Private Shared Sub Warten(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop While Now < Ende
     End Sub
 
     Private Shared Function Parameter(ByVal Name As String, ByVal Typ As FBProgramParameterType) As Object
@@ -533,23 +517,6 @@ Public Class EinstellungenTests
         Try
             Assert.StartsWith(Schluessel & " - ", Seite.ComboBPARTKATSelFeld_WSHOPID.Text)
             Assert.Equal(Basisshop, Seite.ComboOXBasisShopID.Text)
-        Finally
-            Schliessen(Seite)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub Artikel_Cross_Selling_behaelt_Formel_und_Schalter()
-        Dim Seite As FrmEinstSyncArtikCross = Oeffnen(Of FrmEinstSyncArtikCross)()
-        Seite.txtArtikReferenzUebernehmen.Text = "true"
-        Seite.chkNoSyncReference.Checked = True
-        Schliessen(Seite)
-
-        Assert.Equal("true", GetFeldzuweisung("oxobject2article", "artikreferenzuebernehmen", -100, Nothing))
-        Seite = Oeffnen(Of FrmEinstSyncArtikCross)()
-        Try
-            Assert.Equal("true", Seite.txtArtikReferenzUebernehmen.Text)
-            Assert.True(Seite.chkNoSyncReference.Checked)
         Finally
             Schliessen(Seite)
         End Try

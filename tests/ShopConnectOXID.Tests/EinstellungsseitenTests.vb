@@ -1,7 +1,5 @@
 Imports System.Drawing
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports MySql.Data.MySqlClient
 
 ' Issue 10: the settings and maintenance pages that the settings navigator opens by name. Each
@@ -34,14 +32,6 @@ Public Class EinstellungsseitenTests
         Seite.Dispose()
     End Sub
 
-    Private Shared Sub Warten(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop While Now < Ende
-    End Sub
-
     Private Shared Function Parameter(ByVal Name As String, ByVal Typ As FBProgramParameterType) As Object
         Return FBGetProgrammParameter(Name, Typ, "APPPARAMETER", Nothing)
     End Function
@@ -59,128 +49,13 @@ Public Class EinstellungsseitenTests
         Return XDocument.Load(TestUmgebung.BPDatendatei).Descendants(Tabelle).Count
     End Function
 
-    Private Shared Function MariaDB() As MySqlConnection
-        Dim Verbindung As New MySqlConnection("server=127.0.0.1;port=3306;user id=oxid;password=oxid;database=oxid;ConvertZeroDateTime=true")
-        Verbindung.Open()
-        Return Verbindung
-    End Function
-
-    Private Shared Function MariaDB_Wert(ByVal SQL As String, ParamArray Werte As Object()) As Object
-        Using Verbindung As MySqlConnection = MariaDB(), Befehl As New MySqlCommand(SQL, Verbindung)
-            For i As Integer = 0 To Werte.Length - 1
-                Befehl.Parameters.AddWithValue("@P" & i.ToString, Werte(i))
-            Next
-            Return Befehl.ExecuteScalar()
-        End Using
-    End Function
-
-    ''' <summary>A small SMTP server on 127.0.0.1 that takes one mail and keeps the dialogue.</summary>
-    Private Class SmtpEmpfaenger
-        Implements IDisposable
-
-        Private ReadOnly Lauscher As TcpListener
-        Private ReadOnly Dialog As New System.Text.StringBuilder
-        Public ReadOnly Fertig As New Threading.ManualResetEvent(False)
-        Public ReadOnly Port As Integer
-
-        Public Sub New()
-            Lauscher = New TcpListener(IPAddress.Loopback, 0)
-            Lauscher.Start()
-            Port = CType(Lauscher.LocalEndpoint, IPEndPoint).Port
-            Dim Faden As New Threading.Thread(AddressOf Bedienen) With {.IsBackground = True}
-            Faden.Start()
-        End Sub
-
-        Private Sub Bedienen()
-            Try
-                Using Client As TcpClient = Lauscher.AcceptTcpClient(), Strom As NetworkStream = Client.GetStream(),
-                      Leser As New StreamReader(Strom), Schreiber As New StreamWriter(Strom) With {.NewLine = vbCrLf, .AutoFlush = True}
-                    Schreiber.WriteLine("220 localhost ESMTP")
-                    Dim ImText As Boolean = False
-                    Do
-                        Dim Zeile As String = Leser.ReadLine()
-                        If Zeile Is Nothing Then Exit Do
-                        SyncLock Dialog
-                            Dialog.AppendLine(Zeile)
-                        End SyncLock
-                        If ImText Then
-                            If Zeile = "." Then
-                                ImText = False
-                                Schreiber.WriteLine("250 OK")
-                            End If
-                        ElseIf Zeile.StartsWith("EHLO", StringComparison.OrdinalIgnoreCase) OrElse Zeile.StartsWith("HELO", StringComparison.OrdinalIgnoreCase) Then
-                            Schreiber.WriteLine("250 localhost")
-                        ElseIf Zeile.StartsWith("DATA", StringComparison.OrdinalIgnoreCase) Then
-                            ImText = True
-                            Schreiber.WriteLine("354 Ende mit <CRLF>.<CRLF>")
-                        ElseIf Zeile.StartsWith("QUIT", StringComparison.OrdinalIgnoreCase) Then
-                            Schreiber.WriteLine("221 Tschuess")
-                            Exit Do
-                        Else
-                            Schreiber.WriteLine("250 OK")
-                        End If
-                    Loop
-                End Using
-            Catch ex As Exception
-            Finally
-                Fertig.Set()
-            End Try
-        End Sub
-
-        Public Function Text() As String
-            SyncLock Dialog
-                Return Dialog.ToString
-            End SyncLock
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Lauscher.Stop()
-        End Sub
-    End Class
-
-#End Region
-
-#Region "Navigator"
-
-    <Fact>
-    Public Sub Jeder_Knoten_oeffnet_seine_Seite()
-        ' The node names and forms as the settings window's designer and handler join them.
-        Dim Knoten As String(,) = {{"TVDatenbankzugriff_BP2", "FrmEinstAllgBPFelder"}, {"TVDatenbankzugriff_Mail2", "FrmEinstAllgMail"},
-                                   {"TVSync_Artikel_Zubehoer_Upload2", "FrmEinstSyncArtikZubehoer"}, {"TVSYNC_VORGANG_Allgemein2", "FrmEinstSyncVorgangAllgemein"},
-                                   {"TVSYNC_VORGANG_VERSAND2", "FrmEinstSyncVorgangVersand"}, {"TVSYNC_VORGANG_BstStatus2", "FrmEinstSyncVorgangBestellungStatus"},
-                                   {"TVReorg_Diagnose2", "FrmEinstReorgDiag"}, {"TVReorg_FTPQUEUE2", "FrmEinstReorgFTPBPQueue"},
-                                   {"TVReorg_BPTabellen2", "FrmEinstReorgBPTabellen"}, {"TVReorg_BPSpeedtest2", "FrmEinstReorgBPSpeedtest"}}
-        Dim Einstellungen As New FrmEinstAllgemein
-        Dim Texte As New List(Of String)
-        Try
-            ' Without Load (which opens the MySQL page): the click handler as Load joins it.
-            Dim Handler As Reflection.MethodInfo = GetType(FrmEinstAllgemein).GetMethod("Knotenmausklick2", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            For i As Integer = 0 To Knoten.GetUpperBound(0)
-                Dim Gefunden As TreeNode() = {}
-                For Each Baum As TreeView In {Einstellungen.TVDatenbankzugriff2, Einstellungen.TVSync2, Einstellungen.TVWartung2}
-                    If Gefunden.Length = 0 Then Gefunden = Baum.Nodes.Find(Knoten(i, 0), True)
-                Next
-                Assert.True(Gefunden.Length = 1, Knoten(i, 0))
-                Dim Klick As New TreeNodeMouseClickEventArgs(Gefunden(0), MouseButtons.Left, 1, 0, 0)
-                Texte.AddRange(TestUmgebung.Dialoge_schliessen(Sub() Handler.Invoke(Einstellungen, New Object() {Einstellungen.TVWartung2, Klick}), Einstellungen))
-                Assert.Equal(Knoten(i, 1), Einstform.GetType().Name)
-                Assert.Same(Einstellungen, Einstform.MdiParent)
-            Next
-            Assert.DoesNotContain(Texte, Function(t) t.Contains("konnte nicht geöffnet werden"))
-        Finally
-            If Not IsNothing(Einstform) Then Einstform.Close()
-            Einstform = Nothing
-            Einstellungen.Dispose()
-        End Try
-    End Sub
-
 #End Region
 
 #Region "Datenbankzugriff"
 
     <Fact>
     Public Sub eMail_behaelt_die_SMTP_Daten_und_sendet_die_Testmail()
-        Using Server As New SmtpEmpfaenger()
+        Using Server As New SmtpPostfach()
             Dim Seite As FrmEinstAllgMail = Oeffnen(Of FrmEinstAllgMail)()
             Try
                 Seite.txtsmtpserver.Text = "127.0.0.1"
@@ -191,7 +66,7 @@ Public Class EinstellungsseitenTests
                 Seite.txtSMTPEmpfaenger.Text = "admin@muster-haushalt.example"
                 Seite.chkEmailNotice_Hard_Error.Checked = True
                 Seite.CmdTestmail.PerformClick()
-                Assert.True(Server.Fertig.WaitOne(15000), "keine Mail angekommen")
+                Assert.True(Server.Angekommen.WaitOne(15000), "keine Mail angekommen")
                 Assert.Equal(Color.LightGreen, Seite.LblTestmail.BackColor)
             Finally
                 Schliessen(Seite)

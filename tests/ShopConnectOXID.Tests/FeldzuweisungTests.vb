@@ -472,14 +472,6 @@ Friend Module FeldzuweisungTestHilfen
         Return Text.Split({vbCr(0), vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    Friend Sub Warten(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do While Now < Ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' Runs Aktion; every modal dialog that opens meanwhile (other than the forms given) is
     ''' answered with the next of Antwortliste (the button with that DialogResult; a String is

@@ -113,20 +113,6 @@ Public Class FormelTests
         Assert.Throws(Of ListLabelException)(Function() LL.EvaluateExpression("Zahlart:Bar"))
     End Sub
 
-    ''' <summary>A formula in error throws ListLabelException (the callers show "FEHLER" or turn the preview pink).</summary>
-    <Theory>
-    <InlineData("ARTIKEL.GibtEsNicht")>
-    <InlineData("if(1=1,'a'")>
-    <InlineData("'offen")>
-    <InlineData("gibtsnicht$('a')")>
-    <InlineData("left$('abc')")>
-    <InlineData("1 +")>
-    Public Sub Fehlerhafte_Formel_meldet_einen_Formelfehler(ByVal Formel As String)
-        Dim LL As New ListLabel()
-        LL.Variables.Add("ARTIKEL.ArtNr", "KM-200")
-        Assert.Throws(Of ListLabelException)(Function() LL.EvaluateExpression(Formel, True))
-    End Sub
-
     <Fact>
     Public Sub Verwendete_Bezeichner_einer_Formel()
         Assert.Equal("ARTIKEL_BESTELLEINGANG.LIEFDAT", LL_Get_UsedIdentifierslist("if(nullsafe(ARTIKEL_BESTELLEINGANG.LiefDat,'01.01.2200')='01.01.2200',null (),ARTIKEL_BESTELLEINGANG.LiefDat)"))

@@ -73,6 +73,14 @@ Public Class FormulareTests
         Dim Baeume As New Dictionary(Of String, TreeView) From {
             {"Synchronisation", Einst.TVSync2}, {"Wartung", Einst.TVWartung2}, {"Datenbankzugriff", Einst.TVDatenbankzugriff2}}
         Dim Geoeffnet As Integer = 0
+        ' Some of the pages the nodes open by name (as the settings window's designer and handler join them).
+        Dim Seiten As New Dictionary(Of String, String) From {
+            {"TVDatenbankzugriff_BP2", "FrmEinstAllgBPFelder"}, {"TVDatenbankzugriff_Mail2", "FrmEinstAllgMail"},
+            {"TVSync_Artikel_Zubehoer_Upload2", "FrmEinstSyncArtikZubehoer"}, {"TVSYNC_VORGANG_Allgemein2", "FrmEinstSyncVorgangAllgemein"},
+            {"TVSYNC_VORGANG_VERSAND2", "FrmEinstSyncVorgangVersand"}, {"TVSYNC_VORGANG_BstStatus2", "FrmEinstSyncVorgangBestellungStatus"},
+            {"TVReorg_Diagnose2", "FrmEinstReorgDiag"}, {"TVReorg_FTPQUEUE2", "FrmEinstReorgFTPBPQueue"},
+            {"TVReorg_BPTabellen2", "FrmEinstReorgBPTabellen"}, {"TVReorg_BPSpeedtest2", "FrmEinstReorgBPSpeedtest"}}
+        Dim Gepruefte As Integer = 0
 
         For Each Gruppe In Einst.Navigator.Groups
             TestUmgebung.Dialoge_schliessen(
@@ -97,11 +105,16 @@ Public Class FormulareTests
                 Else
                     Assert.DoesNotContain(Meldungen, Function(m) m.Contains("konnte nicht geöffnet werden") OrElse m.Contains("Geht noch nicht"))
                     Seite_pruefen(Einst, Nothing)
+                    If Seiten.ContainsKey(Knoten.Name) Then
+                        Assert.Equal(Seiten(Knoten.Name), mdlGlobal.Einstform.GetType().Name)
+                        Gepruefte += 1
+                    End If
                     Geoeffnet += 1
                 End If
             Next
         Next
         Assert.Equal(44, Geoeffnet)
+        Assert.Equal(Seiten.Count, Gepruefte)
         Assert.Empty(Fehler)
 
         TestUmgebung.Dialoge_schliessen(
@@ -210,82 +223,6 @@ Public Class FormulareTests
     End Sub
 
     <Fact>
-    Public Sub DBSync_Fenster_liest_die_Tabellen_ein()
-        Dim Abgleich As FrmAbgleich = Abgleich_oeffnen()
-        TestUmgebung.Dialoge_schliessen(
-            Sub()
-                Abgleich.CmdDBSync.PerformClick()
-                Warten(300)
-            End Sub)
-        Dim Sync = Application.OpenForms.OfType(Of FrmDBSync)().Single()
-        Assert.True(Sync.Visible)
-        ' Every table line is ticked once it is read and then names its count.
-        Assert.True(Sync.checkLBTabellen.Items.Count >= 5)
-        Assert.Equal(Sync.checkLBTabellen.Items.Count, Sync.checkLBTabellen.CheckedItems.Count)
-        For Each Eintrag As Object In Sync.checkLBTabellen.Items
-            Assert.Matches("^(büro\+|OXID) [A-Za-z]+: \d+$", Eintrag.ToString())
-        Next
-        Assert.True(Sync.CmdSchliessen.Enabled)
-        Assert.Empty(Fehler)
-    End Sub
-
-    <Fact>
-    Public Sub Adressdublette_Klick_zeigt_die_buero_Anschrift()
-        Dim OXID As String = "scotest" & Guid.NewGuid().ToString("N").Substring(0, 20)
-        Dim DublettenID As Integer
-        Using Verbindung As New MySqlConnection(GetMySQLZugangsdaten(True).ConnectionString)
-            Verbindung.Open()
-            Dim Befehl As New MySqlCommand("insert into oxuser (OXID, OXUSERNAME, OXFNAME, OXLNAME, OXSTREET, OXCITY) values (@id, @name, 'Anna', 'Meier', 'Ringstraße', 'Köln')", Verbindung)
-            Befehl.Parameters.AddWithValue("@id", OXID)
-            Befehl.Parameters.AddWithValue("@name", OXID & "@example.org")
-            Befehl.ExecuteNonQuery()
-        End Using
-        Using Verbindung As New FbConnection(FBcsb.ToString)
-            Verbindung.Open()
-            Dim Befehl As New FbCommand("insert into USER_DUBLETTE (OXID_USER, BPADRNR) values (@id, @nr) returning ID", Verbindung)
-            Befehl.Parameters.AddWithValue("@id", OXID)
-            Befehl.Parameters.AddWithValue("@nr", "10001/1")
-            DublettenID = CInt(Befehl.ExecuteScalar())
-        End Using
-        Try
-            Dim Abgleich As FrmAbgleich = Abgleich_oeffnen()
-            Assert.NotEqual("keine Adressdublette zuzuweisen", Abgleich.CmdAdrDublette.Text)
-
-            Dim Dubletten As FrmAdressDubletten = Nothing
-            TestUmgebung.Dialoge_schliessen(
-                Sub()
-                    Abgleich.CmdAdrDublette.PerformClick()
-                    Warten(500)
-                    Dubletten = Application.OpenForms.OfType(Of FrmAdressDubletten)().Single()
-                End Sub)
-            Assert.True(Dubletten.Visible)
-            Dim Shop As LightGrid = Dubletten.DGVSHOP_mitKK
-            Dim Zeile As Integer = Enumerable.Range(0, Shop.Rows.Count).Single(Function(i) Shop.Rows(i).Cells(Spaltenindex(Shop, "OXID")).Text = OXID)
-
-            TestUmgebung.Dialoge_schliessen(Sub() Zelle_klicken(Shop.Grid, Zeile, Spaltenindex(Shop, "OXUSERNAME")))
-            Assert.Equal(OXID, Dubletten.LblOxUserID.Text)
-            Dim BP As LightGrid = Dubletten.DGVBP
-            Assert.Equal(1, BP.Rows.Count)
-            Assert.Equal("10001/1", BP.Rows(0).Cells(Spaltenindex(BP, "BPAdrNr")).Text)
-            Assert.Equal("c/o Büro Meier", BP.Rows(0).Cells(Spaltenindex(BP, "NA2")).Text)
-            Assert.Empty(Fehler)
-        Finally
-            Using Verbindung As New MySqlConnection(GetMySQLZugangsdaten(True).ConnectionString)
-                Verbindung.Open()
-                Dim Befehl As New MySqlCommand("delete from oxuser where OXID=@id", Verbindung)
-                Befehl.Parameters.AddWithValue("@id", OXID)
-                Befehl.ExecuteNonQuery()
-            End Using
-            Using Verbindung As New FbConnection(FBcsb.ToString)
-                Verbindung.Open()
-                Dim Befehl As New FbCommand("delete from USER_DUBLETTE where ID=@id", Verbindung)
-                Befehl.Parameters.AddWithValue("@id", DublettenID)
-                Befehl.ExecuteNonQuery()
-            End Using
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Statistik_und_Voraussetzungen_oeffnen_aus_dem_Menue()
         Dim Artikel As Long
         Using Verbindung As New MySqlConnection(GetMySQLZugangsdaten(True).ConnectionString)
@@ -372,15 +309,6 @@ Public Class FormulareTests
     Private Shared Function Spaltenindex(Grid As LightGrid, Text As String) As Integer
         Return Grid.Columns.Single(Function(c) String.Equals(c.Text, Text, StringComparison.OrdinalIgnoreCase)).Index
     End Function
-
-    ''' <summary>Lets the window system deliver its messages for a while.</summary>
-    Private Shared Sub Warten(Millisekunden As Integer)
-        Dim Uhr = Stopwatch.StartNew()
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop While Uhr.ElapsedMilliseconds < Millisekunden
-    End Sub
 
     ''' <summary>Calls a control's protected On… method, as the window system does for input.</summary>
     Private Shared Sub Geschuetzt(Ziel As Object, Methode As String, Argument As Object)

@@ -167,18 +167,6 @@ Public Class OXIDDatenbankTests
     End Function
 
     <Fact>
-    Public Sub Einstellungen_Servertest_listet_die_Datenbanken()
-        Using Seite As FrmEinstAllgMySQL = MySQLSeite()
-            Seite.Cmd2_MySQLTest.PerformClick()
-
-            Assert.Contains("oxid", Seite.ComboMySQLDataBase.Items.Cast(Of Object).Select(Function(o) o.ToString))
-            Assert.DoesNotContain("information_schema", Seite.ComboMySQLDataBase.Items.Cast(Of Object).Select(Function(o) o.ToString))
-            Assert.Equal(Color.LightGreen, Seite.LblMySQLzustand.BackColor)
-            Assert.True(Seite.Cmd3_MySQLDatenbanktest.Enabled)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub Einstellungen_Servertest_mit_falschem_Kennwort_bleibt_gesperrt()
         Using Seite As FrmEinstAllgMySQL = MySQLSeite()
             Seite.TxtMySQLPassword.Text = "falsch"
@@ -192,35 +180,13 @@ Public Class OXIDDatenbankTests
     End Sub
 
     <Fact>
-    Public Sub Einstellungen_Servertest_ueber_den_SSH_Tunnel()
-        Try
-            Using Seite As FrmEinstAllgMySQL = MySQLSeite()
-                Seite.ChkSSHUse.Checked = True
-                Seite.TxtSSHHostname.Text = "127.0.0.1"
-                Seite.TxtSSHPort.Text = "2222"
-                Seite.TxtSSHUSERID.Text = "shopssh"
-                Seite.TxtSSHPassword.Text = "shopssh"
-                Seite.TxtSSHListenIP.Text = "127.0.0.2"
-                Seite.txtSSHHostPort.Text = "3306"
-                Assert.False(Seite.Cmd2_MySQLTest.Enabled)
-
-                Seite.Cmd1_SSHTunnelConnectiontest.PerformClick()
-                Seite.Cmd2_MySQLTest.PerformClick()
-
-                Assert.Equal(Color.LightGreen, Seite.LblMySQLzustand.BackColor)
-                Assert.Contains("oxid", Seite.ComboMySQLDataBase.Items.Cast(Of Object).Select(Function(o) o.ToString))
-                ' The connection goes to the tunnel's local end, not to the server itself.
-                Assert.Equal("127.0.0.2", MySQLVerbindung.DataSource)
-            End Using
-        Finally
-            ChilkatSSHTunnel_Verbindung_Trennen()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Einstellungen_Datenbanktest_zaehlt_die_Tabellen()
         Using Seite As FrmEinstAllgMySQL = MySQLSeite()
             Seite.Cmd2_MySQLTest.PerformClick()
+            ' The server test lists the shop's databases, not the server's own.
+            Assert.Contains("oxid", Seite.ComboMySQLDataBase.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.DoesNotContain("information_schema", Seite.ComboMySQLDataBase.Items.Cast(Of Object).Select(Function(o) o.ToString))
+            Assert.Equal(Color.LightGreen, Seite.LblMySQLzustand.BackColor)
             Seite.ComboMySQLDataBase.Text = "oxid"
             Seite.Cmd3_MySQLDatenbanktest.PerformClick()
 

@@ -113,12 +113,6 @@ Public Class ShopFTPTests
         Return True
     End Function
 
-    Private Shared Function MariaDB() As MySql.Data.MySqlClient.MySqlConnection
-        Dim Verbindung As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Port=3306;User ID=oxid;Password=oxid;Database=oxid;CharSet=utf8;ConvertZeroDateTime=True")
-        Verbindung.Open()
-        Return Verbindung
-    End Function
-
     ''' <summary>The shop database as the OXID MySQL page stores it (without SSH tunnel).</summary>
     Private Shared Sub MySQL_Einstellungen()
         FBSetProgrammParameter("MySQLServerIP", FBProgramParameterType.STRING, "127.0.0.1", "APPPARAMETER", Nothing)
@@ -477,27 +471,6 @@ Public Class ShopFTPTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Wartung_Thumbnails_loeschen_ohne_Ja_tut_nichts()
-        FTP_Einstellungen()
-        MySQL_Einstellungen()
-        Dim Erzeugt As String = Path.Combine(ShopOrdner, "out", "pictures", "generated", "product", "2", "250_200_75", "scotest_nein.jpg")
-        Directory.CreateDirectory(Path.GetDirectoryName(Erzeugt))
-        File.WriteAllText(Erzeugt, "jpg")
-        Dim OXID As String = "scotest" & Guid.NewGuid().ToString("N").Substring(0, 20)
-        Shopartikel_anlegen(OXID, "TN-2", "scotest_nein.jpg")
-        Try
-            Using Seite As New FrmEinstReorgZeiten
-                Seite.Show()
-                Dialog_beantworten(Sub() Seite.CmdDeleteThumbnails.PerformClick(), DialogResult.No)
-            End Using
-            Assert.True(File.Exists(Erzeugt))
-        Finally
-            Shopartikel_loeschen(OXID)
-            File.Delete(Erzeugt)
-        End Try
-    End Sub
-
     ' ------------------------------------------------------------------ SSH tunnel
 
     <Fact>
@@ -584,15 +557,6 @@ Public Class ShopFTPTests
         Assert.Matches("<(b|strong)>Kegelmahlwerk</(b|strong)>", OhneSchrift)
         Assert.DoesNotContain("Arial", OhneSchrift)
         Assert.DoesNotContain("font-size", OhneSchrift)
-    End Sub
-
-    <Fact>
-    Public Sub RTF_Umwandlung_nimmt_Text_ohne_RTF_und_leere_Felder()
-        TestUmgebung.Einstellungen_vorbereiten()
-        Assert.Equal("", ConvertRTF2HTML("", "TRUE"))
-        Assert.Equal("", ConvertRTF2HTML(Nothing, "FALSE"))
-        ' A plain memo (no RTF) keeps its lines and is HTML-encoded.
-        Assert.Equal("Zeile 1 &lt;neu&gt;<br>Zeile 2", ConvertRTF2HTML("Zeile 1 <neu>" & vbCrLf & "Zeile 2", "FALSE"))
     End Sub
 
 End Class

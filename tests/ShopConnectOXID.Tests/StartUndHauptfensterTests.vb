@@ -21,15 +21,7 @@ Public Class StartDatenbank
         TestUmgebung.BP_vorbereiten()
         BisherigeVerbindung = FBcsb.ToString
         Verbindungstext = New FbConnectionStringBuilder(BisherigeVerbindung) With {.Database = Datei}.ToString
-        FbConnection.CreateDatabase(Verbindungstext, 16384, False, False)
-        Using Verbindung As New FbConnection(Verbindungstext)
-            Verbindung.Open()
-            Dim Skript As New FirebirdSql.Data.Isql.FbScript(File.ReadAllText(Path.Combine(TestUmgebung.Repo_Ordner(), "src", "Datenbank", "ShopConnectOXID.sql")))
-            Skript.Parse()
-            Dim Ausfuehrung As New FirebirdSql.Data.Isql.FbBatchExecution(Verbindung)
-            Ausfuehrung.AppendSqlStatements(Skript)
-            Ausfuehrung.Execute(True)
-        End Using
+        TestUmgebung.Datenbank_aus_Schema_anlegen(Verbindungstext)
 
         Einstellen(Sub()
                        ' The stored login, the shop database (the MariaDB of start.sh) and the büro+
@@ -292,14 +284,6 @@ Public Class StartUndHauptfensterTests
         Loop
     End Function
 
-    Private Shared Sub Pumpen(ByVal Millisekunden As Integer)
-        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
-        Do While Now < Ende
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' Shows the main window as FrmLogin does, started with /noAuto (so it opens nothing by
     ''' itself), and runs Aktion on the fresh settings database while message boxes are answered;
@@ -320,7 +304,7 @@ Public Class StartUndHauptfensterTests
                                      Texte = TestUmgebung.Dialoge_schliessen(Sub()
                                                                                   Haupt.Show()
                                                                                   Haupt.Timer_Uhrzeit.Enabled = False
-                                                                                  Pumpen(200)
+                                                                                  TestUmgebung.Warten(200)
                                                                                   Aktion(Haupt)
                                                                               End Sub)
                                  End Sub)
@@ -338,7 +322,7 @@ Public Class StartUndHauptfensterTests
         Dim Ende As Date = Now.AddSeconds(Sekunden)
         Do Until Bedingung()
             If Now > Ende Then Return False
-            Pumpen(50)
+            TestUmgebung.Warten(50)
         Loop
         Return True
     End Function
@@ -517,7 +501,7 @@ Public Class StartUndHauptfensterTests
                                 Assert.NotEqual(Abgleich_Status.WARTEND, Status_Artikelabgleich)
                                 Assert.False(Haupt.MenuStripHaupt.Visible)
                                 Abgleich.Close()
-                                Pumpen(200)
+                                TestUmgebung.Warten(200)
                                 Assert.True(Haupt.MenuStripHaupt.Visible)
                             End Sub)
         Finally

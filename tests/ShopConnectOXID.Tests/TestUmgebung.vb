@@ -93,4 +93,121 @@ Public Module TestUmgebung
         Return Texte
     End Function
 
+    ''' <summary>Waits while the forms go on working (their events and timers).</summary>
+    Public Sub Warten(ByVal Millisekunden As Integer)
+        Dim Ende As Date = Now.AddMilliseconds(Millisekunden)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While Now < Ende
+    End Sub
+
+    ''' <summary>A connection of its own to the shop database (the MariaDB of start.sh).</summary>
+    Public Function MariaDB() As MySql.Data.MySqlClient.MySqlConnection
+        Dim Verbindung As New MySql.Data.MySqlClient.MySqlConnection("Server=127.0.0.1;Port=3306;User ID=oxid;Password=oxid;Database=oxid;CharSet=utf8;ConvertZeroDateTime=True")
+        Verbindung.Open()
+        Return Verbindung
+    End Function
+
+    ''' <summary>Runs SQL on the shop database with the values as @P0, @P1, ...; returns the first value.</summary>
+    Public Function MariaDB_Wert(ByVal SQL As String, ParamArray Werte As Object()) As Object
+        Using Verbindung = MariaDB(), Befehl As New MySql.Data.MySqlClient.MySqlCommand(SQL, Verbindung)
+            For i As Integer = 0 To Werte.Length - 1
+                Befehl.Parameters.AddWithValue("@P" & i.ToString, Werte(i))
+            Next
+            Return Befehl.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Makes a settings database from the schema script, as start.sh does.</summary>
+    Public Sub Datenbank_aus_Schema_anlegen(ByVal Verbindungstext As String)
+        FirebirdSql.Data.FirebirdClient.FbConnection.CreateDatabase(Verbindungstext, 16384, False, False)
+        Using Verbindung As New FirebirdSql.Data.FirebirdClient.FbConnection(Verbindungstext)
+            Verbindung.Open()
+            Dim Skript As New FirebirdSql.Data.Isql.FbScript(File.ReadAllText(Path.Combine(Repo_Ordner(), "src", "Datenbank", "ShopConnectOXID.sql")))
+            Skript.Parse()
+            Dim Ausfuehrung As New FirebirdSql.Data.Isql.FbBatchExecution(Verbindung)
+            Ausfuehrung.AppendSqlStatements(Skript)
+            Ausfuehrung.Execute(True)
+        End Using
+    End Sub
+
 End Module
+
+''' <summary>A small SMTP server on 127.0.0.1 that takes one mail and keeps what it was sent.</summary>
+Public Class SmtpPostfach
+    Implements IDisposable
+
+    Private ReadOnly Lauscher As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+    Private ReadOnly Mitschrift As New System.Text.StringBuilder
+    Public ReadOnly Angekommen As New Threading.ManualResetEvent(False)
+    Public ReadOnly Port As Integer
+
+    Public Sub New()
+        Lauscher.Start()
+        Port = CType(Lauscher.LocalEndpoint, Net.IPEndPoint).Port
+        Dim Faden As New Threading.Thread(AddressOf Bedienen) With {.IsBackground = True}
+        Faden.Start()
+    End Sub
+
+    Private Sub Bedienen()
+        Try
+            Using Client As Net.Sockets.TcpClient = Lauscher.AcceptTcpClient(), Strom As Net.Sockets.NetworkStream = Client.GetStream(),
+                  Leser As New StreamReader(Strom), Schreiber As New StreamWriter(Strom) With {.NewLine = vbCrLf, .AutoFlush = True}
+                Schreiber.WriteLine("220 localhost ESMTP")
+                Dim ImText As Boolean = False
+                Do
+                    Dim Zeile As String = Leser.ReadLine()
+                    If Zeile Is Nothing Then Exit Do
+                    SyncLock Mitschrift
+                        Mitschrift.AppendLine(Zeile)
+                    End SyncLock
+                    If ImText Then
+                        If Zeile = "." Then
+                            ImText = False
+                            Schreiber.WriteLine("250 OK")
+                            Angekommen.Set()
+                        End If
+                    ElseIf Zeile.StartsWith("DATA", StringComparison.OrdinalIgnoreCase) Then
+                        ImText = True
+                        Schreiber.WriteLine("354 Ende mit <CRLF>.<CRLF>")
+                    ElseIf Zeile.StartsWith("QUIT", StringComparison.OrdinalIgnoreCase) Then
+                        Schreiber.WriteLine("221 Tschuess")
+                        Exit Do
+                    Else
+                        Schreiber.WriteLine("250 OK")
+                    End If
+                Loop
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public ReadOnly Property Text As String
+        Get
+            SyncLock Mitschrift
+                Return Mitschrift.ToString
+            End SyncLock
+        End Get
+    End Property
+
+    ''' <summary>The decoded content of the attachment with this file name.</summary>
+    Public Function Anhang(ByVal Dateiname As String) As String
+        Dim Zeilen As String() = Text.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
+        Dim i As Integer = Array.FindIndex(Zeilen, Function(z) z.Contains("filename") AndAlso z.Contains(Dateiname))
+        If i < 0 Then Return ""
+        Do While i < Zeilen.Length AndAlso Zeilen(i).Trim <> ""
+            i += 1
+        Loop
+        Dim Inhalt As New System.Text.StringBuilder
+        For i = i + 1 To Zeilen.Length - 1
+            If Zeilen(i).StartsWith("--") OrElse Zeilen(i) = "." Then Exit For
+            Inhalt.Append(Zeilen(i).Trim)
+        Next
+        Return System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Inhalt.ToString))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Lauscher.Stop()
+    End Sub
+End Class
