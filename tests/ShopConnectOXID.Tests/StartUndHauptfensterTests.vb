@@ -386,6 +386,9 @@ Public Class StartUndHauptfensterTests
                                  FBSetProgrammParameter("AutoLogon", FBProgramParameterType.BOOLEAN, True, "APPPARAMETER", Nothing)
                                  FBSetProgrammParameter("UhrzeitProgrammBeenden", FBProgramParameterType.STRING, Uhrzeit, "APPPARAMETER", Nothing)
                              End Sub)
+        ' Main windows of earlier tests in this process must not end it at that minute.
+        Dim AlterStartParameter As String = mdlGlobal.ProgrammStartParameter
+        mdlGlobal.ProgrammStartParameter = "noauto"
         Try
             Using Lauf As New Programmlauf(Datenbank)
                 Assert.True(Warten(Function() Lauf.Protokoll().Contains("Das Hauptfenster wurde geöffnet."), 60), Lauf.Bericht())
@@ -401,6 +404,8 @@ Public Class StartUndHauptfensterTests
             End Using
         Finally
             Datenbank.Einstellen(Sub() FBSetProgrammParameter("UhrzeitProgrammBeenden", FBProgramParameterType.STRING, "", "APPPARAMETER", Nothing))
+            mdlGlobal.ProgrammStartParameter = AlterStartParameter
+            AutomaticShutDownCounter = 0
         End Try
     End Sub
 
