@@ -29,6 +29,8 @@ Partial Class FrmEinstAllgMySQL
             TxtSCODBTabelleTest.Text = "Die Tabelle 'shopconnect' ist vorhanden und in Ordnung."
             TxtSCODBTabelleTest.BackColor = System.Drawing.Color.LightGreen
             Cmd4_SCODBTabelleTest.BackColor = System.Drawing.Color.LightGreen
+            ' Erst jetzt kann der Benutzer das automatische Verbinden einschalten.
+            ChkOXIDAutoConnectOnOpenSettings.Enabled = True
             Protokoll.WriteEntry("Die Tabelle 'shopconnect' in der OXID Datenbank wurde geprüft.", 999)
         Else
             TxtSCODBTabelleTest.Text = "Fehler beim Prüfen / Anlegen der Tabelle 'shopconnect' --> Protokoll!"

@@ -81,6 +81,7 @@ Public Class FrmEinstReorgSW5Migration
         BPAnsprechpartner.First()
         If BPAnsprechpartner.IsRanged Then BPAnsprechpartner.CancelRange()
         BPAnsprechpartner.Indices("ID").Select()
+        BPAnsprechpartner.First()
 
         'Anpassung der Progressbar
         intCounter = 0

@@ -366,7 +366,8 @@ Public Module mdlBPNext
                     MaxVk = Math.Max(MaxVk, 0)
                 ElseIf BPFeldNummer(Name, "VKPR", Nummer) OrElse BPFeldNummer(Name, "VK", Nummer) Then
                     MaxVk = Math.Max(MaxVk, Nummer)
-                ElseIf BPFeldNummer(Name, "VKRAB", Nummer) Then
+                ElseIf Name.StartsWith("VK") AndAlso Name.Contains("__RAB") AndAlso BPFeldNummer(Name.Split({"__"}, StringSplitOptions.None)(1), "RAB", Nummer) Then
+                    ' Rabattstaffeln der Verkaufspreisgruppen: Vk<Gruppe>__Rab<Staffel>__Pr / __Sz / __Mge
                     MaxRab = Math.Max(MaxRab, Nummer)
                 ElseIf Name = "BEZ" Then
                     MaxBez = Math.Max(MaxBez, 1)

@@ -85,6 +85,8 @@ Public Module mdlMySQLDatenbank
                 If Verbindungsdaten.Port = 0 Then Verbindungsdaten.Port = 3306
                 ' Nulldaten (0000-00-00) der Shop-Tabellen lassen sich sonst nicht in DataTables lesen.
                 Verbindungsdaten.ConvertZeroDateTime = True
+                ' Abfragen wie GetFullPathOXCATEGORIESID_SQL arbeiten mit MySQL Benutzervariablen (@oxid).
+                Verbindungsdaten.AllowUserVariables = True
 
                 Try
                     If MySQLVerbindung IsNot Nothing Then

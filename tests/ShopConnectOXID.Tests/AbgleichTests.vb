@@ -123,9 +123,6 @@ Public Class AbgleichUmgebung
                                End Sub)
         Staffelpreise.Dispose()
         Schalter("ArtikStaffelpreiseuebertragen", True)
-        Formel("oxprice2article", "oxamount0", "10", "0")
-        Formel("oxprice2article", "oxamountto0", "99999", "0")
-        Formel("oxprice2article", "oxaddabs0", "ARTIKEL.VkPr - 1", "0")
         Formel("oxobject2attribute", "artikattributeuebernehmen", """ABGL-Farbe:"" + ARTIKEL.Suchbeg")
         Formel("oxobject2article", "artikreferenzuebernehmen", "if(contains(lower$(ARTIKELZUSAETZE.GrpBez),""cross"")=true,true,false)")
         FB_Ausfuehren("insert into FELDZUWEISUNGEN (FELDNAME, FELDTYP, QUELLTABELLE, ZIELTABELLE, UPORDOWN, FELDZUWEISUNG, USEDIDENTIFIERS) values ('artikzubehoeruebernehmen', 'BOOLEAN', 'ARTIKELZUSAETZE', 'oxaccessoire2article', 'UP', @P0, 'ARTIKELZUSAETZE.GrpBez')",
@@ -563,6 +560,17 @@ Public Class AbgleichTests
         MariaDB_Ausfuehren("insert into oxmanufacturers (OXID, OXSHOPID, OXTITLE) values ('abglhst000000000000000000000001', 1, 'ABGL Altbestand')")
         Dim Cachedatei As String = Path.Combine(AbgleichUmgebung.ShopOrdner, "tmp", "abgl-" & Umgebung.Krypto & ".txt")
         File.WriteAllText(Cachedatei, "cache")
+        ' "Artikel -> Staffelpreise": the tiers of büro+ sales price group 0 (autofill "Preisrabatt").
+        Dim Staffelpreise As New FrmEinstSyncArtikStaffelpreise
+        Ja_sagen(Sub()
+                     Staffelpreise.Show()
+                     Warten(300)
+                     Staffelpreise.cmdVerkaufspreisgruppeAutofill.PerformClick()
+                     Staffelpreise.cmdVKPreisgruppePREIS.PerformClick()
+                     Staffelpreise.Close()
+                 End Sub, Staffelpreise)
+        Staffelpreise.Dispose()
+        AbgleichUmgebung.HashFeldzuweisungen_leeren()
 
         Abgleich_oeffnen()
         Dim Texte = Upload()
@@ -590,7 +598,7 @@ Public Class AbgleichTests
         Assert.Equal("km-200.png", CStr(MariaDB_Wert("select OXPIC1 from oxarticles where OXID=@P0", KM200)))
         Assert.True(File.Exists(Path.Combine(AbgleichUmgebung.ShopOrdner, "out", "pictures", "master", "product", "1", "km-200.png")))
         ' Tiered price, attribute, cross-selling, accessory, document and link.
-        Assert.Equal("10|99999|88.9", CStr(MariaDB_Wert("select concat(OXAMOUNT,'|',OXAMOUNTTO,'|',OXADDABS) from oxprice2article where OXARTID=@P0", KM200)))
+        Assert.Equal("1|9|89.9 10|49|84.9 50|99999999|79.9", CStr(MariaDB_Wert("select group_concat(concat(OXAMOUNT,'|',OXAMOUNTTO,'|',OXADDABS) order by OXAMOUNT separator ' ') from oxprice2article where OXARTID=@P0", KM200)))
         Assert.Equal("KAFFEEMUEHLE", CStr(MariaDB_Wert("select o.OXVALUE from oxobject2attribute o join oxattribute a on a.OXID=o.OXATTRID where a.OXTITLE='ABGL-Farbe' and o.OXOBJECTID=@P0", KM200)))
         ' Cross-selling by the default rule: only an article in a "Cross-Selling" group gets its references.
         Assert.Equal(KM210, CStr(MariaDB_Wert("select OXOBJECTID from oxobject2article where OXARTICLENID=@P0", KM200)))

@@ -303,6 +303,22 @@ Public Class BueroPlusTests
         BPAnsprechpartner.Fields("Sel1").AsString = Kunde
         BPAnsprechpartner.Fields("Sel2").AsString = "SCOTESTSW5LIEFER00000000000003C"
         BPAnsprechpartner.Post()
+        ' Two more linked contacts: Eva Berger (ID 3) and a new one (ID 4) that comes first in
+        ' address order, so that the contacts' first record is not the lowest ID.
+        BPAnsprechpartner.SetKey()
+        BPAnsprechpartner.Fields("AdrNr").AsString = "10002"
+        BPAnsprechpartner.Fields("AnsNr").AsInteger = 0
+        BPAnsprechpartner.Fields("AspNr").AsInteger = 2
+        Assert.True(BPAnsprechpartner.GotoKey())
+        BPAnsprechpartner.Edit()
+        BPAnsprechpartner.Fields("Sel1").AsString = "SCOTESTSW5000000000000000000004D"
+        BPAnsprechpartner.Post()
+        BPAnsprechpartner.Append()
+        BPAnsprechpartner.Fields("AdrNr").AsString = "10001"
+        BPAnsprechpartner.Fields("AnsNr").AsInteger = 0
+        BPAnsprechpartner.Fields("AspNr").AsInteger = 0
+        BPAnsprechpartner.Fields("Sel2").AsString = "SCOTESTSW5LIEFER00000000000005E"
+        BPAnsprechpartner.Post()
         Assert.True(InsertUser_in_ShopConnect_Table(Kunde, "10001"))
         Assert.Equal(1L, CLng(MariaDB_Wert("select count(*) from shopconnect where oxreffieldname='oxuserid' and oxrefid=@P0", Kunde)))
 

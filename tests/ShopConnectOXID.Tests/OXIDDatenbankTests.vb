@@ -226,6 +226,26 @@ Public Class OXIDDatenbankTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Einstellungen_automatisch_verbinden_wird_nach_Schritt_4_waehlbar_und_verbindet_beim_Oeffnen()
+        Using Seite As FrmEinstAllgMySQL = MySQLSeite()
+            Assert.False(Seite.ChkOXIDAutoConnectOnOpenSettings.Enabled)
+            Seite.Cmd2_MySQLTest.PerformClick()
+            Seite.ComboMySQLDataBase.Text = "oxid"
+            Seite.Cmd3_MySQLDatenbanktest.PerformClick()
+            Seite.Cmd4_SCODBTabelleTest.PerformClick()
+            Assert.True(Seite.ChkOXIDAutoConnectOnOpenSettings.Enabled)
+            Seite.ChkOXIDAutoConnectOnOpenSettings.Checked = True
+            Seite.Close()
+        End Using
+        MySQLVerbindung.Close()
+        Using Seite As New FrmEinstAllgMySQL()
+            Zeigen(Seite)
+            Assert.Equal(Color.LightGreen, Seite.TxtSCODBTabelleTest.BackColor)
+            Assert.Equal("OXID-DB verbunden", DirectCast(AnzeigeFormular, FrmEinstAllgemein).lblMySQLVerbindungsstatus.Text)
+        End Using
+    End Sub
+
 #End Region
 
 #Region "Statistik"
@@ -428,6 +448,14 @@ Public Class OXIDDatenbankTests
             Dim Rechts As Long = Anzahl("SELECT OXRIGHT FROM oxcategories WHERE OXID = @p0", ID(MapVon + Eintrag.Key))
             Assert.Equal(Eintrag.Value, Links.ToString & "/" & Rechts.ToString)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub Kategoriepfad_fuer_den_CryptoID_Tausch_ueber_die_Programmverbindung()
+        ' Step 4 of "Crypto ID tauschen" walks up to the root with the MySQL user variable @oxid.
+        Kategorie(MapVon + 95, MapVon + 95, "oxrootid", 1)
+        Kategorie(MapVon + 96, MapVon + 96, ID(MapVon + 95), 1)
+        Assert.Equal(ID(MapVon + 96) & "/" & ID(MapVon + 95), GetFullPathOXCATEGORIESID_SQL(ID(MapVon + 96)))
     End Sub
 
 #End Region
