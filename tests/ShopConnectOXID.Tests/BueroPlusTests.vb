@@ -54,6 +54,21 @@ Public Class BueroPlusTests
         Return Zeilen
     End Function
 
+    ''' <summary>Sets selection fields of the büro+ contact AdrNr / entry 0 / AspNr (Feld, Wert, Feld, Wert, ...).</summary>
+    Private Shared Sub Ansprechpartner_setzen(ByVal AdrNr As String, ByVal AspNr As Integer, ParamArray FeldWerte As String())
+        BPAnsprechpartner.Indices("AdrNrAnsNrAspNr").Select()
+        BPAnsprechpartner.SetKey()
+        BPAnsprechpartner.Fields("AdrNr").AsString = AdrNr
+        BPAnsprechpartner.Fields("AnsNr").AsInteger = 0
+        BPAnsprechpartner.Fields("AspNr").AsInteger = AspNr
+        Assert.True(BPAnsprechpartner.GotoKey())
+        BPAnsprechpartner.Edit()
+        For i As Integer = 0 To FeldWerte.Length - 1 Step 2
+            BPAnsprechpartner.Fields(FeldWerte(i)).AsString = FeldWerte(i + 1)
+        Next
+        BPAnsprechpartner.Post()
+    End Sub
+
     ''' <summary>A record of the büro+ data file as the stand-in saved it (Nothing if there is none).</summary>
     Private Shared Function BP_Datei_Satz(ByVal Tabelle As String, ByVal Bedingung As Func(Of XElement, Boolean)) As XElement
         Return XDocument.Load(TestUmgebung.BPDatendatei).Root.Element("Daten").Elements(Tabelle).FirstOrDefault(Bedingung)
@@ -244,15 +259,7 @@ Public Class BueroPlusTests
         Const Kunde As String = "SCOTESTSW5000000000000000000001A"
         Const Fremder As String = "SCOTESTSW5000000000000000000002B"
         ' The old Shopware 5 customer number of Eva Berger (10002, contact 2) in büro+ ...
-        BPAnsprechpartner.Indices("AdrNrAnsNrAspNr").Select()
-        BPAnsprechpartner.SetKey()
-        BPAnsprechpartner.Fields("AdrNr").AsString = "10002"
-        BPAnsprechpartner.Fields("AnsNr").AsInteger = 0
-        BPAnsprechpartner.Fields("AspNr").AsInteger = 2
-        Assert.True(BPAnsprechpartner.GotoKey())
-        BPAnsprechpartner.Edit()
-        BPAnsprechpartner.Fields("Sel3").AsString = "91001"
-        BPAnsprechpartner.Post()
+        Ansprechpartner_setzen("10002", 2, "Sel3", "91001")
         ' ... and as the customer number of the migrated shop user; a second user has no contact.
         Using Verbindung = MariaDB(), Befehl As New MySql.Data.MySqlClient.MySqlCommand(
             "delete from oxuser where OXID in (@a, @b); delete from shopconnect where oxrefid in (@a, @b);" &
@@ -295,24 +302,10 @@ Public Class BueroPlusTests
         MySQL_einstellen()
         Const Kunde As String = "SCOTESTSW5000000000000000000003C"
         ' Anna Meier is linked to a shop user for invoices and deliveries.
-        BPAnsprechpartner.Indices("AdrNrAnsNrAspNr").Select()
-        BPAnsprechpartner.SetKey()
-        BPAnsprechpartner.Fields("AdrNr").AsString = "10001"
-        Assert.True(BPAnsprechpartner.GotoKey())
-        BPAnsprechpartner.Edit()
-        BPAnsprechpartner.Fields("Sel1").AsString = Kunde
-        BPAnsprechpartner.Fields("Sel2").AsString = "SCOTESTSW5LIEFER00000000000003C"
-        BPAnsprechpartner.Post()
+        Ansprechpartner_setzen("10001", 1, "Sel1", Kunde, "Sel2", "SCOTESTSW5LIEFER00000000000003C")
         ' Two more linked contacts: Eva Berger (ID 3) and a new one (ID 4) that comes first in
         ' address order, so that the contacts' first record is not the lowest ID.
-        BPAnsprechpartner.SetKey()
-        BPAnsprechpartner.Fields("AdrNr").AsString = "10002"
-        BPAnsprechpartner.Fields("AnsNr").AsInteger = 0
-        BPAnsprechpartner.Fields("AspNr").AsInteger = 2
-        Assert.True(BPAnsprechpartner.GotoKey())
-        BPAnsprechpartner.Edit()
-        BPAnsprechpartner.Fields("Sel1").AsString = "SCOTESTSW5000000000000000000004D"
-        BPAnsprechpartner.Post()
+        Ansprechpartner_setzen("10002", 2, "Sel1", "SCOTESTSW5000000000000000000004D")
         BPAnsprechpartner.Append()
         BPAnsprechpartner.Fields("AdrNr").AsString = "10001"
         BPAnsprechpartner.Fields("AnsNr").AsInteger = 0

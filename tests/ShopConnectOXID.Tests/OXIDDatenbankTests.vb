@@ -166,6 +166,14 @@ Public Class OXIDDatenbankTests
         Return Seite
     End Function
 
+    ''' <summary>Steps 2 (server), 3 (database oxid) and 4 (table shopconnect) as the user clicks them.</summary>
+    Private Shared Sub Schritte_2_bis_4(Seite As FrmEinstAllgMySQL)
+        Seite.Cmd2_MySQLTest.PerformClick()
+        Seite.ComboMySQLDataBase.Text = "oxid"
+        Seite.Cmd3_MySQLDatenbanktest.PerformClick()
+        Seite.Cmd4_SCODBTabelleTest.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub Einstellungen_Servertest_mit_falschem_Kennwort_bleibt_gesperrt()
         Using Seite As FrmEinstAllgMySQL = MySQLSeite()
@@ -206,10 +214,7 @@ Public Class OXIDDatenbankTests
         Shop("RENAME TABLE shopconnect TO shopconnect_scot7")
         Try
             Using Seite As FrmEinstAllgMySQL = MySQLSeite()
-                Seite.Cmd2_MySQLTest.PerformClick()
-                Seite.ComboMySQLDataBase.Text = "oxid"
-                Seite.Cmd3_MySQLDatenbanktest.PerformClick()
-                Seite.Cmd4_SCODBTabelleTest.PerformClick()
+                Schritte_2_bis_4(Seite)
 
                 Assert.Equal(Color.LightGreen, Seite.TxtSCODBTabelleTest.BackColor)
                 Assert.Equal("JA", MySQLVerbindungSteht)
@@ -230,10 +235,7 @@ Public Class OXIDDatenbankTests
     Public Sub Einstellungen_automatisch_verbinden_wird_nach_Schritt_4_waehlbar_und_verbindet_beim_Oeffnen()
         Using Seite As FrmEinstAllgMySQL = MySQLSeite()
             Assert.False(Seite.ChkOXIDAutoConnectOnOpenSettings.Enabled)
-            Seite.Cmd2_MySQLTest.PerformClick()
-            Seite.ComboMySQLDataBase.Text = "oxid"
-            Seite.Cmd3_MySQLDatenbanktest.PerformClick()
-            Seite.Cmd4_SCODBTabelleTest.PerformClick()
+            Schritte_2_bis_4(Seite)
             Assert.True(Seite.ChkOXIDAutoConnectOnOpenSettings.Enabled)
             Seite.ChkOXIDAutoConnectOnOpenSettings.Checked = True
             Seite.Close()
