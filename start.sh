@@ -211,14 +211,19 @@ start_mariadb() {
     local root="${1:?repo root}"
     shop_pakete mariadb-server mariadb-client || return 1
     mkdir -p "$SHOP_LOG"
+    # Table names compare without regard to case, as on the MySQL servers the program is used
+    # against; a server started without that option is started anew.
+    if shop_port_offen 3306 && [ "$(mariadb -uroot -N -e 'SELECT @@lower_case_table_names')" = "0" ]; then
+        mariadb-admin -uroot shutdown || return 1
+    fi
     if ! shop_port_offen 3306; then
         mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
         if [ ! -d /var/lib/mysql/mysql ]; then
-            mariadb-install-db --user=mysql --datadir=/var/lib/mysql >"$SHOP_LOG/mariadb-install.log" 2>&1 || return 1
+            mariadb-install-db --user=mysql --datadir=/var/lib/mysql --lower-case-table-names=1 >"$SHOP_LOG/mariadb-install.log" 2>&1 || return 1
         fi
         # sql_mode '' as on shop hosts that run OXID (OXID does not run in strict mode).
         setsid /usr/sbin/mariadbd --user=mysql --bind-address=127.0.0.1 --port=3306 \
-            --socket=/run/mysqld/mysqld.sock --sql-mode='' \
+            --socket=/run/mysqld/mysqld.sock --sql-mode='' --lower-case-table-names=1 \
             >>"$SHOP_LOG/mariadb.log" 2>&1 </dev/null &
         shop_port_warten 3306 60 || return 1
     fi

@@ -220,6 +220,13 @@ Public Class FormulareTests
         Dim Diagnose = Application.OpenForms.OfType(Of FrmDiagnose)().Single()
         Assert.True(Diagnose.Visible)
         Assert.True(Diagnose.cmdDBSync.Visible)
+
+        ' Issue 19: the given SQL names the table "Shopconnect"; the customer links go, the rest stays.
+        AbgleichTests.MySQL_verbinden()
+        MariaDB_Wert("insert into shopconnect (oxtable, oxid, oxreffieldname, oxrefid) values ('oxorder', 'diagorder', 'oxuserid', 'diagkunde'), ('oxorder', 'diagorder', 'oxid', 'diagorder')")
+        Diagnose.cmdDeleteDubletten.PerformClick()
+        Assert.Equal("oxid", CStr(MariaDB_Wert("select group_concat(oxreffieldname) from shopconnect where oxid='diagorder'")))
+        MariaDB_Wert("delete from shopconnect where oxid='diagorder'")
     End Sub
 
     <Fact>

@@ -520,14 +520,16 @@ Public Class StartUndHauptfensterTests
     ' Abgleich, Einstellungen, Statistik and Voraussetzungen prüfen are opened in FormulareTests.
 
     ''' <summary>
-    ''' Help file and log folder are opened by the system (UseShellExecute). Here the help file is
-    ''' not shipped and no file manager is set up, so the program says where the file or folder is.
+    ''' Help file and log folder are opened by the system (UseShellExecute). The help file ships
+    ''' beside the exe, but the test host's startup folder is the test runner's, and no file manager
+    ''' is set up, so the program says where the file or folder is.
     ''' </summary>
     <Fact>
     Public Sub Menue_Hilfedatei_und_Protokollordner_melden_was_sie_oeffnen()
         Dim Hilfe As List(Of String) = Im_Hauptfenster(Sub(Haupt) Haupt.ToolStripMenuItemHilfedateiAufrufen.PerformClick())
         Assert.Single(Hilfe)
         Assert.Contains("ShopConnectOXID Anleitung.pdf", Hilfe(0))
+        Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ShopConnectOXID Anleitung.pdf")))
 
         Dim Ordner As List(Of String) = Im_Hauptfenster(Sub(Haupt) Haupt.ToolStripMenuItemProtokollordnerÖffnen.PerformClick())
         Assert.True(Directory.Exists(Path.Combine(CommonAppDataFolder, "Protokoll")))
