@@ -140,6 +140,8 @@ Public Class FormulareTests
                 Warten(300)
             End Sub)
         Dim Seite = Assert.IsType(Of FrmEinstSync)(mdlGlobal.Einstform)
+        ' The page's field list as a user makes it: "Feldliste aktualisieren", answered Yes.
+        Antworten(Sub() Seite.CmdFeldListeAktualisieren.PerformClick(), {DialogResult.Yes})
         Dim Grid As DataGridView = Seite.DGVFelder.Grid
         Dim Spalte As Integer = Spaltenindex(Seite.DGVFelder, "FELDNAME")
         Assert.True(Seite.DGVFelder.Rows.Count > 3)
