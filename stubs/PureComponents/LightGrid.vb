@@ -749,6 +749,16 @@ Namespace PureComponents.EntrySet.Lists
                 End Try
             End Function
 
+            ' While a cell is edited (a second click on the current cell), the arrow keys reach the grid here.
+            Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+                mBesitzer.mEingabe += 1
+                Try
+                    Return MyBase.ProcessKeyPreview(m)
+                Finally
+                    mBesitzer.EingabeEnde()
+                End Try
+            End Function
+
             Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
                 MyBase.OnCellPainting(e)
                 If Not e.Handled Then mBesitzer.ZelleMalen(e)

@@ -163,6 +163,17 @@ Public Class FormulareTests
             End Sub)
         Assert.Equal(Naechstes, Seite.LblFeldname.Text)
 
+        ' While that cell is edited, the down arrow reaches the grid as a key preview: RowSelected shows the field after it.
+        Dim Drittes As String = Seite.DGVFelder.Rows(Zeile + 2).Cells(Spalte).Text
+        TestUmgebung.Dialoge_schliessen(
+            Sub()
+                Grid.BeginEdit(False)
+                Dim Taste As Message = Message.Create(Grid.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)
+                GetType(DataGridView).GetMethod("ProcessKeyPreview", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Grid, {Taste})
+                Warten(200)
+            End Sub)
+        Assert.Equal(Drittes, Seite.LblFeldname.Text)
+
         ' A double click opens the field's formula, or says that the field is locked.
         Dim Dialoge = TestUmgebung.Dialoge_schliessen(Sub() Zelle_klicken(Grid, Zeile + 1, Spalte, True))
         If Seite.ChkGesperrt.Checked Then
