@@ -180,8 +180,6 @@ Public Class BueroPlusTests
         BPArtikelkategorien.Fields("WShopKz").AsBoolean = True
         BPArtikelkategorien.Post()
 
-        ' No start parameter, as the splash screen sets it at the program's start.
-        mdlGlobal.ProgrammStartParameter = ""
         Dim Sync As New FrmDBSync
         Dim Meldungen As List(Of String) = TestUmgebung.Dialoge_schliessen(Sub() Sync.Visible = True, Sync)
         ' The window ran to its end: the countdown to closing is shown.

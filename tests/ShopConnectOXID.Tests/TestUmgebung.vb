@@ -19,7 +19,7 @@ Public Module TestUmgebung
         End Get
     End Property
 
-    ''' <summary>Data folder, log and settings database (as FrmSplashScreen and FrmLogin do).</summary>
+    ''' <summary>Data folder, log, no start parameter and settings database (as FrmSplashScreen and FrmLogin do).</summary>
     Public Sub Einstellungen_vorbereiten()
         If DatenOrdner <> "" Then
             mdlAllgemein.CommonAppDataFolder = DatenOrdner
@@ -31,6 +31,7 @@ Public Module TestUmgebung
         mdlAllgemein.CommonAppDataFolder = Ordner
         mdlAllgemein.Protokoll = New Protokolldatei(Path.Combine(Ordner, "Protokoll", "Protokoll Test.txt"))
         mdlAllgemein.Protokollfunktion = True
+        mdlGlobal.ProgrammStartParameter = ""
 
         Dim Datenbank As String = Environment.GetEnvironmentVariable("SCO_FBDATABASE")
         If String.IsNullOrEmpty(Datenbank) Then Datenbank = "/var/lib/firebird/3.0/data/shopconnectoxid.fdb"
