@@ -338,7 +338,7 @@ Partial Public Class FrmAbgleich
                         Case "DATE", "TIMESTAMP"
                             Rechdatum = CDate("01.01.1900")
                             Try
-                                Rechdatum = DateNOTDBNull(LL19.LL.EvaluateExpression(DSbp("Feldzuweisung").ToString, True), #12/31/1899#)
+                                Rechdatum = DateNOTDBNull(LL19.LL.EvaluateExpression(DSbp("Feldzuweisung").ToString, True), CDate("01.01.1900"))
                             Catch ex As Exception
                                 Meldung = "Es gab einen Fehler beim Versuch die Feldzuweisung für " & CurrentParameter & " zu machen. " & vbCrLf
                                 Meldung = Meldung & "Das Zielfeld ist vom Typ: " & DSbp("FeldTyp").ToString & vbCrLf
@@ -405,7 +405,7 @@ Partial Public Class FrmAbgleich
                                         Zielfeldinhalt = ConvertRTF2HTML(Zielfeldinhalt, "FALSE")
                                     End If
                                 End If
-                                Zielfeldinhalt = Replacestr(Zielfeldinhalt, "'", "''")
+                                Zielfeldinhalt = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Zielfeldinhalt)
                                 'Bilder hochladen
                                 If CurrentParameter.StartsWith("OXICON") Then
                                     If Zielfeldinhalt.Trim.Length < 7 Then GoTo nächstesFeld
@@ -477,7 +477,11 @@ nächstesFeld:
 
             If IsInsert Then
                 Befehl_OXINSERT &= ") values (" & Befehl_OXVALUES & ");"
-                Befehl_SEOINSERT &= ",OXOBJECTID) values (" & Befehl_SEOVALUES & ",'" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OXID_Of_Hersteller) & "');"
+                If Befehl_SEOVALUES = "" Then
+                    Befehl_SEOINSERT = ""
+                Else
+                    Befehl_SEOINSERT &= ",OXOBJECTID) values (" & Befehl_SEOVALUES & ",'" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OXID_Of_Hersteller) & "');"
+                End If
             Else
                 Befehl_OXINSERT &= " where OXID='" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OXID_Of_Hersteller.Trim) & "';"
                 Befehl_SEOINSERT &= " where OXOBJECTID='" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OXID_Of_Hersteller.Trim) & "';"
@@ -488,7 +492,7 @@ nächstesFeld:
             '-----------------------
             'SEODaten speichern
             '------------------------
-            If InStr(Befehl_SEOINSERT, "oxobject2seodata set  where OXOBJECTID") = 0 Then
+            If Befehl_SEOINSERT <> "" AndAlso InStr(Befehl_SEOINSERT, "oxobject2seodata set  where OXOBJECTID") = 0 Then
                 MySQLExecuteSQLNonQuery(Befehl_SEOINSERT, False)
                 Protokoll.WriteEntry(Befehl_SEOINSERT, 10)
             Else
