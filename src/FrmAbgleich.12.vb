@@ -337,6 +337,7 @@ Partial Public Class FrmAbgleich
                     If Stringvalue <> ASP_RE_OXID Then
                         Meldung = "Bei der Adresse: " & Adressnummer & " ist bei der Anschrift " & Anschriftenummernummer.ToString & " beim Ansprechpartner: " & StringNOTDBNull(BPAnsprechpartner_AspNr.Text, "") & " eine OXID hinterlegt, die es so im Shop nicht gibt." & ControlChars.NewLine
                         Meldung = Meldung & "Sie sollten diese OXID im Selektionsfeld: " & OXID_Zuweisung_ASP_RE & " beim Ansprechpartner löschen."
+                        ASP_RE_OXID = If(VerwendeteASPs.Count > 0, VerwendeteASPs(VerwendeteASPs.Count - 1), "")
                         BGW.Art = BGWProgressArt.DGVSTATUSMELDUNG
                         BGW.DGVStatusmeldung = Meldung
                         BGW.Labeltext = "Adressen"
@@ -545,7 +546,7 @@ Partial Public Class FrmAbgleich
                                         End If
 
                                     End If
-                                    Stringvalue = Replacestr(Stringvalue, "'", "''")
+                                    Stringvalue = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Stringvalue)
                                     If Row("FELDNAME").ToString.ToUpper = "OXCOUNTRYID" Then
                                         Stringvalue = GetOXCountryID(Stringvalue)
                                     End If
@@ -562,7 +563,7 @@ Partial Public Class FrmAbgleich
                                         Else
                                             sWhere = sWhere & "'" & Stringvalue.ToString & "',"
                                         End If
-                                        Protokoll.WriteEntryProcedure("Adresse(neu):" & Row("Feldname").ToString & ":" & Stringvalue.ToString, CInt(Row("PROTOKOLLSTUFE")))
+                                        Protokoll.WriteEntryProcedure("Adresse(neu):" & Row("Feldname").ToString & ":" & If(Row("FELDNAME").ToString.ToUpper = "OXPASSWORD", "***", Stringvalue.ToString), CInt(Row("PROTOKOLLSTUFE")))
                                     Else
                                         If Row("FELDNAME").ToString.ToUpper = "OXPASSWORD" Then
                                             s = s & Row("Feldname").ToString & "=" & Stringvalue.ToString & ","
@@ -571,7 +572,7 @@ Partial Public Class FrmAbgleich
 
                                         End If
 
-                                        Protokoll.WriteEntryProcedure("Adresse(update):" & Row("Feldname").ToString & ":" & Stringvalue.ToString, CInt(Row("PROTOKOLLSTUFE")))
+                                        Protokoll.WriteEntryProcedure("Adresse(update):" & Row("Feldname").ToString & ":" & If(Row("FELDNAME").ToString.ToUpper = "OXPASSWORD", "***", Stringvalue.ToString), CInt(Row("PROTOKOLLSTUFE")))
                                     End If
 
                             End Select
@@ -902,7 +903,7 @@ FolgeAnsprechpartner:
                                     End If
 
                                 End If
-                                Stringvalue = Replacestr(Stringvalue, "'", "''")
+                                Stringvalue = MySql.Data.MySqlClient.MySqlHelper.EscapeString(Stringvalue)
 
                                 If Row("FELDNAME").ToString.ToUpper = "OXUSERID" Then
                                     Stringvalue = ASP_RE_OXID
