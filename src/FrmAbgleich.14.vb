@@ -213,6 +213,7 @@ Partial Public Class FrmAbgleich
                         Exit Sub
                     End If
                 Loop
+                If Loopcount > 0 Then Count = Count + (Loopcount - 1) * Anzahl
 
             End If
 
@@ -414,7 +415,7 @@ Partial Public Class FrmAbgleich
 
                     EKTArtNr = StringNOTDBNull(BPVorgangPosition_ArtNr.Text, "")
 
-                    If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) Then
+                    If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) And EKTArtNr <> "" Then
                         ArtikelUmsatzLager_De_aktualisieren.Add(EKTArtNr)
                     End If
                     BPVorgangPosition.Next()
@@ -590,7 +591,7 @@ Partial Public Class FrmAbgleich
 
                     EKTArtNr = StringNOTDBNull(BPVorgangPositionArchiv_ArtNr.Text, "")
 
-                    If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) Then
+                    If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) And EKTArtNr <> "" Then
                         ArtikelUmsatzLager_De_aktualisieren.Add(EKTArtNr)
                     End If
 
