@@ -74,9 +74,9 @@ Partial Public Class FrmAbgleich
             sqlOXUser = sqlOXUser + " AND shopconnect.oxreffieldname = 'oxuserid'"
             sqlOXUser = sqlOXUser + " WHERE "
             sqlOXUser = sqlOXUser + " shopconnect.oxrefid IS NULL "
-            ' Strict greater-than, so orders dated exactly at the stored sync time are not read
-            ' again.
-            sqlOXUser = sqlOXUser + " AND oxorder.oxorderdate > '" & lastSyncTime.ToString("yyyy-MM-dd HH:mm:ss") & "';"
+            ' Greater-or-equal, so orders dated in the same second as the stored sync time are read
+            ' again. Users already handled drop out through their shopconnect entry.
+            sqlOXUser = sqlOXUser + " AND oxorder.oxorderdate >= '" & lastSyncTime.ToString("yyyy-MM-dd HH:mm:ss") & "';"
 
             Dim fillOK As Boolean = mdlMySQLDatenbank.MySQLFillDataset("OXUSERAKTIV_BESTELLUNGEN", 350, "", sqlOXUser, "")
             Protokoll.WriteEntry(sqlOXUser, 10)
@@ -115,13 +115,13 @@ Partial Public Class FrmAbgleich
         Else ' Für User, die noch nicht synchronisiert sind
             Protokoll.WriteEntryProcedure("Es sollen alle User geprüft werden, die noch nicht geprüft wurden.", 999)
             ' Only users with oxrights 'user' that have no shopconnect entry and whose timestamp
-            ' is newer than the last sync.
+            ' is not older than the second of the last sync.
             sqlOXUser = "Select OXID,OXTIMESTAMP from oxuser"
 
 
             sqlOXUser = sqlOXUser & " where oxuser.oxrights='user' and ("
             sqlOXUser = sqlOXUser & " (oxuser.oxid Not in (Select shopconnect.oxrefid from shopconnect where shopconnect.oxreffieldname ='oxuserid' group by oxrefid))  AND "
-            sqlOXUser = sqlOXUser & " (oxuser.oxtimestamp > '" & lastSyncTime.ToString("yyyy-MM-dd HH:mm:ss") & "'));"
+            sqlOXUser = sqlOXUser & " (oxuser.oxtimestamp >= '" & lastSyncTime.ToString("yyyy-MM-dd HH:mm:ss") & "'));"
             Protokoll.WriteEntry(sqlOXUser, 10)
             mdlMySQLDatenbank.MySQLFillDataset("OXUSER", 350, "", sqlOXUser, "")
             ' If the fill left no table "OXUSER", Tables returns Nothing and reading Rows throws.
@@ -357,10 +357,8 @@ Partial Public Class FrmAbgleich
                                 bgwProgress.Art = mdlAllgemein.BGWProgressArt.FEHLER
                                 bgwProgress.Meldung = Meldung
                                 bw.ReportProgress(0, bgwProgress)
-                                ' The first failed guest address ends the guest pass. The
-                                ' remaining guests are skipped and the sync time below still
-                                ' advances.
-                                Exit For
+                                ' A failed guest address is reported and the pass goes on
+                                ' with the remaining guests.
                             Else
                                 InsertUser_in_ShopConnect_Table(userID, returnvalue)
                                 ' Buchungskonto prüfen, wenn neu anlegen
