@@ -142,10 +142,10 @@ Partial Public Class FrmAbgleich
 
             ' Jede Zeile kontrollieren
             For rowIndex As Integer = Startzeile To Letztezeile
-                ' Bild schon vorhanden? Dann abbrechen
-                If DGV.Rows.Item(rowIndex).Cells(ImageColIndex).ImageIndex > 0 Then Exit For
-                ' The loop ends at the first row that already has an icon above 0, so rows after
-                ' it are not visited in that call.
+                ' Bild schon vorhanden? Dann überspringen
+                If DGV.Rows.Item(rowIndex).Cells(ImageColIndex).ImageIndex > 0 Then Continue For
+                ' A row that already has an icon above 0 is skipped and keeps its icon; the
+                ' following rows are still visited in that call.
                 Select Case DGV.Rows.Item(rowIndex).Cells(FehlerstatusColIndex).Text
                     Case "hellgrün"
                         DGV.Rows.Item(rowIndex).Cells(ImageColIndex).ImageIndex = 1
