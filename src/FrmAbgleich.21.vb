@@ -205,7 +205,7 @@ Partial Public Class FrmAbgleich
 #Region "Prüfungen sind durchgelaufen... alle eingestellten Bedingungen treffen zu - nun kann die Konstruktion und die Buchungen angestoßen werden..."
                 ' From here on BPBelegNrNeu holds the target shop status. A non-empty value
                 ' triggers the update after the rule loop.
-                BPBelegNrNeu = Ablaufbestellstatus("ShopStatus")
+                BPBelegNrNeu = StringNOTDBNull(Ablaufbestellstatus("ShopStatus"), "")
                 If BooleanNotDBnull(Ablaufbestellstatus("IstStorno"), False) = True Then
                     ' Val returns 0 for a non-numeric or empty VAVART, so the archive lookup then
                     ' searches with document type 0.
