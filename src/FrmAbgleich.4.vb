@@ -208,15 +208,11 @@ Partial Public Class FrmAbgleich
 
                 BGWUP_Adresse_Status = BGW_Status.LAEUFT
                 ' RunWorkerAsync throws InvalidOperationException on a worker that is still busy.
-                ' This can happen when an earlier wait loop stopped at a counter above 3. A new
-                ' worker replaces the busy one. Because the field is WithEvents, the Handles
-                ' clauses attach to the new instance by themselves, but the two flags must be set
-                ' again here.
+                ' This can happen when an earlier wait loop stopped at a counter above 3. The run
+                ' is then aborted instead of starting a second worker beside the busy one.
                 If BGWUP_Adresse.IsBusy Then
-                    BGWUP_Adresse.Dispose()
-                    BGWUP_Adresse = New BackgroundWorker
-                    BGWUP_Adresse.WorkerReportsProgress = True
-                    BGWUP_Adresse.WorkerSupportsCancellation = True
+                    Artikelabgleich_Abbruch()
+                    GoTo Uploadabbruchlabelschreiben
                 End If
                 BGWUP_Adresse.RunWorkerAsync()
 
@@ -284,10 +280,8 @@ Partial Public Class FrmAbgleich
                             'Die langsamere Methode alles jedes mal zu überschreiben ist auch an dieser Stelle notwendig
                             BGWUP_IndivPreise_Status = BGW_Status.LAEUFT
                             If BGWUP_IndivPreise.IsBusy Then
-                                BGWUP_IndivPreise.Dispose()
-                                BGWUP_IndivPreise = New BackgroundWorker
-                                BGWUP_IndivPreise.WorkerReportsProgress = True
-                                BGWUP_IndivPreise.WorkerSupportsCancellation = True
+                                Artikelabgleich_Abbruch()
+                                GoTo Uploadabbruchlabelschreiben
                             End If
                             BGWUP_IndivPreise.RunWorkerAsync()
 
@@ -325,10 +319,8 @@ Partial Public Class FrmAbgleich
                 Protokoll.WriteEntryProcedure("BGWUP_ArtikelKategorien_Status = LAEUFT", 999)
                 BGWUP_ArtikelKategorien_Status = BGW_Status.LAEUFT
                 If BGWUP_ArtikelKategorien.IsBusy Then
-                    BGWUP_ArtikelKategorien.Dispose()
-                    BGWUP_ArtikelKategorien = New BackgroundWorker
-                    BGWUP_ArtikelKategorien.WorkerReportsProgress = True
-                    BGWUP_ArtikelKategorien.WorkerSupportsCancellation = True
+                    Artikelabgleich_Abbruch()
+                    GoTo Uploadabbruchlabelschreiben
                 End If
                 BGWUP_ArtikelKategorien.RunWorkerAsync()
 
@@ -361,10 +353,8 @@ Partial Public Class FrmAbgleich
 
                 BGWUP_Artikel_Status = BGW_Status.LAEUFT
                 If BGWUP_Artikel.IsBusy Then
-                    BGWUP_Artikel.Dispose()
-                    BGWUP_Artikel = New BackgroundWorker
-                    BGWUP_Artikel.WorkerReportsProgress = True
-                    BGWUP_Artikel.WorkerSupportsCancellation = True
+                    Artikelabgleich_Abbruch()
+                    GoTo Uploadabbruchlabelschreiben
                 End If
                 BGWUP_Artikel.RunWorkerAsync()
 
@@ -395,10 +385,8 @@ Partial Public Class FrmAbgleich
                 'Backgroundworker da Adressetabelle während Artikelabgleich nicht gesperrt
                 BGWUP_Hersteller_Status = BGW_Status.LAEUFT
                 If BGWUP_Hersteller.IsBusy Then
-                    BGWUP_Hersteller.Dispose()
-                    BGWUP_Hersteller = New BackgroundWorker
-                    BGWUP_Hersteller.WorkerReportsProgress = True
-                    BGWUP_Hersteller.WorkerSupportsCancellation = True
+                    Artikelabgleich_Abbruch()
+                    GoTo Uploadabbruchlabelschreiben
                 End If
                 BGWUP_Hersteller.RunWorkerAsync()
 
@@ -489,10 +477,8 @@ Partial Public Class FrmAbgleich
                 'Backgroundworker da Adressetabelle während Artikelabgleich nicht gesperrt
                 BGWUP_LagerundUmsatz_Status = BGW_Status.LAEUFT
                 If BGWUP_LagerUndUmsatz.IsBusy Then
-                    BGWUP_LagerUndUmsatz.Dispose()
-                    BGWUP_LagerUndUmsatz = New BackgroundWorker
-                    BGWUP_LagerUndUmsatz.WorkerReportsProgress = True
-                    BGWUP_LagerUndUmsatz.WorkerSupportsCancellation = True
+                    Artikelabgleich_Abbruch()
+                    GoTo Uploadabbruchlabelschreiben
                 End If
                 BGWUP_LagerUndUmsatz.RunWorkerAsync()
 
@@ -527,7 +513,7 @@ Partial Public Class FrmAbgleich
 Uploadabbruch:
         PBarFortschritt.Visible = False
         LblFortschritt.Text = "Artikelsynchronisation"
-        CmdSyncUpload.Text = "jetzt abgleichen"
+        If Status_BestellungAbgleich <> Abgleich_Status.GESTARTET Then CmdSyncUpload.Text = "jetzt abgleichen"
         CmdSyncUpload.Image = My.Resources.accept
         ' Reset to 0 so the next run does not start out as already cancelled.
         Abbruch_Angefordert_Counter = 0
