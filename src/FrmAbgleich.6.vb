@@ -277,7 +277,7 @@ Partial Public Class FrmAbgleich
                         ArtKatOXID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKELKATEGORIEN, modcounter, IDCrypto, 1)
                         ArtOXID = ArtKatOXID
                     Else
-                        ArtKatOXID = ""
+                        ArtKatOXID = StringNOTDBNull(BPArtikelkategorien.Fields(BPArtKatSelFeldName).Text, "")
                         ArtOXID = ""
                     End If
 
