@@ -100,7 +100,7 @@ Partial Public Class FrmAbgleich
                 BGWUP_ArtikelKategorien_Status = BGW_Status.FERTIG 'Ende Hochladen von Artikelkategorien 
             Else
                 Meldung = "Ein Fehler ist bei UP_Artikelkategorien aufgetreten. Bitte wiederholen Sie den Vorgang mit PROTOKOLL und mailen das Protokoll zur Überprüfung an Allerex."
-                Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, "Alle Artikelkategorien abgeglichen.", Meldungsfarbe.rot)
+                Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, Meldung, Meldungsfarbe.rot)
                 MessageBox.Show(Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions), False)
                 BGWUP_ArtikelKategorien_Status = BGW_Status.ABBRUCH 'Fehler aufgetreten.
             End If
