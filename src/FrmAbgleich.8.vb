@@ -735,6 +735,7 @@ nächster_durchgang:
                         Try
                             BPShopID_HST = StringNOTDBNull(BPAdressen.Fields(BPHSTADRSelWshopIDFeld).Text, "")
                         Catch ex As Exception
+                            BPShopID_HST = ""
                         End Try
 
                         If BPShopID_HST = "" Then
@@ -1282,7 +1283,7 @@ nächster_durchgang:
 
                                 Case "OXOBJECT2SEODATA"
                                     If Datumswert = CDate("01.01.1900") Then
-                                        MySQLParameterHashtable.Add(Feldname, CDate("0000-00-00"))
+                                        MySQLParameterHashtable.Add(Feldname, "0000-00-00")
                                     Else
                                         MySQLParameterHashtable.Add(Feldname, Datumswert)
                                     End If
@@ -1306,7 +1307,7 @@ nächster_durchgang:
 
                                 Case "OXOBJECT2SEODATA"
                                     If Datumswert = CDate("01.01.1900") Then
-                                        MySQLParameterHashtable.Add(Feldname, CDate("0000-00-00"))
+                                        MySQLParameterHashtable.Add(Feldname, "0000-00-00")
                                     Else
                                         MySQLParameterHashtable.Add(Feldname, Datumswert)
                                     End If
@@ -1338,9 +1339,9 @@ nächster_durchgang:
                                 BPShopID = ConvertRTF2HTML(BPShopID, "FALSE")
                             End If
                         End If
-                        ' Doubles single quotes for the string literals built below. Every
-                        ' string-typed target passes through here, including the values stored
-                        ' for the SEO parameters.
+                        ' Doubles single quotes for the string literals built below. The SEO
+                        ' values go in as command parameters, so they are stored with single
+                        ' quotes again.
                         BPShopID = Replacestr(BPShopID, "'", "''")
 
                         ' The OXID mapping only supplies the ID when none is known yet, which
@@ -1466,22 +1467,22 @@ nächster_durchgang:
                                 Select Case dzeile2("Zieltabelle").ToString.ToUpper
                                     Case "OXARTICLES"
                                         sqlstring_OX = sqlstring_OX & Feldname & ","
-                                        sqlstring_VALUES = sqlstring_VALUES & "'" & BPShopID.ToString & "',"
+                                        sqlstring_VALUES = sqlstring_VALUES & "'" & BPShopID.Replace("\", "\\") & "',"
                                     Case "OXARTEXTENDS"
                                         sqlstring_Head2 = sqlstring_Head2 & Feldname & ","
-                                        sqlstring_VALUES2 = sqlstring_VALUES2 & "'" & BPShopID.ToString & "',"
+                                        sqlstring_VALUES2 = sqlstring_VALUES2 & "'" & BPShopID.Replace("\", "\\") & "',"
                                     Case "OXOBJECT2SEODATA"
-                                        MySQLParameterHashtable.Add(Feldname, BPShopID)
+                                        MySQLParameterHashtable.Add(Feldname, BPShopID.Replace("''", "'"))
                                 End Select
                                 Protokoll.WriteEntryProcedure(dzeile2("Zieltabelle").ToString.ToUpper & "(neu):" & Feldname & ":" & BPShopID, CInt(dzeile2("PROTOKOLLSTUFE")))
                             Else
                                 Select Case dzeile2("Zieltabelle").ToString.ToUpper
                                     Case "OXARTICLES"
-                                        sqlstring_OX = sqlstring_OX & Feldname & "='" & BPShopID.ToString & "',"
+                                        sqlstring_OX = sqlstring_OX & Feldname & "='" & BPShopID.Replace("\", "\\") & "',"
                                     Case "OXARTEXTENDS"
-                                        sqlstring_Head2 = sqlstring_Head2 & Feldname & "='" & BPShopID.ToString & "',"
+                                        sqlstring_Head2 = sqlstring_Head2 & Feldname & "='" & BPShopID.Replace("\", "\\") & "',"
                                     Case "OXOBJECT2SEODATA"
-                                        MySQLParameterHashtable.Add(Feldname, BPShopID)
+                                        MySQLParameterHashtable.Add(Feldname, BPShopID.Replace("''", "'"))
                                 End Select
                                 Protokoll.WriteEntryProcedure(dzeile2("Zieltabelle").ToString.ToUpper & "(Update):" & Feldname & ":" & BPShopID, CInt(dzeile2("PROTOKOLLSTUFE")))
                             End If
