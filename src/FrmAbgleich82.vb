@@ -30,6 +30,8 @@ Partial Public Class FrmAbgleich
 
 
         Dim IDCrypto As String = StringNOTDBNull(FBGetProgrammParameter("IDCrypto", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "")
+        Dim UseIDCrypto As Boolean = BooleanNotDBnull(FBGetProgrammParameter("UseIDCrypto", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing), False)
+        Dim ArtID_Feldname As String = StringNOTDBNull(FBGetProgrammParameter("BPARTSelFeld_WSHOPID", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "")
 
 
         Dim LetzterAbgleichDateTime As Date
@@ -164,7 +166,11 @@ Partial Public Class FrmAbgleich
                 BPArtikel.Fields("ArtNr").AsString = ArtNr
 
                 If BPArtikel.GotoKey = True Then
-                    ArtID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL, LongNotDBNull(BPArtikel.Fields("ID").Value, 0), IDCrypto, 1)
+                    If UseIDCrypto Then
+                        ArtID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL, LongNotDBNull(BPArtikel.Fields("ID").Value, 0), IDCrypto, 1)
+                    Else
+                        ArtID = StringNOTDBNull(BPArtikel.Fields(ArtID_Feldname).Text, "")
+                    End If
                     CountAdrNumArtNr.Add(ArtNr, ArtID)
                 Else
                     Protokoll.WriteErrorEntry("Es gibt einen Eintrag in der Tabelle abweichende Daten der die Artikelnummer: " & ArtNr & " enthält - diese Artikelnummer gibt es aber nicht.")
@@ -280,6 +286,9 @@ ExitedIfAdrNummerIsNothing:
 
         ' Prices for articles missing from sync_n_artikel get WSHOPKZ 0.
         SQLInsertUpdate = "update sync_n_indivpreise set wshopkz=0 where (artnr) not in (Select Artnr from sync_n_artikel)"
+        FBExecuteSQLNonQuery(SQLInsertUpdate, Nothing, "")
+
+        SQLInsertUpdate = "UPDATE SYNC_N_INDIVPREISE set SYNC_N_INDIVPREISE.Change='0' where SYNC_N_INDIVPREISE.Change='N';"
         FBExecuteSQLNonQuery(SQLInsertUpdate, Nothing, "")
 
         'jetzt prüfen welche Preise in irgendeiner Form nur in einer Tabelle vorkommen
@@ -575,7 +584,7 @@ ExitedIfAdrNummerIsNothing:
         Else
 
             Meldung = "Ein Fehler ist bei UP_IndivPreise aufgetreten. Bitte prüfen Sie das Protokoll."
-            Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, "Alle kundenspezifischen Preise abgeglichen.", Meldungsfarbe.rot)
+            Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, Meldung, Meldungsfarbe.rot)
 
             MessageBox.Show(Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
