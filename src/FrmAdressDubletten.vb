@@ -45,7 +45,7 @@ Public Class FrmAdressDubletten
             ' Stops after the 25th non-empty OXID_USER. Rows with an empty OXID_USER are not
             ' counted toward the limit.
             If AnzahUsers = 25 AndAlso AnzahUsers = 25 Then
-                Meldung &= "Wenn Sie alle Dubletten zugewiesen haben, dann beenden Sie das Formular und öffnen Sie es erneut." & vbNewLine
+                Meldung = "Wenn Sie alle Dubletten zugewiesen haben, dann beenden Sie das Formular und öffnen Sie es erneut." & vbNewLine
                 Meldung &= "Die Beschränkung auf 25 erhöht die Geschwindigkeit der Abarbeitung."
                 MessageBox.Show(Meldung, "Nur 25 werden angezeigt...", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions), False)
                 Exit For
@@ -362,6 +362,8 @@ Public Class FrmAdressDubletten
         ' Switching tabs drops the ERP list and both selections, because they belong to the other
         ' tab's customer.
         DGVBP.Rows.Clear()
+        LblOxUserID.Text = ""
+        LblBPAdrNr.Text = ""
         DGVSHOP_mitKK.Rows.ClearSelection()
         DGVShop_OhneKK.Rows.ClearSelection()
         Timer_SetLayoutOrderShop.Enabled = True
@@ -470,8 +472,8 @@ Public Class FrmAdressDubletten
         If TC_Kundenkonto.SelectedIndex = 0 Then
             Abfrage = "OXID = '" & LblOxUserID.Text.Replace("'", "''") & "'"
             Dr = MySQLDataset.Tables("Dubletten_mitKK").Select(Abfrage)
-            ' Only the first match is deleted. The without-account table can hold several rows for
-            ' one user, one per order.
+            ' Only the first match is deleted here. The without-account table can hold several rows
+            ' for one user, one per order, so all its matches are deleted below.
             If Dr.Length > 0 Then
                 Dr(0).Delete()
             End If
@@ -479,9 +481,9 @@ Public Class FrmAdressDubletten
         Else
             Abfrage = "OXUSERID = '" & LblOxUserID.Text.Replace("'", "''") & "'"
             Dr = MySQLDataset.Tables("Dubletten_ohneKK").Select(Abfrage)
-            If Dr.Length > 0 Then
-                Dr(0).Delete()
-            End If
+            For Each Zeile As DataRow In Dr
+                Zeile.Delete()
+            Next
             DGVShop_OhneKK.Refresh()
         End If
         LblOxUserID.Text = ""
