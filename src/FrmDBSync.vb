@@ -124,7 +124,7 @@ Public Class FrmDBSync
         ' The list is Sorted, so tables are read in the sorted order of their texts, not in the
         ' order of the Add calls.
         For Tabellencount = 0 To checkLBTabellen.Items.Count - 1
-            checkLBTabellen.SelectedItem = Tabellencount
+            checkLBTabellen.SelectedIndex = Tabellencount
 
             ' The web shop connection is checked again before every table whose text starts with
             ' "OXID". If any check fails, the whole loop ends through ExitProcedure and the sync
@@ -301,7 +301,7 @@ ExitProcedure:
         ' The FTP queue starts only when the FTPUseQueue parameter is set and the media checkbox
         ' on FrmAbgleich is checked.
         If FBGetProgrammParameter("FTPUseQueue", mdlFBDatenbank.FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing) Then
-            If CType(AnzeigeFormular, FrmAbgleich).ChkMediaabarbeiten.Checked Then
+            If TypeOf AnzeigeFormular Is FrmAbgleich AndAlso CType(AnzeigeFormular, FrmAbgleich).ChkMediaabarbeiten.Checked Then
                 FTPQueueStartTimer("START")
             End If
         End If
