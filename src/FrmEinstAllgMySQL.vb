@@ -138,17 +138,17 @@ Public Class FrmEinstAllgMySQL
         End If
 
 Fertig:
+        ' Clearing the box fires its CheckedChanged handler, which switches the screen back to
+        ' manual mode. A failed step therefore ends the auto-connect chain.
+        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
+            ChkOXIDAutoConnectOnOpenSettings.Checked = False
+        End If
         LblMySQLzustand.Text = "MySQL Verbindung ist nicht aufgebaut"
         LblMySQLzustand.BackColor = System.Drawing.Color.LightPink
         TxtProtokollMySQL.BackColor = System.Drawing.Color.LightPink
         Cmd2_MySQLTest.BackColor = System.Drawing.Color.LightPink
         TxtProtokollMySQL.Text = Meldung & vbCrLf _
                                & "---------------" & vbCrLf & TxtProtokollMySQL.Text
-        ' Clearing the box fires its CheckedChanged handler, which switches the screen back to
-        ' manual mode. A failed step therefore ends the auto-connect chain.
-        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
-            ChkOXIDAutoConnectOnOpenSettings.Checked = False
-        End If
         Cursor.Current = Cursors.Default
     End Sub
 
@@ -156,11 +156,11 @@ Fertig:
         SetPassWordChar()
 
         If NUDMySQLRetryConnectAttempt.Text = "" Then
-            NUDMySQLRetryConnectAttempt.Value = 0
+            NUDMySQLRetryConnectAttempt.Value = NUDMySQLRetryConnectAttempt.Minimum
         End If
 
         If NudMySQLRetryConnectWaitTimeInSeconds.Text = "" Then
-            NudMySQLRetryConnectWaitTimeInSeconds.Value = 0
+            NudMySQLRetryConnectWaitTimeInSeconds.Value = NudMySQLRetryConnectWaitTimeInSeconds.Minimum
         End If
 
         ' Closing the form always saves the entries.
@@ -433,6 +433,10 @@ Fertig:
 
 Fertig:
         Cursor.Current = Cursors.Default
+        ' Unticking the box returns the screen to manual mode (see the CheckedChanged handler).
+        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
+            ChkOXIDAutoConnectOnOpenSettings.Checked = False
+        End If
         LblSSHTunnelzustand.Text = "SSH Tunnel ist nicht aufgebaut"
         LblSSHTunnelzustand.BackColor = System.Drawing.Color.LightPink
         Cmd1_SSHTunnelConnectiontest.BackColor = System.Drawing.Color.LightPink
@@ -440,10 +444,6 @@ Fertig:
         TxtProtokollSSH.BackColor = System.Drawing.Color.LightPink
         Cmd2_MySQLTest.Enabled = False
         Cmd2_MySQLTest.BackColor = System.Drawing.Color.PeachPuff
-        ' Unticking the box returns the screen to manual mode (see the CheckedChanged handler).
-        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
-            ChkOXIDAutoConnectOnOpenSettings.Checked = False
-        End If
     End Sub
 
     Private Sub CmdSSHTunnelPasswordView_Click(sender As Object, e As EventArgs) Handles CmdSSHTunnelPasswordView.Click
@@ -530,6 +530,10 @@ Fertig:
 
 Fehler:
         Cursor.Current = Cursors.Default
+        ' A failure here also ends auto-connect by switching back to manual mode.
+        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
+            ChkOXIDAutoConnectOnOpenSettings.Checked = False
+        End If
         LblMySQLzustand.Text = "MySQL Datenbankverbindungsfehler"
         LblMySQLzustand.BackColor = System.Drawing.Color.LightPink
         Cmd3_MySQLDatenbanktest.BackColor = System.Drawing.Color.LightPink
@@ -538,10 +542,6 @@ Fehler:
         TxtProtokollMySQL.Text = Meldung & vbCrLf _
                                  & "---------------" & vbCrLf & TxtProtokollMySQL.Text
         TxtProtokollMySQL.BackColor = System.Drawing.Color.LightPink
-        ' A failure here also ends auto-connect by switching back to manual mode.
-        If ChkOXIDAutoConnectOnOpenSettings.Checked Then
-            ChkOXIDAutoConnectOnOpenSettings.Checked = False
-        End If
 
 
     End Sub
