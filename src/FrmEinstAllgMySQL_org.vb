@@ -81,6 +81,10 @@ Public Class FrmEinstAllgMySQL_org
             txtSSHListenIP.Enabled = False
             txtSSHHostPort.Enabled = False
         End If
+
+        If chkOXIDAutoConnectOnOpenSettings.Checked = True Then
+            ChkOXIDAutoConnectOnOpenSettings_CheckedChanged(chkOXIDAutoConnectOnOpenSettings, EventArgs.Empty)
+        End If
     End Sub
 
     ''' <summary>
@@ -165,7 +169,7 @@ Public Class FrmEinstAllgMySQL_org
         Dim ofdDruckprotokoll As New OpenFileDialog
         ofdDruckprotokoll.DefaultExt = "exe"
         If File.Exists(txtPLinkFile.Text) Then    'wenn es die Datei bereits gibt, diese als Ausgangsdatei anbieten
-            ofdDruckprotokoll.InitialDirectory = txtPLinkFile.Text
+            ofdDruckprotokoll.InitialDirectory = Path.GetDirectoryName(txtPLinkFile.Text)
         Else                                      'ansonsten aus Pfad als Ausgangsdatei anbieten
             Try
                 ' This keeps the text up to and including the last backslash, e.g.
@@ -204,10 +208,11 @@ Public Class FrmEinstAllgMySQL_org
             'DruckprotokollName aufbauen
             strPLinkProtokollname = "\PROTOKOLL\PLINK_Protokoll"
             strPLinkProtokollname = strPLinkProtokollname + " " + Now.ToString() + ".txt"
-            ' Now.ToString() contains ':' in the time, which Windows file names do not allow. The
-            ' replacement runs before CommonAppDataFolder is prefixed, so the drive colon in the
-            ' folder path stays intact.
+            ' Now.ToString() contains ':' in the time and may contain '/' in the date, which Windows
+            ' file names do not allow. The replacement runs before CommonAppDataFolder is prefixed,
+            ' so the drive colon in the folder path stays intact.
             strPLinkProtokollname = Replace(strPLinkProtokollname, ":", "-")
+            strPLinkProtokollname = Replace(strPLinkProtokollname, "/", "-")
             strPLinkProtokollname = CommonAppDataFolder + strPLinkProtokollname
             ' The name contains spaces from the timestamp, so it is quoted for the command line.
             strPLinkProtokollname = Chr(34) + strPLinkProtokollname + Chr(34)
