@@ -22,7 +22,7 @@ Public Class FrmEinstReorgAllgemein
         ofd.DefaultExt = "jpg"
 
         If IO.File.Exists(Me.txtSCOHINTERGRUNDBILD.Text) = True Then
-            ofd.InitialDirectory = Me.txtSCOHINTERGRUNDBILD.Text
+            ofd.InitialDirectory = Path.GetDirectoryName(Me.txtSCOHINTERGRUNDBILD.Text)
         Else
             Try
                 ' The file is missing, so start in the folder part of the path:
