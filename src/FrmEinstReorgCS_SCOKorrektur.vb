@@ -146,9 +146,9 @@ Public Class FrmEinstReorgCS_SCOKorrektur
                     CmdKorrektur.Enabled = True
                     ComboSonderArtNr.Enabled = True
                 End If
-                ' Defaults to "1" when nothing is selected. The text goes directly into the
-                ' screference filter.
-                If ComboSonderArtNr.Text = "" Then ComboSonderArtNr.Text = "1"
+                ' Defaults to the first configured number when nothing listed is selected. The
+                ' text goes directly into the screference filter.
+                If ComboSonderArtNr.Text = "" OrElse Not ComboSonderArtNr.Items.Contains(ComboSonderArtNr.Text) Then ComboSonderArtNr.Text = CStr(ComboSonderArtNr.Items(0))
                 CmdKorrektur.Text = "SonderArtNr als eingelesen markieren"
                 Protokoll.WriteEntry("SonderArtNr als eingelesen markieren", 10)
                 SQLBefehl = "select count(*) as anz  FROM"
@@ -753,7 +753,7 @@ Public Class FrmEinstReorgCS_SCOKorrektur
             ' and CDate parses it with the current culture. The comparison is strict, so a row
             ' stamped exactly at the picker value is kept. The lookup by "BESTELLZEIT" works
             ' because DataRow column names fall back to case-insensitive matching.
-            If CDate(drData("BESTELLZEIT")) < DTP_VorDatum.Value Then
+            If Not IsDBNull(drData("BESTELLZEIT")) AndAlso CDate(drData("BESTELLZEIT")) < DTP_VorDatum.Value Then
                 AusbuchenIDList.Add(CStr(drData("OXID")))
                 ' Ids are flushed in blocks of 50,000, which bounds the set. AnzBereitsAusgebucht
                 ' counts the flushed blocks so the final message adds them to the remainder.
