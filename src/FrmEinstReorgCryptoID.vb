@@ -94,7 +94,7 @@ Public Class FrmEinstReorgCryptoID
         End If
 
         'Der Dateiname
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
 
 
@@ -519,7 +519,7 @@ Abschluss:
                 aktIDID = IDREC.Value
 
                 'Formatieren.
-                If aktIDID.BPTabelle = "K" Or aktIDID.BPTabelle = "A" Then
+                If aktIDID.BPTabelle = "K" Or aktIDID.BPTabelle = "A" Or aktIDID.BPTabelle = "M" Then
                     STR = " 11111111 " & vbTab & IDREC.Key.ToString & vbTab & " 22222222 " & vbTab & "" & aktIDID.BPID & vbTab & " 33333333 " & vbTab & "" & aktIDID.ShopNeuID & vbTab & " 44444444 " & vbNewLine
                     My.Computer.FileSystem.WriteAllText(Zieldateiname, STR, True)
                 End If
@@ -854,7 +854,7 @@ Abschluss:
         PBarFortschritt.Visible = True
 
         'Der Dateiname. Muss bei der zweiten Instanz nochmals übergeben werden.
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
         'Backup der originalen Tabellen in einem Backupverzeichnis
         'Backup der Tabelle durchführen. Hier den Dateinamen neu generieren.
@@ -1040,7 +1040,7 @@ Abschluss:
             Exit Sub
         End If
         'Der Dateiname. Muss bei der zweiten Instanz nochmals übergeben werden.
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
         'Index wählen und aufsetzen. 
         If BPArtikelkategorien.IsRanged Then
@@ -1195,7 +1195,7 @@ Abschluss:
         End If
 
         'Der Dateiname. Muss bei der zweiten Instanz nochmals übergeben werden.
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
         'Prüfung durchführen. 
         'Zunächst die Artikel in der Liste laden
@@ -1316,7 +1316,7 @@ Abschluss:
         End If
 
         'Der Dateiname. Muss bei der zweiten Instanz nochmals übergeben werden.
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
         'Die Prozesse sichtbar machen.
         PBarFortschritt.Visible = True
@@ -1497,7 +1497,7 @@ Abschluss:
         End If
 
         'Der Dateiname. Muss bei der zweiten Instanz nochmals übergeben werden.
-        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hh_mm_ss")
+        TSDateinummer = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HH_mm_ss")
 
         'Prüfung durchführen. 
         'Zunächst die Hersteller in der Liste laden
