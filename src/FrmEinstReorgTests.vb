@@ -17,6 +17,8 @@ Public Class FrmEinstReorgTests
         ' this row's number.
         Dim lOX As Integer = 1
 
+        CmdAnlegen.Enabled = False
+
         Meldung = "Es werden: " & NudKatAnzahl.Value.ToString & " Kategorien angelegt."
         Protokoll.WriteEntry(Meldung, 999)
         ' New messages go on top, so the log reads newest first.
@@ -74,7 +76,7 @@ Public Class FrmEinstReorgTests
             Protokoll.WriteEntry(Meldung, 999)
             TxtProtokoll.Text = Meldung & vbNewLine & TxtProtokoll.Text
             ' Refresh and DoEvents keep the newest log line visible during the long loop. DoEvents
-            ' also processes other pending clicks, including ones on this button.
+            ' also processes other pending clicks; this button stays disabled until the run ends.
             Refresh()
             System.Windows.Forms.Application.DoEvents()
 
@@ -151,6 +153,7 @@ Public Class FrmEinstReorgTests
         TxtProtokoll.Text = Meldung & vbNewLine & TxtProtokoll.Text
 
         StW2.Stop()
+        CmdAnlegen.Enabled = True
     End Sub
 
     Private Sub FrmEinstReorgTests_Load(sender As Object, e As EventArgs) Handles MyBase.Load
