@@ -76,6 +76,7 @@ Public Class FrmEinstReorgWartung
         LblAttrDoppelt.Text = "Es gibt " + AnzAttr.ToString + " doppelte Attribute im Shop - kann korrigiert werden..."
 
         If korrigieren Then
+            CmdAttrDoppelt.Enabled = False
             pBarFortschritt.Visible = True
             pBarFortschritt.Minimum = 0
             pBarFortschritt.Maximum = MySQLDataset.Tables("oxattribute").Rows.Count
@@ -136,9 +137,9 @@ Public Class FrmEinstReorgWartung
         Dim DatRow As DataRow
 
         ' The subquery counts only rows with oxreffieldname='oxuserid' per oxrefid. The outer
-        ' query has no field-name filter, so it returns every row whose oxrefid occurs more than
-        ' once as an 'oxuserid' entry.
-        SQLSelect = "SELECT id, oxrefid FROM shopconnect s1 WHERE (SELECT count(*) FROM shopconnect WHERE oxreffieldname='oxuserid' and oxrefid = s1.oxrefid) >1"
+        ' query filters on the same field name, so it returns only 'oxuserid' rows whose oxrefid
+        ' occurs more than once as an 'oxuserid' entry.
+        SQLSelect = "SELECT id, oxrefid FROM shopconnect s1 WHERE s1.oxreffieldname='oxuserid' AND (SELECT count(*) FROM shopconnect WHERE oxreffieldname='oxuserid' and oxrefid = s1.oxrefid) >1"
         MySQLFillDataset("shopconnect", 541, "", SQLSelect, "")
 
         If IsNothing(MySQLDataset.Tables("shopconnect")) Then
@@ -171,6 +172,7 @@ Public Class FrmEinstReorgWartung
         End If
 
         Protokoll.WriteEntry("Es gibt " + anz.ToString + " Datensätze, die analysiert werden.", 999)
+        CmdDoppelteUserID_in_shopconnect.Enabled = False
         pBarFortschritt.Visible = True
         pBarFortschritt.Minimum = 0
         pBarFortschritt.Maximum = anz
@@ -290,6 +292,7 @@ Public Class FrmEinstReorgWartung
                 End If
             End If
 
+            CmdKat2Shop.Enabled = False
             pBarFortschritt.Visible = True
             pBarFortschritt.Minimum = 0
             ' Maximum is one more than the row count; Value only ever takes multiples of 10 up to
@@ -387,6 +390,7 @@ Public Class FrmEinstReorgWartung
                 End If
             End If
 
+            CmdArt2Shop.Enabled = False
             pBarFortschritt.Visible = True
             pBarFortschritt.Minimum = 0
             pBarFortschritt.Maximum = MySQLDataset.Tables("oxarticles2shop").Rows.Count + 1
@@ -469,6 +473,7 @@ Teil2:
         Catch ex As Exception
             Protokoll.WriteErrorEntry("Ein Fehler (2) ist aufgetreten beim Versuch herauszufinden, ob es Artikel ohne Langtexte gibt: " + ex.Message + vbNewLine + SQL)
             grpBoxArt.BackColor = Color.Pink
+            GoTo Abschluss
         End Try
         If MySQLDataset.Tables("oxartextends").Rows.Count > 0 Then
             grpBoxArt.BackColor = Color.Pink
@@ -482,6 +487,7 @@ Teil2:
             Protokoll.WriteEntry(Meldung, 999)
         End If
 
+Abschluss:
         If grpBoxArt.BackColor = Color.LightGreen Then cmdArtKorrigieren.Enabled = False Else cmdArtKorrigieren.Enabled = True
     End Sub
 
@@ -547,17 +553,17 @@ Teil2:
         SQLSelect = SQLSelect + " `oxartextends`.`oxid` IS NULL"
         Protokoll.WriteEntryProcedure(SQLSelect, 10)
         MySQLFillDataset("oxartextends", 374, "", SQLSelect, "")
-        pBarFortschritt.Maximum = MySQLDataset.Tables("oxartextends").Rows.Count + 1
-        pBarFortschritt.Minimum = 0
-        pBarFortschritt.Visible = True
-        pBarFortschritt.Value = 0
-        ANZCNT = 0
         Try
             AnzFelder = MySQLDataset.Tables("oxartextends").Rows.Count
         Catch ex As Exception
             Protokoll.WriteErrorEntry("Ein Fehler ist aufgetreten beim Versuch leere Datensätze zu erkennen: " + ex.Message + vbNewLine + SQLSelect)
             GoTo Abschluss
         End Try
+        pBarFortschritt.Maximum = MySQLDataset.Tables("oxartextends").Rows.Count + 1
+        pBarFortschritt.Minimum = 0
+        pBarFortschritt.Visible = True
+        pBarFortschritt.Value = 0
+        ANZCNT = 0
         If MySQLDataset.Tables("oxartextends").Rows.Count <> 0 Then
             For Each DatRow In MySQLDataset.Tables("oxartextends").Rows
                 ' Only the oxid is written, so the long-text row exists but stays empty.
@@ -682,6 +688,7 @@ Abschluss:
             End If
             ' Applies to both branches, including a single shop whose OXID is "0".
             If Shop = "0" Then MessageBox.Show("Die ZielshopID von 0 kann nicht sein - hier wird abgebrochen.") : Exit Sub
+            CmdUngültigeShopzuweisungArt.Enabled = False
             pBarFortschritt.Maximum = MySQLDataset.Tables("oxarticles2shop").Rows.Count + 1
             pBarFortschritt.Minimum = 0
             pBarFortschritt.Value = 0
@@ -776,6 +783,8 @@ Abschluss:
                     Exit Sub
                 End If
             End If
+            If Shop = "0" Then MessageBox.Show("Die ZielshopID von 0 kann nicht sein - hier wird abgebrochen.") : Exit Sub
+            CmdUngültigeShopzuweisungKat.Enabled = False
             pBarFortschritt.Maximum = MySQLDataset.Tables("oxcategories2shop").Rows.Count + 1
             pBarFortschritt.Minimum = 0
             pBarFortschritt.Value = 0
