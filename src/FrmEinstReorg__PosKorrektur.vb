@@ -80,6 +80,7 @@ Public Class FrmEinstReorg__PosKorrektur
         txtBestellposition.Visible = True
         cmdKorrektur.Visible = True
         cmdKorrektur.Enabled = True
+        cmdAllekorrigieren.Visible = True
         DGVKorrekturen.ShowGridHeader = False
         DGVKorrekturen.ShowInsertRow = False
 
