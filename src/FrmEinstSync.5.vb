@@ -108,6 +108,7 @@ Partial Public Class FrmEinstSync
                 strSQL &= " Where "
                 ' The entered text is escaped because it is embedded in a quoted SQL literal.
                 strSQL &= " oxuser.oxid='" & MySqlHelper.EscapeString(str_VorschaudemoNr) & "'"
+                strSQL &= " GROUP BY `oxuser`.`OXID`"
                 strSQL &= " Limit 1;"
 
                 Call MySQLFillDataset("oxuser", 350, "", strSQL, "")
@@ -201,6 +202,7 @@ Partial Public Class FrmEinstSync
                 ' In this mode the entered value is matched against oxorder.oxuserid, not an order
                 ' id. Limit 1 picks one of that user's orders.
                 strSQL &= " oxorder.oxuserid='" & MySqlHelper.EscapeString(str_VorschaudemoNr) & "'"
+                strSQL &= " GROUP BY `oxorder`.`OXID`"
                 strSQL &= " Limit 1;"
 
                 Call MySQLFillDataset("oxorder", 370, "", strSQL, "")
@@ -733,17 +735,18 @@ jump1:
                     strSQL &= " `oxpayments`.`" & strExp & "` as oxpayments_" & strExp & "," & vbCrLf
                 Next
                 ' Also the last column of the list and written without a comma, so nothing has to
-                ' be trimmed here. Here oxuserpayments is joined by OXUSERID, whereas the query
-                ' without customer account joins it by OXPAYMENTID.
+                ' be trimmed here. As in the query without customer account, oxuserpayments is
+                ' joined by OXPAYMENTID.
                 strSQL &= " MAX(CONVERT(DECODE(`oxuserpayments`.`OXVALUE`, 'YOUR_OXID_CONFIG_KEY') using utf8)) AS `PAYMENTVALUE_RE`" & vbCrLf
                 strSQL &= " FROM"
                 strSQL &= " `oxorder`" & vbCrLf
                 strSQL &= " LEFT OUTER JOIN `oxcountry` `oxcountry_RE` ON (`oxorder`.`oxbillcountryid` = `oxcountry_RE`.`OXID`)" & vbCrLf
                 strSQL &= " LEFT OUTER JOIN `oxcountry` `oxcountry_LI` ON (`oxorder`.`OXDELCOUNTRYID` = `oxcountry_LI`.`OXID`)" & vbCrLf
-                strSQL &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`oxpaymentid` = `oxpayments`.`oxid`)" & vbCrLf
-                strSQL &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXUSERID` = `oxuserpayments`.`OXUSERID`)" & vbCrLf
+                strSQL &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`OXPAYMENTTYPE` = `oxpayments`.`oxid`)" & vbCrLf
+                strSQL &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXPAYMENTID` = `oxuserpayments`.`OXID`)" & vbCrLf
                 strSQL &= " Where "
                 strSQL &= " oxorder.oxid='" & MySqlHelper.EscapeString(str_VorschaudemoNr) & "'"
+                strSQL &= " GROUP BY `oxorder`.`OXID`"
                 strSQL &= " Limit 1;"
 
                 Call MySQLFillDataset("oxorder", 370, "", strSQL, "")
