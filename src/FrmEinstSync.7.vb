@@ -138,6 +138,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= ")"
                     Catch ex As Exception
                         strBPAufrufLAND = ""
+                        bError = True
+                        Protokoll.WriteEntry(ex.Message, 999)
                     End Try
                     If EinstFormName = EinstFormluarAufrufName.ADRESSEDOWNLOADOHNEKK Then
                         ' Replace swaps every occurrence of "oxuser", so the same formula reads
@@ -212,6 +214,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= "," & vbCrLf
                     Catch ex As Exception
                         strBPAufrufLAND = ""
+                        bError = True
+                        Protokoll.WriteEntry(ex.Message, 999)
                     End Try
                     ' Reset so the billing chain closes only its own branches.
                     j = 0
@@ -222,6 +226,7 @@ Partial Public Class FrmEinstSync
                                 Dim strQuery = "Select oxid from oxcountry where oxunnum3=" & IntegerNotDBNull(BPGlobalData_Lae.Fields("LandNr").Value, 0).ToString() & ";"
                                 Dim strCountryOXID As String = MySQLGetStringVALUE(strQuery).Trim()
                                 If strCountryOXID.Length > 0 Then
+                                    If strBPAufrufLAND = "" Then strBPAufrufLAND = "if (oxorder.oxorder_oxbillcountryid<>''," & vbCrLf
                                     j += 1
                                     If BPGlobalData_Lae.Fields("LandNr").Text = "276" Then
                                         strBPAufrufLAND &= "if(oxorder.oxorder_oxbillcountryid='" & strCountryOXID.ToString & "',1," & vbCrLf
@@ -244,6 +249,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= ")"
                     Catch ex As Exception
                         strBPAufrufLAND = ""
+                        bError = True
+                        Protokoll.WriteEntry(ex.Message, 999)
                     End Try
                 Else
                     Try
@@ -273,6 +280,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= "," & vbCrLf
                     Catch ex As Exception
                         strBPAufrufLAND = ""
+                        bError = True
+                        Protokoll.WriteEntry(ex.Message, 999)
                     End Try
                     ' Reset so the billing chain closes only its own branches.
                     j = 0
@@ -301,6 +310,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= ")"
                     Catch ex As Exception
                         strBPAufrufLAND = ""
+                        bError = True
+                        Protokoll.WriteEntry(ex.Message, 999)
                     End Try
                     ' Same formula, read from order fields instead of customer fields.
                     If EinstFormName = EinstFormluarAufrufName.ADRESSEDOWNLOADOHNEKK Then
@@ -338,6 +349,8 @@ Partial Public Class FrmEinstSync
                         BPVersandarten.Next()
                     End While
                 Catch ex As Exception
+                    bError = True
+                    Protokoll.WriteEntry(ex.Message, 999)
                 End Try
                 strBPAufrufLAND &= vbCrLf
                 strBPAufrufLAND &= "Der gesamte Hinweis-Zusatztext darf in der Feldformel natürlich nicht drin stehen und muss wieder entfernt werden - er dient nur als Hilfestellung. Die Funktion muss direkt mit ""IF"" abfangen und mit "")"" aufhören. Jede Klammer, die geöffnet wird muss auch geschlossen werden!"
@@ -364,6 +377,8 @@ Partial Public Class FrmEinstSync
                         strBPAufrufLAND &= ")"
                     Next
                 Catch ex As Exception
+                    bError = True
+                    Protokoll.WriteEntry(ex.Message, 999)
                 End Try
                 TxtFeldzuweisung.Text = strBPAufrufLAND
         End Select
