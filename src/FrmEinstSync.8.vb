@@ -264,7 +264,7 @@ Partial Public Class FrmEinstSync
             End If
         Next
         If DGVFelder.Rows.Count > 0 Then
-            DGVFelder.ScrollToRow(Index)
+            DGVFelder.ScrollToRow(DGVFelder.Rows.Count - 1)
             DGVFelder.CurrentRow = DGVFelder.Rows(DGVFelder.Rows.Count - 1)
             DGVFelder.Refresh()
         End If
