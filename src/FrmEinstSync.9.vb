@@ -99,7 +99,7 @@ Partial Public Class FrmEinstSync
 		FBCommand.Parameters.AddWithValue("@HTML_SCHRIFTART", ChkHTML_Schriftart.Checked.ToString)
 		FBCommand.Parameters.AddWithValue("@INAKTIV", Chkinaktiv.Checked.ToString)
 		FBCommand.Parameters.AddWithValue("@ID", CInt(LblID.Text))
-		If FBExecuteQueryWithParameter(FBCommand).Result = False Then FBCommand.Dispose()
+		If FBExecuteQueryWithParameter(FBCommand).Result = False Then FBCommand.Dispose() : Exit Sub
 		FBCommand.Dispose()
 		Dim RECORD As DataRow
 		' Suche des Datensatzes mit Find
