@@ -282,7 +282,9 @@ Public Class FrmEinstSyncAdresseAllgemein
          TxtAdresse_Upload_Bedingung.Text = EditString
          SetVorschauAdresse()
       Catch ex As Exception
-         ' Do nothing
+         Meldung = ex.Message
+         Protokoll.WriteErrorEntry("CmdLL_FX_Adresse_Click:" & Meldung)
+         MessageBox.Show(Meldung)
       End Try
    End Sub
 
@@ -300,6 +302,11 @@ Public Class FrmEinstSyncAdresseAllgemein
          Exit Sub
       End If
       ' Die LL Formel verwendet, um auf Büro+ bzw. CRM bzw. Internet zuzugreifen, die Identifier <ADRESSEN>, <ADRESSEN_LI_ANSCHRIFT> , <ADRESSEN_LI_ANSCHRIFT_ASP>
+      If ev.ToUpper.Contains("ADRESSEN_ANSCHRIFT") Then
+         LblAdresse_Upload_Bedingung_Vorschau.BackColor = Color.Pink
+         LblAdresse_Upload_Bedingung_Vorschau.Text = "<ADRESSEN_ANSCHRIFT> nicht zugelassen - nur ADRESSEN Variablen!"
+         Exit Sub
+      End If
       If ev.ToUpper.Contains("ADRESSEN_LI_ANSCHRIFT") Then
          LblAdresse_Upload_Bedingung_Vorschau.BackColor = Color.Pink
          LblAdresse_Upload_Bedingung_Vorschau.Text = "<ADRESSEN_LI_ANSCHRIFT> nicht zugelassen - nur ADRESSEN Variablen!"
@@ -625,9 +632,10 @@ Public Class FrmEinstSyncAdresseAllgemein
       BPAnschriften.Indices("AdrNrAnsNr").Select()
       BPAnschriften.SetKey()
       BPAnschriften_AdrNr.AsString = BPAdrNr
-      BPAnschriften_AnsNr.AsInteger = CInt(BPAnsNr)
+      Dim AnsNrGueltig As Boolean = Integer.TryParse(BPAnsNr, Nothing)
+      If AnsNrGueltig Then BPAnschriften_AnsNr.AsInteger = CInt(BPAnsNr)
       AktuelleDemoAnsNr = ""
-      If Not BPAnschriften.GotoKey Then ' Scharf anwenden des Suchstrings
+      If Not AnsNrGueltig OrElse Not BPAnschriften.GotoKey Then ' Scharf anwenden des Suchstrings
          ' Wenn keine Ansnr gefunden wird, dann bitte auf jeden Fall alles disablen.
          LblAdresse_Upload_Bedingung_Vorschau.Text = "<DIE DEMO ANSCHRIFT KANN NICHT GEFUNDEN WERDEN - BITTE GÜLTIGE ANSCHRIFT EINTRAGEN>"
          LblAdresse_Upload_Bedingung_Vorschau.BackColor = Color.LightPink
@@ -816,7 +824,9 @@ Public Class FrmEinstSyncAdresseAllgemein
          txtAnsprechpartner_Upload_Bedingung.Text = EditString
          SetVorschauAnsprechpartner()
       Catch ex As Exception
-         ' Do nothing
+         Meldung = ex.Message
+         Protokoll.WriteErrorEntry("CmdLL_FX_Ansprechpartner_Click:" & Meldung)
+         MessageBox.Show(Meldung)
       End Try
    End Sub
 
