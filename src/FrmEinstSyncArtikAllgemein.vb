@@ -4,11 +4,11 @@ Imports ShopConnectOXID.mdlPureComponentsFB
 
 Public Class FrmEinstSyncArtikAllgemein
     Private Sub FrmEinstSyncArtikelAllgemein_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Runs only without crypto IDs. It points the OXID mapping rows for oxarticles and
+        ' Runs only without a 19-character crypto ID and with a field set. It points the OXID mapping rows for oxarticles and
         ' oxartextends (Feldzuweisung, UsedIdentifiers and Vorgabe) at the chosen field. Example:
         ' "sel5" is stored as 'ARTIKEL.SEL5'. Single quotes are doubled so the text stays inside
         ' the SQL literal.
-        If BooleanNotDBnull(FBGetProgrammParameter("UseIDCrypto", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing), False) = False Then
+        If Not (BooleanNotDBnull(FBGetProgrammParameter("UseIDCrypto", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing), False) = True And Len(StringNOTDBNull(FBGetProgrammParameter("IDCrypto", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "")) = 19) And Trim(txtBPARTSelFeld_WSHOPID.Text) <> "" Then
             ' Feldzuweisung schreiben
 
             Dim Updatestm As String = "Update Feldzuweisungen set " &
@@ -101,7 +101,7 @@ Public Class FrmEinstSyncArtikAllgemein
         ' Combobox mit den Vorbelegungen aus dem BP befüllen.
         If UseIDCrypto = True And Len(Idcrypto) = 19 Then
             ' Crypto mode also needs an IDCrypto exactly 19 characters long. The closing handler
-            ' checks only UseIDCrypto.
+            ' checks the same.
             ComboBPARTSelFeld_WSHOPID.Enabled = False
             lblBPARTSelFeld_WSHOPID.Text = "Selektionsfeld des Artikels, in dem die OXID steht - WIRD NICHT BENÖTIGT, da mit Crypto-ID gearbeitet wird."
             ComboBPARTSelFeld_WSHOPID.Text = "CRYPTOID"
