@@ -144,7 +144,9 @@ Public Class FrmEinstSyncArtikAttribute
 
          SetVorschauAttribut()
       Catch ex As Exception
-
+         Meldung = ex.Message
+         Protokoll.WriteErrorEntry("CmdLL_FX_Referenz_Click:" & Meldung)
+         MessageBox.Show(Meldung)
       End Try
 
    End Sub
@@ -204,11 +206,12 @@ Public Class FrmEinstSyncArtikAttribute
          sIDList = LL19.LL_Get_UsedIdentifierslist(s)
          ' Runs on every change of the formula, so each keystroke updates the stored formula and
          ' its identifier list; quotes are doubled to keep the SQL literal intact.
-         FBExecuteSQLNonQuery("update Feldzuweisungen set Feldzuweisung='" & Replacestr(s, "'", "''") & "', UsedIdentifiers='" & Replacestr(sIDList, "'", "''") & "' where Feldzuweisungen.feldname='artikattributeuebernehmen';", Nothing, "")
+         If Not FBExecuteSQLNonQuery("update Feldzuweisungen set Feldzuweisung='" & Replacestr(s, "'", "''") & "', UsedIdentifiers='" & Replacestr(sIDList, "'", "''") & "' where Feldzuweisungen.feldname='artikattributeuebernehmen';", Nothing, Meldung) Then Throw New Exception(Meldung)
       Catch ex As Exception
-         ' A failed save is only logged; the preview below is still evaluated.
+         ' A failed save is logged and reported; the preview below is still evaluated.
          Meldung = ex.Message
          Protokoll.WriteErrorEntry("SetVorschauAttribut:" & Meldung)
+         MessageBox.Show("Die Formel konnte nicht gespeichert werden: " & Meldung)
       End Try
 
 
