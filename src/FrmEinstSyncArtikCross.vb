@@ -146,7 +146,9 @@ Public Class FrmEinstSyncArtikCross
             txtArtikReferenzUebernehmen.Text = strExpr
             SetVorschauReferenz()
         Catch ex As Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Referenz_Click:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
     End Sub
 
@@ -197,7 +199,7 @@ Public Class FrmEinstSyncArtikCross
 
     ''' <summary>
     ''' Writes the formula and its used identifiers to Feldzuweisungen, then evaluates it against
-    ''' the current LL variables. A failed save is only logged, so the preview still runs.
+    ''' the current LL variables. A failed save is logged and reported, and the preview still runs.
     ''' </summary>
     Sub SetVorschauReferenz()
         Dim Wert As String, UsedIdent As String, SQL, Current As String
@@ -208,10 +210,11 @@ Public Class FrmEinstSyncArtikCross
             ' existing artikreferenzuebernehmen row is updated; none is inserted.
             SQL = "update Feldzuweisungen set Feldzuweisung='" & Replacestr(Wert, "'", "''") & "', UsedIdentifiers='" & Replacestr(UsedIdent, "'", "''") & "' where Feldzuweisungen.feldname='artikreferenzuebernehmen';"
             Current = ""
-            FBExecuteSQLNonQuery(SQL, Nothing, Current)
+            If Not FBExecuteSQLNonQuery(SQL, Nothing, Current) Then Throw New Exception(Current)
         Catch ex As Exception
             Meldung = ex.Message
             Protokoll.WriteErrorEntry("SetVorschauAttribut:" & Meldung)
+            MessageBox.Show("Die Formel konnte nicht gespeichert werden: " & Meldung)
         End Try
 
         Try
