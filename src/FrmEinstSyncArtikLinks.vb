@@ -19,10 +19,10 @@ Public Class FrmEinstSyncArtikLinks
 
 
         '-----------Artikel Links ab Aplha 9565
-        If cmdLL_FX_OXDesclink.Enabled Then
-            ' The six rules are written only while cmdLL_FX_OXDesclink is enabled, and a failed
-            ' demo article lookup disables it. If the last lookup failed, edits made before it are
-            ' lost on closing. Doubling the single quotes keeps the formula text inside the SQL
+        If cmdLL_FX_OXDesclink.Enabled OrElse ComboBPVorschauDemoArtikNr.Style.BackColor = Color.LightPink Then
+            ' The six rules are written while cmdLL_FX_OXDesclink is enabled, and also after a
+            ' failed demo article lookup has disabled it, so edits made before that lookup are
+            ' kept on closing. Doubling the single quotes keeps the formula text inside the SQL
             ' string literal.
             strwert = Replacestr(txtArtikLinkUebernehmen.Text, "'", "''")
             ' Each update has its own Try so one failing statement does not stop the others. The
@@ -206,8 +206,8 @@ Public Class FrmEinstSyncArtikLinks
         Else
             'Kann vermutlich raus, da inzwischen nur noch die Artikelnummer im Parameter steht.
             If InStr(strNr, " -") > 0 Then
-                ' This cuts at the first hyphen, so "4711 - Schraube" gives "4711".
-                strNr = Microsoft.VisualBasic.Left(strNr, InStr(strNr, "-") - 1)
+                ' This cuts at the first " -" separator, so "4711 - Schraube" gives "4711".
+                strNr = Microsoft.VisualBasic.Left(strNr, InStr(strNr, " -") - 1)
                 strNr = Trim(strNr)
             End If
             For intX = 0 To ComboBPVorschauDemoArtikNr.Items.Count - 1
@@ -257,7 +257,9 @@ Public Class FrmEinstSyncArtikLinks
             txtArtikLinkUebernehmen.Text = strRef
             SetVorschau()
         Catch ex As Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Click:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
 
     End Sub
@@ -441,7 +443,9 @@ Public Class FrmEinstSyncArtikLinks
 
             SetVorschau()
         Catch ex As Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Klick:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
     End Sub
 
@@ -469,8 +473,7 @@ Public Class FrmEinstSyncArtikLinks
 
 
         BPARTIKEL_ARTNR.AsString = strArtnr
-        ' On failure every editor and formula button is disabled, which also makes FormClosing
-        ' skip saving the rules.
+        ' On failure every editor and formula button is disabled.
         If Not BPArtikel.GotoKey() Then
             lblVorschauLink.Text = "<DER DEMO ARTIKEL KANN NICHT GEFUNDEN WERDEN - BITTE GÜLTIGE ARTNR EINTRAGEN>"
             Protokoll.WriteErrorEntry("DemoArtikel: *" & strArtnr & "* kann nicht gefunden werden.")
