@@ -85,7 +85,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
                     fs = fs & "PossibleValues,Protokollstufe,History,Invisible,Pricegroup) values ("
                     fs = fs & "'" & r("Feldname").ToString & "',"
                     fs = fs & "'" & r("Feldtyp").ToString & "',"
-                    fs = fs & "'" & r("Feldbeschreibung").ToString & "',"
+                    fs = fs & "'" & r("Feldbeschreibung").ToString.Replace("'", "''") & "',"
                     fs = fs & "'" & r("Quelltabelle").ToString & "',"
                     fs = fs & "'" & r("Zieltabelle").ToString & "',"
                     ' Feldzuweisung and Vorgabe start empty, so a new group gets blank expressions
@@ -107,7 +107,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
                     ' UsedIdentifiers also starts empty; SetVorschau fills it on the next edit of
                     ' that box.
                     fs = fs & "'" & "" & "',"
-                    fs = fs & "'" & r("PossibleValues").ToString & "',"
+                    fs = fs & "'" & r("PossibleValues").ToString.Replace("'", "''") & "',"
                     fs = fs & r("Protokollstufe").ToString & ","
                     fs = fs & "'" & r("History").ToString & "',"
                     fs = fs & r("Invisible").ToString & ","
@@ -322,9 +322,9 @@ Public Class FrmEinstSyncArtikStaffelpreise
 
             End Try
         Else
-            ' Keeps the part before the first hyphen, so "100 - Sample" gives "100".
+            ' Keeps the part before the first " -" separator, so "100 - Sample" gives "100".
             If InStr(Nummer, " -") > 0 Then
-                Nummer = Microsoft.VisualBasic.Left(Nummer, InStr(Nummer, "-") - 1)
+                Nummer = Microsoft.VisualBasic.Left(Nummer, InStr(Nummer, " -") - 1)
                 Nummer = Trim(Nummer)
             End If
 
@@ -385,7 +385,11 @@ Public Class FrmEinstSyncArtikStaffelpreise
         Nummer = StringNOTDBNull(FBGetProgrammParameter("BPVORSCHAUDEMOARTIKNR", FBProgramParameterType.STRING, "APPPARAMETER", Nothing), "").Trim
         ' Setting Text fires TextChanged, which starts the timer that loads this article for the
         ' preview.
-        If Nummer <> "" Then ComboBPVorschauDemoArtikNr.Text = Nummer
+        If Nummer <> "" Then
+            ComboBPVorschauDemoArtikNr.Text = Nummer
+        ElseIf ComboBPVorschauDemoArtikNr.Items.Count > 0 Then
+            ComboBPVorschauDemoArtikNr.SelectedIndex = 0
+        End If
 
         ' Staffelpreise_aktivieren already ran above. If this changes the check state,
         ' CheckedChanged runs it again with the stored value.
@@ -536,7 +540,9 @@ Public Class FrmEinstSyncArtikStaffelpreise
             AktuellesControl.Text = s
             SetVorschau()
         Catch ex As Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Click:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
 
     End Sub
@@ -574,13 +580,14 @@ Public Class FrmEinstSyncArtikStaffelpreise
                 ausdruck = CType(AktuellesControl, TextBox).Text
                 Try
                     zeichenfolge = LL_Get_UsedIdentifierslist(ausdruck)
-                    FBExecuteSQLNonQuery("update Feldzuweisungen set Feldzuweisung='" & Replacestr(ausdruck, "'", "''") _
+                    If Not FBExecuteSQLNonQuery("update Feldzuweisungen set Feldzuweisung='" & Replacestr(ausdruck, "'", "''") _
                                          & "', UsedIdentifiers='" & zeichenfolge _
-                                         & "' where Feldzuweisungen.feldname='" & feldname & "' and pricegroup='" & ComboPriceGroup.Text.Replace("'", "''") & "';", Nothing, "")
+                                         & "' where Feldzuweisungen.feldname='" & feldname & "' and pricegroup='" & ComboPriceGroup.Text.Replace("'", "''") & "';", Nothing, Meldung) Then Throw New Exception(Meldung)
                 Catch ex As Exception
-                    ' A failed save is only logged; the preview below still runs.
+                    ' A failed save is logged and reported; the preview below still runs.
                     Meldung = ex.Message
                     Protokoll.WriteErrorEntry("ArtikStaffelpreise SetVorschau: " & Meldung)
+                    MessageBox.Show("Die Formel konnte nicht gespeichert werden: " & Meldung)
                 End Try
                 Try
                     lblVorschautext.Text = Replacestr(CStr(LL.EvaluateExpression(ausdruck, False)), "¶", vbCrLf)
@@ -913,7 +920,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
         LL_GetVariables_From_BP("MANDANT_UST", "ARTIKEL_STSCHL_MANDANT_UST", False, Nothing, isError, CSProgrammLizenz.ModulGeschwindigkeit)
 
         ComboBPVorschauDemoArtikNr.BackColor = Color.LightGreen
-        cmdLL_FX.Enabled = True
+        cmdLL_FX.Enabled = chkArtikStaffelpreiseuebertragen.Checked
 
         SetVorschau()
     End Sub
@@ -931,6 +938,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
             ' those are handled below.
             If ctl.Name.ToUpper.StartsWith("TXTOXAMOUNT") And ctl.Name.Length = 12 And ctl.Visible Then 'nur von oxamount0-9
                 nummer = Microsoft.VisualBasic.Right(ctl.Name, 1)
+                lblVorschautext.BackColor = Color.LightGreen
                 ctl.Select()
                 ' LightPink is set only when an evaluation fails in PreisGotFocus or SetVorschau.
                 If lblVorschautext.BackColor = Color.LightPink Then
@@ -939,6 +947,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
             End If
             If ctl.Name.ToUpper.StartsWith("TXTOXAMOUNTTO") And ctl.Visible Then 'beinhaltet oxamountto0-9
                 nummer = Microsoft.VisualBasic.Right(ctl.Name, 1)
+                lblVorschautext.BackColor = Color.LightGreen
                 ctl.Select()
                 If lblVorschautext.BackColor = Color.LightPink Then
                     errmeldung &= "bis Menge " & nummer & vbNewLine
@@ -946,6 +955,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
             End If
             If ctl.Name.ToUpper.StartsWith("TXTOXADDABS") And ctl.Visible Then
                 nummer = Microsoft.VisualBasic.Right(ctl.Name, 1)
+                lblVorschautext.BackColor = Color.LightGreen
                 ctl.Select()
                 If lblVorschautext.BackColor = Color.LightPink Then
                     errmeldung &= "Preis " & nummer & vbNewLine
