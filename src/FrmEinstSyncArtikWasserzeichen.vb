@@ -433,8 +433,10 @@ Public Class FrmEinstSyncArtikWasserzeichen
                 ' since fewer than 150 attempts were used.
                 If ex.GetType.ToString = "System.IO.FileNotFoundException" Then Exit While
                 Threading.Thread.Sleep(100)
-                PBOriginal.Image.Dispose()
-                PBOriginal.Image = Nothing
+                If PBOriginal.Image IsNot Nothing Then
+                    PBOriginal.Image.Dispose()
+                    PBOriginal.Image = Nothing
+                End If
                 loeschversuch = loeschversuch + 1
             End Try
 
@@ -521,6 +523,10 @@ Public Class FrmEinstSyncArtikWasserzeichen
         Wasserzeichen.WATERMARK_TEXT = TxtWatermark_Text
         Wasserzeichen.TEXT_POSITION = txtWatermark_Text_Position.Text
 
+        Dim altesErgebnis As Image = PBBild.Image
+        Dim altesOriginal As Image = Wasserzeichen.Originalbild
+        Dim altesLogo As Image = Wasserzeichen.LOGOBILD
+
         Wasserzeichen.Originalbild = CType(PBOriginal.Image.Clone, Bitmap)
 
         If Not IsNothing(PBoxWZB.Image) Then
@@ -552,6 +558,9 @@ Public Class FrmEinstSyncArtikWasserzeichen
         ' The result replaces PBBild.Image on every preview. PBOriginal keeps the unmarked
         ' picture.
         PBBild.Image = WasserzeichenEinbinden()
+        If altesErgebnis IsNot Nothing AndAlso altesErgebnis IsNot PBBild.Image Then altesErgebnis.Dispose()
+        If altesOriginal IsNot Nothing AndAlso altesOriginal IsNot PBBild.Image Then altesOriginal.Dispose()
+        If altesLogo IsNot Nothing AndAlso altesLogo IsNot PBBild.Image Then altesLogo.Dispose()
         TxtWatermark_Text.Font = String2Font(txtWatermark_Text_Font.Text)
         Cursor.Current = Cursors.Default
     End Sub
@@ -586,7 +595,7 @@ Public Class FrmEinstSyncArtikWasserzeichen
             BPMandant.First()
 
             Tempimage = TempOrdner_Artikel & "\" & "LOGO.*"
-            If System.IO.File.Exists(Tempimage) = True Then
+            If Dir(Tempimage) <> "" Then
                 Try
                     Kill(Tempimage)
                 Catch ex As Exception
@@ -629,7 +638,10 @@ Public Class FrmEinstSyncArtikWasserzeichen
                 RemoveWriteProtection(Bild.GET_Bildname_mit_Endung)
                 Dim bitte As System.IO.FileStream
                 bitte = IO.File.Open(Bild.GET_Bildname_mit_Endung, System.IO.FileMode.Open)
-                Dim Logo As Image = Bitmap.FromStream(bitte)
+                Dim Puffer As New IO.MemoryStream
+                bitte.CopyTo(Puffer)
+                Puffer.Position = 0
+                Dim Logo As Image = Bitmap.FromStream(Puffer)
                 bitte.Close()
                 PBoxWZB.Image = Logo
                 Bildherkunft = Bild.GET_Bildname_mit_Endung
@@ -832,6 +844,9 @@ Public Class FrmEinstSyncArtikWasserzeichen
         cmdVorschau.PerformClick()
     End Sub
     Private Sub ChkWZBDarstellen_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkWatermark_use_Graphic.CheckedChanged
+        If chkWatermark_use_Graphic.Checked = True And IsNothing(PBoxWZB.Image) Then
+            Call TxtWatermark_LOGONR_TextChanged(sender, e)
+        End If
         cmdVorschau.PerformClick()
     End Sub
     Private Sub ChkWZBGrayscale_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkWatermark_Graphic_Convert2Grey.CheckedChanged
