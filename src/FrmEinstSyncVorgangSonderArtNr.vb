@@ -115,6 +115,7 @@ Public Class FrmEinstSyncVorgangSonderArtNr
                 Try
                     lblVorschau.Text = Replacestr(LL19.LL.EvaluateExpression((DirectCast(sender, PureComponents.EntrySet.Controls.EditBox)).Text), "¶", vbCrLf)
                 Catch ex As Exception
+                    lblVorschau.Text = ""
                 End Try
             Else
                 lblVorschau.Text = ""
@@ -208,7 +209,9 @@ Public Class FrmEinstSyncVorgangSonderArtNr
             DirectCast(AktuellesControl, PureComponents.EntrySet.Controls.EditBox).Text = vVorschautext
             SetVorschau()
         Catch ex As Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Click:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
     End Sub
 
@@ -267,9 +270,8 @@ Public Class FrmEinstSyncVorgangSonderArtNr
                 SQL = SQL & " `oxpayments`.`" & FeldName & "` as oxpayments_" & FeldName & "," & vbCrLf
             Next
 
-            ' The MAX folds the rows from the join on oxuserpayments, which can match several rows
-            ' per user, into one value. Because this aggregate has no GROUP BY, the query returns
-            ' exactly one row even when no order matches, and its oxorder columns are then NULL.
+            ' The MAX makes this an aggregate; oxuserpayments is joined by the order's OXPAYMENTID.
+            ' The GROUP BY gives one row per order, and no row when no order matches.
             SQL = SQL & " MAX(CONVERT(DECODE(`oxuserpayments`.`OXVALUE`, 'YOUR_PAYMENT_DECODE_KEY') using utf8)) AS `PAYMENTVALUE_RE`" & vbCrLf
 
 
@@ -277,11 +279,11 @@ Public Class FrmEinstSyncVorgangSonderArtNr
             SQL = SQL & " `oxorder`" & vbCrLf
             SQL = SQL & " LEFT OUTER JOIN `oxcountry` `oxcountry_RE` ON (`oxorder`.`oxbillcountryid` = `oxcountry_RE`.`OXID`)" & vbCrLf
             SQL = SQL & " LEFT OUTER JOIN `oxcountry` `oxcountry_LI` ON (`oxorder`.`OXDELCOUNTRYID` = `oxcountry_LI`.`OXID`)" & vbCrLf
-            SQL = SQL & " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`oxpaymentid` = `oxpayments`.`oxid`)" & vbCrLf
-            SQL = SQL & " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXUSERID` = `oxuserpayments`.`OXUSERID`)" & vbCrLf
+            SQL = SQL & " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`OXPAYMENTTYPE` = `oxpayments`.`oxid`)" & vbCrLf
+            SQL = SQL & " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXPAYMENTID` = `oxuserpayments`.`OXID`)" & vbCrLf
 
             SQL = SQL & " Where "
-            SQL = SQL & " oxorder.oxid='" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OrderID) & "';"
+            SQL = SQL & " oxorder.oxid='" & MySql.Data.MySqlClient.MySqlHelper.EscapeString(OrderID) & "' GROUP BY `oxorder`.`OXID`;"
 
             ' Debug Info ausgeben
             If IsIde() = True Then Protokoll.WriteEntry(SQL, 999)
@@ -296,8 +298,6 @@ Public Class FrmEinstSyncVorgangSonderArtNr
             End Try
 
             If (RC >= 1) Then
-                ' A matched row alone does not prove the order exists, so the oxid is read back
-                ' from the row. It comes back empty for the all-NULL row described above.
                 OrderID = StringNOTDBNull(MySQLDataset.Tables("oxorder").Rows(0)("oxorder_oxid"), "")
             Else
                 OrderID = ""
