@@ -193,6 +193,7 @@ Public NotInheritable Class FrmSplashScreen
         LogFileName = LogFileName & " " & Now.ToString & ".txt"
         ' Colons are not allowed in file names, so a time like 13:45:10 becomes 13-45-10.
         LogFileName = Replacestr(LogFileName, ":", "-")
+        LogFileName = Replacestr(LogFileName, "/", "-")
 
         If Not Directory.Exists(CommonAppDataFolder & "\Protokoll") Then
             Directory.CreateDirectory(CommonAppDataFolder & "\Protokoll")
