@@ -36,10 +36,10 @@ Public Class FrmStatistik
             linie2 = "Artikel gesamt: FEHLER" & vbCrLf
         End Try
 
-        strsql = "SELECT  Max(`Anz`) AS `Verkaufsanzahl`, `oxartnum` FROM "
+        strsql = "SELECT  `Anz` AS `Verkaufsanzahl`, `oxartnum` FROM "
         strsql = strsql & " (SELECT count(*) AS `Anz`,`oxorderarticles`.`OXARTNUM` FROM "
         strsql = strsql & " `oxorderarticles` GROUP BY `oxorderarticles`.`OXARTNUM` ORDER BY `anz` DESC"
-        strsql = strsql & " ) as  `a`"
+        strsql = strsql & " ) as  `a` ORDER BY `Anz` DESC LIMIT 1"
 
         Try
             MySQLFillDataset("oxstatistik", 430, "", strsql, "")
