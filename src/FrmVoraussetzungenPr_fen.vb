@@ -14,6 +14,10 @@ Public Class FrmVoraussetzungenPrüfen
     ''' the wait loop polls it.
     ''' </summary>
     Private BGWPrecheck_Status As BGW_Status
+    ''' <summary>
+    ''' True while Cmdprüfen_Click runs with both buttons disabled.
+    ''' </summary>
+    Private PrecheckLaeuft As Boolean
 
 
     ''' <summary>
@@ -21,6 +25,11 @@ Public Class FrmVoraussetzungenPrüfen
     ''' always run.
     ''' </summary>
     Private Sub FrmVoraussetzungenPrüfen_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' A user close is refused while Cmdprüfen_Click is still inside its wait loop.
+        If PrecheckLaeuft AndAlso e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Return
+        End If
         Try
             If Not IsNothing(Einstform) Then
                 Einstform.Close()
@@ -78,8 +87,8 @@ Public Class FrmVoraussetzungenPrüfen
         DataGridViewTextBoxColumn2.SortMode = DataGridViewColumnSortMode.Automatic
         DataGridViewTextBoxColumn2.DefaultCellStyle.WrapMode = DataGridViewTriState.True
 
-        ' The grid is still empty here. The same sort is applied again in RunWorkerCompleted once
-        ' the rows exist.
+        ' The grid is still empty here. RunWorkerCompleted sorts the rows by their Grad (kept in
+        ' each row's Tag) once they exist.
         DGVBPCheck.Sort(DGVBPCheck.Columns("Grad"), System.ComponentModel.ListSortDirection.Descending)
 
         DGVBPCheck.SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -146,6 +155,7 @@ Public Class FrmVoraussetzungenPrüfen
         ' run or a close cannot start from inside the loop.
         cmdprüfen.Enabled = False
         CmdExit.Enabled = False
+        PrecheckLaeuft = True
 
         Refresh()
 
@@ -155,13 +165,24 @@ Public Class FrmVoraussetzungenPrüfen
         PBarFortschritt.Value = 0
         PBarFortschritt.Visible = True
 
+        ' A worker left over from a run that ended early is cancelled and waited for, so that
+        ' two passes never work on the same tables at once.
+        If BGWPrecheck.IsBusy Then
+            BGWPrecheck.CancelAsync()
+            Do While BGWPrecheck.IsBusy
+                Application.DoEvents()
+            Loop
+            ' Its last report may have set the label again.
+            LblFreischaltung.Text = ""
+        End If
+
         'Alles in DGV löschen
         DGVBPCheck.Rows.Clear()
         DGVBPCheck.Refresh()
 
         ' RunWorkerAsync throws on a worker that is still busy, so a new worker is created
         ' instead. Assigning it to the WithEvents field reconnects the Handles clauses of this
-        ' class. The old worker is not stopped and still holds its own sender reference.
+        ' class. The old worker has already been waited for above.
         If BGWPrecheck.IsBusy Then
 
             BGWPrecheck.Dispose()
@@ -191,17 +212,21 @@ Public Class FrmVoraussetzungenPrüfen
             Application.DoEvents()
 
             ' The fourth Abbruch click leaves the loop even if the worker is still running. The
-            ' status is then still LAEUFT, so the code below takes the Else branch, as it would
-            ' after a finished run.
+            ' status is then still LAEUFT and is treated below as an abort.
             If Abbruch_Angefordert_Counter > 3 Then
                 Exit Do
             End If
 
         Loop
 
+        If BGWPrecheck_Status = BGW_Status.LAEUFT Then
+            BGWPrecheck_Status = BGW_Status.ABBRUCH
+        End If
+
         Abbruch_Angefordert_Counter = 0
 
         CmdExit.Enabled = True
+        PrecheckLaeuft = False
 
         cmdprüfen.Enabled = True
         PBarFortschritt.Visible = False
@@ -276,7 +301,7 @@ Public Class FrmVoraussetzungenPrüfen
                         ' built in DGVBPCheck_Initialisieren. Grad 0, 1 and 2 pick the ok, warning
                         ' and stop images. An index outside 0 to 2 throws, and that row is dropped
                         ' without notice.
-                        DGVBPCheck.Rows.Add(ILBPCheck.Images.Item(State.Grad), State.Tabelle, State.DGVStatusmeldung)
+                        DGVBPCheck.Rows(DGVBPCheck.Rows.Add(ILBPCheck.Images.Item(State.Grad), State.Tabelle, State.DGVStatusmeldung)).Tag = State.Grad
                     Catch ex As Exception
                     End Try
 
@@ -2287,9 +2312,9 @@ Public Class FrmVoraussetzungenPrüfen
                     State.Counter = AktuellerProzess
                     worker.ReportProgress(CInt(State.Counter * 100 / MaxPrechecks), State)
 
-                    ' The update clears every row with this field name. Single quotes are doubled
-                    ' for the SQL literal, so O'X becomes O''X.
-                    SQLString = "Update Feldzuweisungen set Feldzuweisung='' where Feldname='" & bpser.Replace("'", "''") & "';"
+                    ' The update clears only rows with this field name whose mapping matches the
+                    ' same pattern. Single quotes are doubled for the SQL literal, so O'X becomes O''X.
+                    SQLString = "Update Feldzuweisungen set Feldzuweisung='' where Feldname='" & bpser.Replace("'", "''") & "' and upper(Feldzuweisung) like '%__RAB" & gruppenpreiszähler.ToString & "%';"
                     FBExecuteSQLNonQuery(SQLString, Nothing, "")
                 End If
             Next
@@ -2306,7 +2331,7 @@ Public Class FrmVoraussetzungenPrüfen
                     Meldung = "Es gibt eine Feldzuweisung für VK Preis Nummer: " & gruppenpreiszähler.ToString & " (" & bpser & ") obwohl es diese Preisgruppe im büro+ nicht gibt." & vbNewLine
                     Meldung &= "Der Fehler wurde automatisch korrigiert - bitte Voraussetzungen prüfen nochmals starten."
 
-                    SQLString = "Update Feldzuweisungen set Feldzuweisung='' where Feldname='" & bpser.Replace("'", "''") & "';"
+                    SQLString = "Update Feldzuweisungen set Feldzuweisung='' where Feldname='" & bpser.Replace("'", "''") & "' and upper(Feldzuweisung) like '%ARTIKEL.VK" & gruppenpreiszähler.ToString & "%';"
                     FBExecuteSQLNonQuery(SQLString, Nothing, "")
                     Protokoll.WriteEntry(SQLString, 999)
 
@@ -2561,6 +2586,7 @@ Public Class FrmVoraussetzungenPrüfen
             Protokoll.WriteEntry("Precheck: Uhrzeit: " & Meldung, 999)
 
             If worker.CancellationPending = True Then
+                ChilkatFTP.Disconnect()
                 e.Cancel = True
                 Exit Sub
             End If
@@ -2625,6 +2651,7 @@ Public Class FrmVoraussetzungenPrüfen
 
 
                 If worker.CancellationPending = True Then
+                    ChilkatFTP.Disconnect()
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -2922,7 +2949,7 @@ Public Class FrmVoraussetzungenPrüfen
             Try
                 ' The sort is wrapped so that a failure here still leaves the status FERTIG and
                 ' lets the wait loop end.
-                DGVBPCheck.Sort(DGVBPCheck.Columns("Grad"), System.ComponentModel.ListSortDirection.Descending)
+                DGVBPCheck.Sort(Comparer(Of DataGridViewRow).Create(Function(Zeile1, Zeile2) CInt(Zeile2.Tag).CompareTo(CInt(Zeile1.Tag))))
             Catch ex As Exception
 
             End Try
