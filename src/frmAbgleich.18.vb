@@ -246,8 +246,8 @@ Partial Public Class FrmAbgleich
 
                     ' This column is always the last one in the select list. Because of it, the
                     ' field list ends correctly even when no formula field matched and every
-                    ' previous line ended in a comma. MAX turns the query into an aggregate, so a
-                    ' user with several oxuserpayments rows still yields a single row.
+                    ' previous line ended in a comma. MAX turns the query into an aggregate that
+                    ' yields a single row.
                     sSql &= " MAX(CONVERT(DECODE(`oxuserpayments`.`OXVALUE`, 'YOUR_SHOP_CONFIG_KEY') using utf8)) AS `PAYMENTVALUE_RE`" + vbNewLine
 
                     ' Gemeinsamer Teil mit JOINs
@@ -255,16 +255,17 @@ Partial Public Class FrmAbgleich
                         " `oxorder`" + vbNewLine +
                         " LEFT OUTER JOIN `oxcountry` `oxcountry_RE` ON (`oxorder`.`oxbillcountryid` = `oxcountry_RE`.`OXID`)" + vbNewLine +
                         " LEFT OUTER JOIN `oxcountry` `oxcountry_LI` ON (`oxorder`.`OXDELCOUNTRYID` = `oxcountry_LI`.`OXID`)" + vbNewLine +
-                        " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`oxpaymentid` = `oxpayments`.`oxid`)" + vbNewLine +
-                        " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXUSERID` = `oxuserpayments`.`OXUSERID`)" + vbNewLine
+                        " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`OXPAYMENTTYPE` = `oxpayments`.`oxid`)" + vbNewLine +
+                        " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXPAYMENTID` = `oxuserpayments`.`OXID`)" + vbNewLine
 
 
                     sSql &= " Where "
 
-                    sSql &= " oxorder.oxid='" + MySqlHelper.EscapeString(orderid) + "';"
+                    sSql &= " oxorder.oxid='" + MySqlHelper.EscapeString(orderid) + "' GROUP BY `oxorder`.`OXID`;"
 
                     If MySQLFillDataset("oxorder", 370, "", sSql, "") = False Then
                         Protokoll.WriteErrorEntry("Es gab einen Fehler beim Versuch alle Werte der Besellung einzulesen: " & vbNewLine & sSql)
+                        GoTo L2
                     End If
 
                     CustomerRow = MySQLDataset.Tables("oxorder").Rows(0)
@@ -724,7 +725,7 @@ Sonderartikelnummer:
 
                 Try
 
-                    ItemCounter = MySQLDataset.Tables("OXSONDERARTNR").Rows.Count
+                    Dim SonderArtAnzahl As Int32 = MySQLDataset.Tables("OXSONDERARTNR").Rows.Count
 
                 Catch ex As Exception
 
