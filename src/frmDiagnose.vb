@@ -60,6 +60,10 @@ Public Class FrmDiagnose
         Dim sqlstring As String = "delete from user_dublette;"
         Dim errormessage As String = ""
         FBExecuteSQLNonQuery(sqlstring, Nothing, errormessage)
+        If Not String.IsNullOrEmpty(errormessage) Then
+            MessageBox.Show(errormessage)
+            Exit Sub
+        End If
 
         ' Only the Shopconnect rows for oxorder.oxuserid are removed; other mappings stay.
         MySQLExecuteSQLNonQuery("Delete from Shopconnect where oxtable='oxorder' and oxreffieldname='oxuserid';", False)
