@@ -73,6 +73,7 @@ Public Class FrmEinstAllgFTP
             End If
             If txtFTPRootfolder.Text.EndsWith("/") = True Or txtFTPRootfolder.Text.EndsWith("\") Then
                 MessageBox.Show("Der Rootfolder darf nicht mit \ oder / enden", "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions), False)
+                Exit Sub
             End If
         End If
 
@@ -316,6 +317,8 @@ Public Class FrmEinstAllgFTP
                     Meldung = Meldung & "Der Vorgang wird abgebrochen." & ChilkatFTP.LastErrorText
                     Protokoll.WriteErrorEntry(Meldung)
                     MessageBox.Show(Meldung)
+                    cmdPHPScriptUpload.Text = "hochladen"
+                    Cursor.Current = Cursors.Default
                     Exit Sub
                 Else
                     ' A successful create call is checked again by listing, and the run stops if
@@ -325,6 +328,8 @@ Public Class FrmEinstAllgFTP
                         Meldung = Meldung & "Der Vorgang wird abgebrochen."
                         Protokoll.WriteErrorEntry(Meldung)
                         MessageBox.Show(Meldung)
+                        cmdPHPScriptUpload.Text = "hochladen"
+                        Cursor.Current = Cursors.Default
                         Exit Sub
                     End If
                 End If
