@@ -60,7 +60,7 @@ Partial Public Class FrmAbgleich
                     .MessageboxTitel = "FEHLER"
                     .Btn = FrmMessageboxTimer.ButtonEnum.CancelButton
                     .Bild = FrmMessageboxTimer.BildEnum.Abbruch
-                    Protokoll.WriteErrorEntry(mdlAllgemein.Meldung & " - automatische Bestätigung: Abbruch")
+                    Protokoll.WriteErrorEntry(Meldung.Meldung & " - automatische Bestätigung: Abbruch")
                     .ShowDialog()
                 End With
                 BGWMessagebox_Is_Visible = False
@@ -254,7 +254,7 @@ Partial Public Class FrmAbgleich
             ChkZeitautomatikDownload.Text = "Zeitautomatik deaktiviert."
             Status_BestellungAbgleich = Abgleich_Status.AUS
             CmdSyncBestellungen.Text = "jetzt abgleichen"
-            Me.CmdSyncUpload.Image = My.Resources.accept
+            Me.CmdSyncBestellungen.Image = My.Resources.accept
 
         Else
             ' With an interval of 0 the box stays checked, but the status is left unchanged and
