@@ -661,6 +661,7 @@ Module mdlFTPBPQueue
             '----------------------------------------------------------
 
             TempFileName = Filename
+            Disk_Filename = ""
 
             '----------------------------------------------------------------
             ' Herausfinden, um welches Bild es sich handelt
@@ -733,14 +734,16 @@ Module mdlFTPBPQueue
                                 ' which the Save below needs because it overwrites the same file.
                                 ' Only article pictures are watermarked.
                                 pB.Image = Image.FromStream(New MemoryStream(My.Computer.FileSystem.ReadAllBytes(Bild_eingelesen.GET_Bildname_mit_Endung)))
+                                Dim OriginalBitmap As Image = pB.Image
                                 Wasserzeichen.Originalbild = CType(pB.Image, Bitmap)
                                 Protokoll.WriteEntryProcedure("Wasserzeichen wurde eingelesen.", 999)
                                 ori_pb = pB
                                 pB.Image = WasserzeichenEinbinden()
+                                Dim WasserzeichenBitmap As Image = pB.Image
                                 Try
                                     ' The watermarked image replaces the extracted file in place.
-                                    ' A png stays PNG; every other extension is written as JPEG,
-                                    ' even when the extension says otherwise.
+                                    ' A png stays PNG, a jpg JPEG; every other file keeps the
+                                    ' format it was read in, so it still matches its extension.
                                     Select Case Bild_eingelesen.GET_Endung.ToLower
                                         Case "jpg"
                                             Protokoll.WriteEntryProcedure("Endung: jpg, Dateiname: " & Bild_eingelesen.GET_Bildname_mit_Endung, 999)
@@ -750,7 +753,7 @@ Module mdlFTPBPQueue
                                             pB.Image.Save(Bild_eingelesen.GET_Bildname_mit_Endung, Imaging.ImageFormat.Png)
                                         Case Else
                                             Protokoll.WriteEntryProcedure("Endung: ???, Dateiname: " & Bild_eingelesen.GET_Bildname_mit_Endung, 999)
-                                            pB.Image.Save(Bild_eingelesen.GET_Bildname_mit_Endung, Imaging.ImageFormat.Jpeg)
+                                            pB.Image.Save(Bild_eingelesen.GET_Bildname_mit_Endung, OriginalBitmap.RawFormat)
                                     End Select
                                     pB.Dispose()
                                 Catch ex As Exception
@@ -760,6 +763,12 @@ Module mdlFTPBPQueue
                                     Catch ex2 As Exception
 
                                     End Try
+                                End Try
+                                Try
+                                    OriginalBitmap.Dispose()
+                                    WasserzeichenBitmap.Dispose()
+                                Catch ex As Exception
+
                                 End Try
                                 If Not IsNothing(ori_pb) Then
                                     Try
@@ -1187,7 +1196,7 @@ Aufloeser:
             ' Dieser Datensatz war erfolgreich - also löschen
             '--------------------------------------
             Try
-                sql = "delete from sync_ftpfiles where filename='" & SQLText(FTPDestPath) & "';"
+                sql = "delete from sync_ftpfiles where filename='" & SQLText(Filepath) & "';"
                 FBExecuteSQLNonQuery(sql, Nothing, "")
             Catch ex As Exception
                 Meldung = "SQL Befehl gescheitert: Fehlermeldung: " & ex.Message & vbNewLine
