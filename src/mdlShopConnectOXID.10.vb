@@ -76,7 +76,7 @@ Partial Module mdlShopConnectOXID
                 Exit Sub
             Else
                 'Zeilenumbrüche normalisieren und anhand dieser den Array füllen
-                ZARef = Replacestr(ZARef, Chr(13), Chr(13) & Chr(10))
+                ZARef = Replacestr(Replacestr(ZARef, Chr(13) & Chr(10), Chr(13)), Chr(13), Chr(13) & Chr(10))
                 ' One row per line. Entries that are blank after trimming are skipped at 86, so
                 ' repeated separators add no rows.
                 ArtikLinks = Split(ZARef, Chr(13) & Chr(10))
@@ -115,10 +115,10 @@ Partial Module mdlShopConnectOXID
                     Catch ex As Exception
                         OXMEDIADESC = ""
                     End Try
-                    ' Quotes are doubled here instead of going through MySqlHelper.EscapeString. A
-                    ' double quote turns into two single quotes, so it is stored as an apostrophe.
+                    ' Single quotes and backslashes are doubled here instead of going through
+                    ' MySqlHelper.EscapeString.
                     OXMEDIADESC = Replacestr(OXMEDIADESC, "'", "''")
-                    OXMEDIADESC = Replacestr(OXMEDIADESC, Chr(34), "''")
+                    OXMEDIADESC = OXMEDIADESC.Replace("\", "\\")
                     SQLCmdLink = SQLCmdLink & "'" & OXMEDIADESC & "',"
                     'hier kommt nun die Formatierung der Beschreibung _1
                     Try
@@ -131,7 +131,7 @@ Partial Module mdlShopConnectOXID
                                 OXMEDIADESC = ""
                             End Try
                             OXMEDIADESC = Replacestr(OXMEDIADESC, "'", "''")
-                            OXMEDIADESC = Replacestr(OXMEDIADESC, Chr(34), "''")
+                            OXMEDIADESC = OXMEDIADESC.Replace("\", "\\")
                         Else
                             OXMEDIADESC = ""
                         End If
@@ -150,7 +150,7 @@ Partial Module mdlShopConnectOXID
                                 OXMEDIADESC = ""
                             End Try
                             OXMEDIADESC = Replacestr(OXMEDIADESC, "'", "''")
-                            OXMEDIADESC = Replacestr(OXMEDIADESC, Chr(34), "''")
+                            OXMEDIADESC = OXMEDIADESC.Replace("\", "\\")
                         Else
                             OXMEDIADESC = ""
                         End If
@@ -169,7 +169,7 @@ Partial Module mdlShopConnectOXID
                                 OXMEDIADESC = ""
                             End Try
                             OXMEDIADESC = Replacestr(OXMEDIADESC, "'", "''")
-                            OXMEDIADESC = Replacestr(OXMEDIADESC, Chr(34), "''")
+                            OXMEDIADESC = OXMEDIADESC.Replace("\", "\\")
                         Else
                             OXMEDIADESC = ""
                         End If
@@ -348,13 +348,17 @@ Partial Module mdlShopConnectOXID
                         Meldung = "Cross Selling: Gravierendes Problem - es soll die Zubehörartikelnummer: " & StringNOTDBNull(BPArtikelZusaetze.Fields("ZartNr").Text, "") & " beim Artikel als Cross Selling hinzugefügt werden - die Nummer existiert aber nicht."
                         Protokoll.WriteErrorEntry(Meldung)
                     Else
-                        CrossOXID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL2, CLng(BPArtikel2.Fields("id").Value), UseIDCrypto, 1)
+                        If BooleanNotDBnull(FBHashGetProgrammParameter("UseIDCrypto", mdlFBDatenbank.FBProgramParameterType.BOOLEAN), False) = True Then
+                            CrossOXID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL2, CLng(BPArtikel2.Fields("id").Value), UseIDCrypto, 1)
+                        Else
+                            CrossOXID = StringNOTDBNull(BPArtikel2.Fields(FBHashGetProgrammParameter("BPARTSelFeld_WSHOPID", mdlFBDatenbank.FBProgramParameterType.STRING).ToString).Text, "").Trim
+                        End If
                         ' An empty generated OXID means no link, and an existing one is then
                         ' removed as well.
                         If CrossOXID = "" Then
                             Protokoll.WriteEntry("Cross Selling: Beim Zubehörartikel: " & StringNOTDBNull(BPArtikelZusaetze.Fields("artnr").Text, "") & " ist keine OXID hinterlegt - das Zubehör kann nicht übernommen werden.", 999)
                         Else
-                            CrossArtOXIDZuZuweisen.Add(CrossOXID)
+                            If CrossArtOXIDZuZuweisen.Contains(CrossOXID) = False Then CrossArtOXIDZuZuweisen.Add(CrossOXID)
                         End If
                     End If
                 Else
@@ -368,8 +372,8 @@ WeitermitnaechstemCross:
         'Nun noch schauen, wo etwas rausgenommen werden muss.
         For Each BPArtOXID_2 In CrossArtOXIDAlt
             If CrossArtOXIDZuZuweisen.Contains(BPArtOXID_2) = True Then
-                ' List.Remove drops only the first match, so an OXID added twice at 319 is still
-                ' inserted once.
+                ' Each OXID is collected only once, so List.Remove takes it out of the insert
+                ' list completely.
                 CrossArtOXIDZuZuweisen.Remove(BPArtOXID_2)
             Else
                 CrossArtOXIDLoeschen.Add(BPArtOXID_2)
