@@ -76,11 +76,11 @@ Partial Module mdlShopConnectOXID
         End If
         Protokoll.WriteEntry(Meldung, ProtokollLevel.Debug_Info)
 
-        AttributeGesamt = Replacestr(AttributeGesamt, "¶", vbCrLf)
-        AttributeGesamt = Replacestr(AttributeGesamt, vbCr, vbCrLf)
+        AttributeGesamt = Replacestr(AttributeGesamt, "¶", vbCr)
+        AttributeGesamt = Replacestr(AttributeGesamt, vbCrLf, vbCr)
 
         ' die nachfolgenden Schritte dienen zur Formatierung der Attribute. Auslesen und ermitteln der Attributpositionen etc.
-        AttrZeilen = Split(AttributeGesamt, vbCrLf)              ' der String wird in ein Array zerlegt
+        AttrZeilen = Split(AttributeGesamt, vbCr)              ' der String wird in ein Array zerlegt
         For LauferZeile = 0 To AttrZeilen.Length - 1
             'jede Zeile durchlaufen
             If (InStr(AttrZeilen(LauferZeile), ":") <> 0) Then
