@@ -146,7 +146,7 @@ Partial Module mdlShopConnectOXID
             'Das ist die erste Bestellung, um die Zahlarten und Vollmachten ableiten zu können
             SQLZeile &= " MIN(`oxorder`.`OXORDERDATE`) as oxorder_OXFIRSTORDERDATE " & vbCrLf
 
-            ' MAX and MIN make this an aggregate query without GROUP BY. All rows produced by the
+            ' MAX and MIN make this an aggregate query grouped by oxuser.OXID. All rows produced by the
             ' joins below therefore fold into a single result row, and the check after the fill
             ' requires exactly one row.
             SQLZeile &= " FROM"
@@ -171,7 +171,8 @@ Partial Module mdlShopConnectOXID
             SQLZeile &= " Where "
             ' Backslashes and single quotes are doubled so the OXID stays inside the MySQL string
             ' literal, where a backslash acts as an escape character.
-            SQLZeile &= " oxuser.oxid='" & Replace(Replace(OXUSERID, "\", "\\"), "'", "''") & "';"
+            SQLZeile &= " oxuser.oxid='" & Replace(Replace(OXUSERID, "\", "\\"), "'", "''") & "'" & vbCrLf
+            SQLZeile &= " GROUP BY `oxuser`.`OXID`;"
 
         Else
             'Abfrage der Liefer / Rechnungsadressen aus der Bestellung: 
@@ -220,7 +221,8 @@ Partial Module mdlShopConnectOXID
 
             'Für die OXID der Kundenadresse:
             SQLZeile &= " Where "
-            SQLZeile &= " oxorder.oxuserid='" & Replace(Replace(OXUSERID, "\", "\\"), "'", "''") & "';"
+            SQLZeile &= " oxorder.oxuserid='" & Replace(Replace(OXUSERID, "\", "\\"), "'", "''") & "'" & vbCrLf
+            SQLZeile &= " GROUP BY `oxorder`.`OXUSERID`;"
 
         End If
 
@@ -798,7 +800,12 @@ NoUpdate_RE:
                         ' loop.
                         If DataRow("Feldname").ToString.ToUpper = "LAND" Then
                             'Speichern: 
-                            FeldwertLand_RE = IntegerNotDBNull(LL.EvaluateExpression(FeldZuweisung, True), 0)
+                            Try
+                                FeldwertLand_RE = IntegerNotDBNull(LL.EvaluateExpression(FeldZuweisung, True), 0)
+                            Catch ex As Exception
+                                Meldung = "Kann das Land nicht auflösen, Feldinhalt: " & FeldZuweisung & vbCrLf & ex.Message
+                                Protokoll.WriteErrorEntry(Meldung)
+                            End Try
                         End If
                     Case "DOUBLE"
                         Try
@@ -1035,7 +1042,11 @@ NoUpdate_Ansprechpartner_RE:
 
                 BPAnschriften_AnsNr.Value = BPANSNR_LI
 
-                BPAnschriften.GotoKey()
+                If BPAnschriften.GotoKey() = False Then
+                    Meldung = "Lieferanschrift: Die Anschrift: " & BPANSNR_LI.ToString & " zur Adressnummer: " & BPADRNR & " sollte es eigentlich geben - wird aber nicht gefunden."
+                    Protokoll.WriteErrorEntry(Meldung)
+                    Return "-1"
+                End If
 
                 Meldung = "Lieferanprechpartner: Die OXID wurde beim Ansprechpartner gefunden - die Adresse wird nur verändert:" & BPADRNR & " - " & BPANSNR_LI.ToString & " - " & BPASPNR_LI.ToString
                 Protokoll.WriteEntryProcedure(Meldung, 999)
@@ -1095,7 +1106,12 @@ NoUpdate_Ansprechpartner_RE:
 
                         If DataRow("Feldname").ToString.ToUpper = "LAND" Then
                             'Speichern: 
-                            FeldwertLand_LI = IntegerNotDBNull(LL.EvaluateExpression(FeldZuweisung, True), 0)
+                            Try
+                                FeldwertLand_LI = IntegerNotDBNull(LL.EvaluateExpression(FeldZuweisung, True), 0)
+                            Catch ex As Exception
+                                Meldung = "Kann das Land nicht auflösen, Feldinhalt: " & FeldZuweisung & vbCrLf & ex.Message
+                                Protokoll.WriteErrorEntry(Meldung)
+                            End Try
                         End If
                     Case "DOUBLE"
                         Try
