@@ -17,6 +17,8 @@ Partial Module mdlShopConnectOXID
     ''' </summary>
     Sub Shopcache_leeren(Optional Silent As Boolean = False)
 
+        If BGWShopcache_Leeren IsNot Nothing AndAlso BGWShopcache_Leeren.IsBusy Then Exit Sub
+
         BGWShopcache_Leeren = New BackgroundWorker
         BGWShopcache_Leeren.WorkerReportsProgress = True
         BGWShopcache_Leeren.WorkerSupportsCancellation = False
@@ -163,7 +165,7 @@ Partial Module mdlShopConnectOXID
 
     Private Sub BGWShopcache_Leeren_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BGWShopcache_Leeren.RunWorkerCompleted
 
-        Select Case CInt(e.Result)
+        Select Case If(e.Error Is Nothing, CInt(e.Result), 0)
 
             Case 99
                 Protokoll.WriteEntry("Shopcache wurde geleert (Silent)", 999)
