@@ -62,12 +62,12 @@ Partial Module mdlShopConnectOXID
         couSQLStmt &= " `oxorder`" & vbCrLf
         couSQLStmt &= " LEFT OUTER JOIN `oxcountry` `oxcountry_RE` ON (`oxorder`.`oxbillcountryid` = `oxcountry_RE`.`OXID`)" & vbCrLf
         couSQLStmt &= " LEFT OUTER JOIN `oxcountry` `oxcountry_LI` ON (`oxorder`.`OXDELCOUNTRYID` = `oxcountry_LI`.`OXID`)" & vbCrLf
-        couSQLStmt &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`oxpaymentid` = `oxpayments`.`oxid`)" & vbCrLf
-        couSQLStmt &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXUSERID` = `oxuserpayments`.`OXUSERID`)" & vbCrLf
+        couSQLStmt &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`OXPAYMENTTYPE` = `oxpayments`.`oxid`)" & vbCrLf
+        couSQLStmt &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXPAYMENTID` = `oxuserpayments`.`OXID`)" & vbCrLf
         couSQLStmt &= " Where "
         ' A Nothing order id becomes an empty string before escaping, so the query still runs and
         ' simply matches no order.
-        SQLStmt = couSQLStmt & " oxorder.oxid='" & MySqlHelper.EscapeString(If(OxOrderID, "")) & "';"
+        SQLStmt = couSQLStmt & " oxorder.oxid='" & MySqlHelper.EscapeString(If(OxOrderID, "")) & "' GROUP BY `oxorder`.`OXID`;"
         If IsIde() Then
             Protokoll.WriteEntryProcedure(SQLStmt, 999)
         End If
@@ -315,11 +315,18 @@ Partial Module mdlShopConnectOXID
                     End Try
 
                     ' The country values are kept for the update after Post. 0 means no country.
-                    If zeile.Item("Feldname").ToString.ToUpper = "RELAND" Then _
-                        reland = IntegerNotDBNull(LL19.LL.EvaluateExpression(formel, True), 0)
+                    Try
+                        If zeile.Item("Feldname").ToString.ToUpper = "RELAND" Then _
+                            reland = IntegerNotDBNull(LL19.LL.EvaluateExpression(formel, True), 0)
 
-                    If zeile.Item("Feldname").ToString.ToUpper = "LILAND" Then _
-                        liland = IntegerNotDBNull(LL19.LL.EvaluateExpression(formel, True), 0)
+                        If zeile.Item("Feldname").ToString.ToUpper = "LILAND" Then _
+                            liland = IntegerNotDBNull(LL19.LL.EvaluateExpression(formel, True), 0)
+                    Catch ex As Exception
+                        Meldung = "(" & zeile.Item("Feldname").ToString & ")(LAND): " & vbCrLf & ex.Message &
+                                  vbCrLf & "Kann die Formel: " & zeile.Item("Feldzuweisung").ToString &
+                                  " nicht auswerten!"
+                        Protokoll.WriteErrorEntry(Meldung)
+                    End Try
 
                 Case "DOUBLE"
                     Try
@@ -366,17 +373,24 @@ Partial Module mdlShopConnectOXID
             ' ------------------------------------------------
 
 
-            If zeile.Item("Feldname").ToString.ToUpper = "REASPVNA" Then _
-                ReAspVna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
+            Try
+                If zeile.Item("Feldname").ToString.ToUpper = "REASPVNA" Then _
+                    ReAspVna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
 
-            If zeile.Item("Feldname").ToString.ToUpper = "REASPNNA" Then _
-                ReAspNna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
+                If zeile.Item("Feldname").ToString.ToUpper = "REASPNNA" Then _
+                    ReAspNna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
 
-            If zeile.Item("Feldname").ToString.ToUpper = "LIASPVNA" Then _
-                LiAspVna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
+                If zeile.Item("Feldname").ToString.ToUpper = "LIASPVNA" Then _
+                    LiAspVna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
 
-            If zeile.Item("Feldname").ToString.ToUpper = "LIASPNNA" Then _
-                LiAspNna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
+                If zeile.Item("Feldname").ToString.ToUpper = "LIASPNNA" Then _
+                    LiAspNna = StringNOTDBNull(LL19.LL.EvaluateExpression(formel, True), "")
+            Catch ex As Exception
+                Meldung = "(" & zeile.Item("Feldname").ToString & ")(ANSPRECHPARTNER): " & vbCrLf & ex.Message &
+                          vbCrLf & "Kann die Formel: " & zeile.Item("Feldzuweisung").ToString &
+                          " nicht auswerten!"
+                Protokoll.WriteErrorEntry(Meldung)
+            End Try
 
         Next
 
