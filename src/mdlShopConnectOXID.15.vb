@@ -316,7 +316,7 @@ Partial Module mdlShopConnectOXID
             ' The reset keeps the previous row's price from carrying over when no price formula
             ' exists.
             preis = 0
-            If formel_vpos_preis <> "" Then
+            If formel_vpos_preis.Trim <> "" Then
                 Try
                     preis = CDbl(LL.EvaluateExpression(formel_vpos_preis, True))
                 Catch ex As Exception
@@ -350,6 +350,7 @@ Partial Module mdlShopConnectOXID
                 BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Edit()
             Catch ex As Exception
                 BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Cancel()
+                BPSpecialObjectVorgangAnlegen.Cancel()
                 Meldung = "Die gerade angelegte Position kann nicht editiert werden. " & ex.Message
                 Protokoll.WriteErrorEntry("BPVorgangPos_Anlegen:" & Meldung)
                 Continue For
@@ -421,7 +422,7 @@ Partial Module mdlShopConnectOXID
             BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Fields(BPScoWshopIDSELFELD).Text = "SCO:" & BestellpositionsID
 
             'Hier den Preis setzen, wenn eine Preisformel hinterlegt ist.
-            If formel_vpos_preis <> "" Then
+            If formel_vpos_preis.Trim <> "" Then
                 ' The price is written after the mapping loop, so no mapping row can overwrite it
                 ' afterwards. When no price formula exists, this block is skipped and the price
                 ' stored with the article stays.
@@ -441,6 +442,7 @@ Partial Module mdlShopConnectOXID
                 BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Post()
             Catch ex As Exception
                 BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Cancel()
+                BPSpecialObjectVorgangAnlegen.Cancel()
                 Protokoll.WriteErrorEntry("BPVorgangAnlegen: Abbruch wegen (Post Vorgangposition): " & ex.Message)
                 Continue For
             End Try
