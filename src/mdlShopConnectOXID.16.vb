@@ -41,14 +41,14 @@ Partial Module mdlShopConnectOXID
         Sql &= " `oxorder`" & vbNewLine
         Sql &= " LEFT OUTER JOIN `oxcountry` `oxcountry_RE` ON (`oxorder`.`oxbillcountryid` = `oxcountry_RE`.`OXID`)" & vbNewLine
         Sql &= " LEFT OUTER JOIN `oxcountry` `oxcountry_LI` ON (`oxorder`.`OXDELCOUNTRYID` = `oxcountry_LI`.`OXID`)" & vbNewLine
-        Sql &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`oxpaymentid` = `oxpayments`.`oxid`)" & vbNewLine
-        Sql &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXUSERID` = `oxuserpayments`.`OXUSERID`)" & vbNewLine
+        Sql &= " LEFT OUTER JOIN `oxpayments` ON (`oxorder`.`OXPAYMENTTYPE` = `oxpayments`.`oxid`)" & vbNewLine
+        Sql &= " LEFT OUTER JOIN `oxuserpayments` ON (`oxorder`.`OXPAYMENTID` = `oxuserpayments`.`OXID`)" & vbNewLine
 
         Sql &= " Where "
 
         ' Backslashes are doubled before quotes so the quote doubling is not escaped again; a
         ' Nothing order ID becomes an empty string.
-        Sql &= " oxorder.oxid='" & If(OxOrderID, "").Replace("\", "\\").Replace("'", "''") & "';"
+        Sql &= " oxorder.oxid='" & If(OxOrderID, "").Replace("\", "\\").Replace("'", "''") & "' GROUP BY `oxorder`.`OXID`;"
 
         If IsIde() Then
             Protokoll.WriteEntryProcedure(Sql, 999)
@@ -168,6 +168,7 @@ Partial Module mdlShopConnectOXID
             BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Edit()
         Catch ex As Exception
             BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Cancel()
+            BPSpecialObjectVorgangAnlegen.Cancel()
             Meldung = "Die gerade angelegte Position kann nicht editiert werden. (Preis setzen) " & ex.Message
             Protokoll.WriteErrorEntry("BPSonderArtNr_Anlegen:" & Meldung)
             Return "-1"
@@ -197,6 +198,7 @@ Partial Module mdlShopConnectOXID
             BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Post()
         Catch ex As Exception
             BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Cancel()
+            BPSpecialObjectVorgangAnlegen.Cancel()
             Protokoll.WriteErrorEntry("BGWBestellungVorgangEinzel: Abbruch wegen: " & ex.Message)
             Return "-1"
         End Try
