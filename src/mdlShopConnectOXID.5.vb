@@ -275,8 +275,9 @@ Partial Module mdlShopConnectOXID
 
                 End If
             Next
-            ' The form is only hidden. Each table gets a new progress form.
+            ' The form is hidden and disposed. Each table gets a new progress form.
             frmFortschritt.Visible = False
+            frmFortschritt.Dispose()
 
         Next
 
