@@ -365,6 +365,7 @@ Weiter:
         Next
 
         Protokoll.WriteEntry("Alle Kategoriebäume wurden aufgebaut.", 999)
+        Return True
 
     End Function
 
