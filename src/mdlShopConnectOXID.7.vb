@@ -152,11 +152,13 @@ Partial Module mdlShopConnectOXID
 
 
                 ''''Wasserzeichen nur bei IMAGES ausprobieren
-                Original.Image = Image.FromStream(New MemoryStream(My.Computer.FileSystem.ReadAllBytes(Bild_in_Struktur.GET_Bildname_mit_Endung)))
+                Dim imgOriginal As Image = Image.FromStream(New MemoryStream(My.Computer.FileSystem.ReadAllBytes(Bild_in_Struktur.GET_Bildname_mit_Endung)))
+                Original.Image = imgOriginal
                 Wasserzeichen.Originalbild = Original.Image
                 Protokoll.WriteEntryProcedure("Wasserzeichen wurde eingelesen.", 999)
                 Thumbnail = Original
-                Original.Image = WasserzeichenEinbinden() 'Hier wird Bitmap zurückgegeben
+                Dim imgWasserzeichen As Image = WasserzeichenEinbinden() 'Hier wird Bitmap zurückgegeben
+                Original.Image = imgWasserzeichen
 
 
                 Try
@@ -169,13 +171,15 @@ Partial Module mdlShopConnectOXID
                             Original.Image.Save(Bild_in_Struktur.GET_Bildname_mit_Endung, Imaging.ImageFormat.Png)
                         Case Else
                             Protokoll.WriteEntryProcedure("Endung: ???, Dateiname: " & Bild_in_Struktur.GET_Bildname_mit_Endung, 999)
-                            Original.Image.Save(Bild_in_Struktur.GET_Bildname_mit_Endung, Imaging.ImageFormat.Jpeg)
+                            Original.Image.Save(Bild_in_Struktur.GET_Bildname_mit_Endung, imgOriginal.RawFormat)
                     End Select
                     Original.Dispose()
                 Catch ex As Exception
                     Protokoll.WriteErrorEntry("Wasserzeichenproblem:" & ex.Message)
                     Try : Original.Dispose() : Catch ex2 As Exception : End Try
                 End Try
+                imgWasserzeichen.Dispose()
+                imgOriginal.Dispose()
                 If Not IsNothing(Thumbnail) Then Thumbnail.Dispose()
                 If IsNothing(Original) Then GoTo einfachesBild
                 Original.Dispose()
