@@ -126,6 +126,7 @@ Partial Module mdlShopConnectOXID
                                 mdlAllgemein.Meldung = "Ein Fehler ist aufgetreten beim Versuch die DokumentURL herauszufinden." & ex.Message
                                 mdlAllgemein.Protokoll.WriteErrorEntry("ArtikDokumenteUebertragen:" & mdlAllgemein.Meldung)
                                 ArtikelDokumentExportieren = False
+                                ArtikDokumentNAZuweisung = ""
                             End Try
                         Else
                             ArtikDokumentNAZuweisung = ""
@@ -291,8 +292,8 @@ Partial Module mdlShopConnectOXID
                             End Try
                             ' The description is escaped after the fallback, so a name used as the
                             ' fallback is escaped as well.
+                            MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "\", "\\")
                             MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "'", "''")
-                            MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, """", "''")
                             InsertDokumentSQL = InsertDokumentSQL & "'" & MeldungsZuweisung & "',"
 
                             Try
@@ -304,8 +305,8 @@ Partial Module mdlShopConnectOXID
                                         mdlAllgemein.Protokoll.WriteErrorEntry("ArtikDokumenteUebertragen:" & mdlAllgemein.Meldung)
                                         MeldungsZuweisung = ""
                                     End Try
+                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "\", "\\")
                                     MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "'", "''")
-                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, """", "''")
                                 Else
                                     MeldungsZuweisung = ""
                                 End If
@@ -323,8 +324,8 @@ Partial Module mdlShopConnectOXID
                                         mdlAllgemein.Protokoll.WriteErrorEntry("ArtikDokumenteUebertragen:" & mdlAllgemein.Meldung)
                                         MeldungsZuweisung = ""
                                     End Try
+                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "\", "\\")
                                     MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "'", "''")
-                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, """", "''")
                                 Else
                                     MeldungsZuweisung = ""
                                 End If
@@ -342,8 +343,8 @@ Partial Module mdlShopConnectOXID
                                         mdlAllgemein.Protokoll.WriteErrorEntry("ArtikDokumenteUebertragen:" & mdlAllgemein.Meldung)
                                         MeldungsZuweisung = ""
                                     End Try
+                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "\", "\\")
                                     MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, "'", "''")
-                                    MeldungsZuweisung = mdlAllgemein.Replacestr(MeldungsZuweisung, """", "''")
                                 Else
                                     MeldungsZuweisung = ""
                                 End If
