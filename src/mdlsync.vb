@@ -508,11 +508,16 @@ Module mdlSync
                                 If Not BPArtikel.GotoKey Then
                                     GoTo lbl_naechster_satz
                                 End If
-                                ' ArtID is always produced by GenerateIDfromBPID from the numeric
-                                ' büro+ ID, whether UseIDCrypto is set or not. It is cached per
+                                ' With UseIDCrypto, ArtID is produced by GenerateIDfromBPID from the
+                                ' numeric büro+ ID; otherwise it is read from the shop-ID field, as in
+                                ' the article pass. It is cached per
                                 ' article number in hte_ArtID_AdrID, so each article is looked up
                                 ' only once per run.
-                                ArtID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL, LongNotDBNull(BPArtikel.Fields.Item("ID").Value, 0), IDCrypto)
+                                If UseIDCrypto Then
+                                    ArtID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL, LongNotDBNull(BPArtikel.Fields.Item("ID").Value, 0), IDCrypto)
+                                Else
+                                    ArtID = StringNOTDBNull(BPArtikel.Fields.Item(ArtID_Feldname).Text, "")
+                                End If
                                 hte_ArtID_AdrID.Add(ArtNr, ArtID)
                             End If
 
@@ -722,6 +727,8 @@ lbl_naechster_satz:
                         BGWOXIDSynceinlesen.ReportProgress(((Satzzähler * 100) / AnzSätze), BGWrueckmeldung)
                     End If
                     If BGWOXIDSynceinlesen.CancellationPending Then
+                        MySQLZeilenReader.Close()
+                        Mysqlcommand.Dispose()
                         e.Cancel = True
                         Exit Sub
                     End If
@@ -794,6 +801,8 @@ lbl_naechster_satz:
                     BGWrueckmeldung.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
                     BGWOXIDSynceinlesen.ReportProgress(((Satzzähler * 100) / AnzSätze), BGWrueckmeldung)
                     If BGWOXIDSynceinlesen.CancellationPending Then
+                        MySQLZeilenReader.Close()
+                        MySqlCom.Dispose()
                         e.Cancel = True
                         Exit Sub
                     End If
@@ -862,6 +871,8 @@ lbl_naechster_satz:
                     BGWrueckmeldung.Art = BGWProgressArt.FORTSCHRITTSANZEIGE
                     BGWOXIDSynceinlesen.ReportProgress(((Satzzähler * 100) / AnzSätze), BGWrueckmeldung)
                     If BGWOXIDSynceinlesen.CancellationPending Then
+                        MySQLZeilenReader.Close()
+                        MySqlCom.Dispose()
                         e.Cancel = True
                         Exit Sub
                     End If
@@ -973,6 +984,8 @@ lbl_naechster_satz:
                         BGWOXIDSynceinlesen.ReportProgress(((Satzzähler * 100) / AnzSätze), BGWrueckmeldung)
                     End If
                     If BGWOXIDSynceinlesen.CancellationPending Then
+                        MySQLZeilenReader.Close()
+                        MysqlCommand.Dispose()
                         e.Cancel = True
                         Exit Sub
                     End If
@@ -1283,6 +1296,7 @@ lbl_neue_gemeldet:
                 FB_EXECUTE = False
             Catch ex As Exception
                 FB_EXECUTE = False
+                fbdatareader = Nothing
             End Try
             If Not IsNothing(fbdatareader) Then
                 SQL = "Update  " & TVG.BPTabellenname & " set " & TVG.BPTabellenname & ".Change = 'C' where "
@@ -1365,6 +1379,7 @@ lbl_shopvergleich:
                 FB_EXECUTE = False
             Catch ex As Exception
                 FB_EXECUTE = False
+                fbdatareader = Nothing
             End Try
             SQL = "Update " & TVG.OXIDTabellenname & " set Change = 'D' where  "
             SQLKopf = SQL
@@ -1428,6 +1443,7 @@ lbl_loeschen:
             FB_EXECUTE = False
         Catch ex As Exception
             FB_EXECUTE = False
+            fbdatareader = Nothing
         End Try
         SQL = "Update  " & TVG.OXIDTabellenname & " set Change = 'D' where  "
         SQLKopf = SQL
