@@ -99,7 +99,7 @@ Partial Public Class FrmAbgleich
                 BGWUP_Hersteller_Status = BGW_Status.FERTIG
             Else
                 mdlAllgemein.Meldung = "Ein Fehler ist bei UP_Hersteller aufgetreten. Bitte wiederholen Sie den Vorgang mit PROTOKOLL und mailen das Protokoll zur Überprüfung an Allerex."
-                mdlLL_Felder.Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, "Alle Hersteller abgeglichen.", Meldungsfarbe.rot)
+                mdlLL_Felder.Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, mdlAllgemein.Meldung, Meldungsfarbe.rot)
                 System.Windows.Forms.MessageBox.Show(mdlAllgemein.Meldung, "FEHLER", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 BGWUP_Hersteller_Status = BGW_Status.ABBRUCH
             End If
