@@ -33,13 +33,13 @@ Partial Class FrmEinstAllgMySQL
             ChkOXIDAutoConnectOnOpenSettings.Enabled = True
             Protokoll.WriteEntry("Die Tabelle 'shopconnect' in der OXID Datenbank wurde geprüft.", 999)
         Else
-            TxtSCODBTabelleTest.Text = "Fehler beim Prüfen / Anlegen der Tabelle 'shopconnect' --> Protokoll!"
-            TxtSCODBTabelleTest.BackColor = System.Drawing.Color.LightPink
-            Cmd4_SCODBTabelleTest.BackColor = System.Drawing.Color.LightPink
             ' A failed step ends the auto-connect chain, like the steps before.
             If ChkOXIDAutoConnectOnOpenSettings.Checked Then
                 ChkOXIDAutoConnectOnOpenSettings.Checked = False
             End If
+            TxtSCODBTabelleTest.Text = "Fehler beim Prüfen / Anlegen der Tabelle 'shopconnect' --> Protokoll!"
+            TxtSCODBTabelleTest.BackColor = System.Drawing.Color.LightPink
+            Cmd4_SCODBTabelleTest.BackColor = System.Drawing.Color.LightPink
         End If
 
         ' The settings window shows the state of the shop database and opens its navigator only
