@@ -1,10 +1,9 @@
 Public Class FrmEinstSyncArtikDokumente
 
     ''' <summary>
-    ''' Settings are always saved, but the six formulas are written back only while cmdLL_FX_OXDesc
-    ''' is enabled. That is true only after ComboOXVorschauDemoNr_Textchange found the demo article
-    ''' and at least one of its documents, so closing without a working preview discards formula
-    ''' edits.
+    ''' Settings are always saved. The six formulas are written back while cmdLL_FX_OXDesc is
+    ''' enabled, and also after a failed demo lookup has disabled it and turned the combo LightPink,
+    ''' so edits made before that lookup are kept.
     ''' </summary>
     Private Sub FrmEinstSyncArtikDokumente_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
@@ -16,7 +15,7 @@ Public Class FrmEinstSyncArtikDokumente
         Call FBSetProgrammParameter("BPVORSCHAUDEMOARTIKNR", FBProgramParameterType.STRING, ComboBPVorschauDemoArtikNr.Text, "APPPARAMETER", Nothing)
         Call FBSetProgrammParameter("NoSyncDocuments", FBProgramParameterType.BOOLEAN, chkNoSyncDocuments.Checked, "APPPARAMETER", Nothing)
 
-        If cmdLL_FX_OXDesc.Enabled = True Then
+        If cmdLL_FX_OXDesc.Enabled = True OrElse ComboBPVorschauDemoArtikNr.BackColor = Color.LightPink Then
 
             ' Single quotes are doubled because the formula is embedded in a SQL string literal,
             ' e.g. DOKUMENTE.Na = 'x' becomes DOKUMENTE.Na = ''x''.
@@ -222,10 +221,10 @@ Public Class FrmEinstSyncArtikDokumente
             End Try
         Else
             ' The saved value is the full combo text, e.g. "4711 - Schraube". Everything before
-            ' the first "-" is kept, giving "4711", and matched against the items' "4711 -"
+            ' the first " -" is kept, giving "4711", and matched against the items' "4711 -"
             ' prefix.
             If InStr(strComboBPVorschauDemoArtikNr, " -") > 0 Then
-                strComboBPVorschauDemoArtikNr = Strings.Left(strComboBPVorschauDemoArtikNr, InStr(strComboBPVorschauDemoArtikNr, "-") - 1)
+                strComboBPVorschauDemoArtikNr = Strings.Left(strComboBPVorschauDemoArtikNr, InStr(strComboBPVorschauDemoArtikNr, " -") - 1)
                 strComboBPVorschauDemoArtikNr = Trim(strComboBPVorschauDemoArtikNr)
             End If
             i = 0
@@ -287,13 +286,15 @@ Public Class FrmEinstSyncArtikDokumente
         LL.Fields.Clear()
         ret = False
         Try
-            ' If the dialog throws, the exception is swallowed and the text box keeps its old
+            ' If the dialog throws, the error is logged and shown and the text box keeps its old
             ' content.
             LL.Core.LlDlgEditLine(Me.Handle, strText, dbg, Beschreibung, ret)
             txtArtikDokumentUebernehmen.Text = strText
             Call SetVorschau()
         Catch ex As System.Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Click:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
     End Sub
 
@@ -516,7 +517,9 @@ Public Class FrmEinstSyncArtikDokumente
             Call SetVorschau()
 
         Catch ex As System.Exception
-
+            Meldung = ex.Message
+            Protokoll.WriteErrorEntry("CmdLL_FX_Klick:" & Meldung)
+            MessageBox.Show(Meldung)
         End Try
 
     End Sub
