@@ -541,6 +541,10 @@ Public Class AbgleichTests
             BPArtikel.Fields("Ref").AsString = "MUEHLEN"
             BPArtikel.Post()
         Next
+        ' KM-210's long description with a backslash.
+        BPArtikel.Edit()
+        BPArtikel.Fields("LBez").AsString = "Mahlgrad fein\grob"
+        BPArtikel.Post()
         For Each Zusatz As String() In {New String() {"FH-4", "KM-210", "Zubehör"}, New String() {"KM-210", "KM-200", "Cross-Selling"}}
             BPArtikelZusaetze.Append()
             BPArtikelZusaetze.Fields("ArtNr").AsString = Zusatz(0)
@@ -570,6 +574,8 @@ Public Class AbgleichTests
                      Staffelpreise.Close()
                  End Sub, Staffelpreise)
         Staffelpreise.Dispose()
+        ' Two attribute lines, the second with its position.
+        AbgleichUmgebung.Formel("oxobject2attribute", "artikattributeuebernehmen", """ABGL-Farbe:"" + ARTIKEL.Suchbeg + ""¶@2-ABGL-Gruppe:Kaffee""")
         AbgleichUmgebung.HashFeldzuweisungen_leeren()
 
         Abgleich_oeffnen()
@@ -593,6 +599,7 @@ Public Class AbgleichTests
         Assert.Equal("Kaffeemühle KM-200|89.9|4006381333931", CStr(MariaDB_Wert("select concat(OXTITLE,'|',OXPRICE,'|',OXEAN) from oxarticles where OXID=@P0", KM200)))
         Assert.Equal(0L, MariaDB_Anzahl("select count(*) from oxarticles where OXARTNUM='ER-01'"))
         Assert.Equal("Elektrische Kaffeemühle mit Kegelmahlwerk.", CStr(MariaDB_Wert("select OXLONGDESC from oxartextends where OXID=@P0", KM200)))
+        Assert.Equal("Mahlgrad fein\grob", CStr(MariaDB_Wert("select OXLONGDESC from oxartextends where OXID=@P0", KM210)))
         Assert.Equal(1L, MariaDB_Anzahl("select count(*) from oxobject2category where OXOBJECTID=@P0", KM200))
         ' The picture went up directly by FTP.
         Assert.Equal("km-200.png", CStr(MariaDB_Wert("select OXPIC1 from oxarticles where OXID=@P0", KM200)))
@@ -600,6 +607,7 @@ Public Class AbgleichTests
         ' Tiered price, attribute, cross-selling, accessory, document and link.
         Assert.Equal("1|9|89.9 10|49|84.9 50|99999999|79.9", CStr(MariaDB_Wert("select group_concat(concat(OXAMOUNT,'|',OXAMOUNTTO,'|',OXADDABS) order by OXAMOUNT separator ' ') from oxprice2article where OXARTID=@P0", KM200)))
         Assert.Equal("KAFFEEMUEHLE", CStr(MariaDB_Wert("select o.OXVALUE from oxobject2attribute o join oxattribute a on a.OXID=o.OXATTRID where a.OXTITLE='ABGL-Farbe' and o.OXOBJECTID=@P0", KM200)))
+        Assert.Equal("Kaffee|2", CStr(MariaDB_Wert("select concat(o.OXVALUE,'|',a.OXPOS) from oxobject2attribute o join oxattribute a on a.OXID=o.OXATTRID where a.OXTITLE='ABGL-Gruppe' and o.OXOBJECTID=@P0", KM200)))
         ' Cross-selling by the default rule: only an article in a "Cross-Selling" group gets its references.
         Assert.Equal(KM210, CStr(MariaDB_Wert("select OXOBJECTID from oxobject2article where OXARTICLENID=@P0", KM200)))
         Assert.Equal(0L, MariaDB_Anzahl("select count(*) from oxobject2article where OXARTICLENID=@P0", KM210))
@@ -659,6 +667,8 @@ Public Class AbgleichTests
     <Fact>
     Public Sub Download_holt_Kunden_und_Bestellungen_einmal_und_meldet_Versand_und_Bestellstatus_zurueck()
         Shopbestellung("abglkunde00000000000000000000001", "abglorder00000000000000000000001", "klaus.kunde@abgl.example", "Gartenweg", "7", "53111", "Bonn")
+        AbgleichUmgebung.Formel("VORGANG", "BEZ", "oxorder.oxpayments_OXDESC")
+        AbgleichUmgebung.HashFeldzuweisungen_leeren()
         Abgleich_oeffnen()
         Dim Texte = Download()
         Assert.True(BGWDown_Order_Status = BGW_Status.FERTIG, Ereignisse(Fenster.DGVSyncBestellungen) & " / " & String.Join(" / ", Texte))
@@ -674,7 +684,7 @@ Public Class AbgleichTests
         ' The order: a booked document with the two positions and the shipping costs.
         Dim Vorgang = BP_Saetze("Vorgang").Single(Function(v) Attr(v, "WShopID") = "SCO:abglorder00000000000000000000001")
         Dim Beleg As String = Attr(Vorgang, "BelegNr")
-        Assert.Equal("2|20000|True", String.Join("|", Attr(Vorgang, "Art"), Attr(Vorgang, "AdrNr"), Attr(Vorgang, "GebuchtKz")))
+        Assert.Equal("2|20000|True|Rechnung", String.Join("|", Attr(Vorgang, "Art"), Attr(Vorgang, "AdrNr"), Attr(Vorgang, "GebuchtKz"), Attr(Vorgang, "Bez")))
         Dim Positionen = BP_Saetze("VorgangPosition").Where(Function(p) Attr(p, "BelegNr") = Beleg).Select(Function(p) Attr(p, "ArtNr") & ":" & Attr(p, "Mge") & ":" & Attr(p, "EPr")).ToList()
         Assert.Equal({"KM-200:2:89.9", "KB-500:1:12.9", "VERSAND:1:4.9"}, Positionen.ToArray())
         Assert.Equal(Beleg, CStr(MariaDB_Wert("select SCREFERENCE from shopconnect where OXID='abglorder00000000000000000000001' and OXTABLE='oxorder' and OXREFFIELDNAME='oxid' and SCREFERENCE not like 'sonder%'")))
@@ -685,6 +695,11 @@ Public Class AbgleichTests
         Download()
         Assert.Single(BP_Saetze("Vorgang").Where(Function(v) Attr(v, "WShopID") = "SCO:abglorder00000000000000000000001"))
         Assert.Single(BP_Saetze("Adressen").Where(Function(a) Attr(a, "AdrNr").StartsWith("2000")))
+
+        ' A customer stored in the same second as the last download started is read by the next.
+        Shopbestellung("abglkunde00000000000000000000002", Nothing, "petra.kunde@abgl.example", "Bergstraße", "3", "50667", "Köln", False)
+        Dim Zuletzt As Date = CDate(Parameter("SYNCZEIT_ADRESSENDOWN_LTZERFOLG", FBProgramParameterType.DATE))
+        MariaDB_Ausfuehren("update oxuser set OXTIMESTAMP=@P0 where OXID='abglkunde00000000000000000000002'", Zuletzt.AddTicks(-(Zuletzt.Ticks Mod TimeSpan.TicksPerSecond)))
 
         ' The delivery note in the archive with its parcel: the shipping status goes to the shop.
         BPVorgangArchiv.Append()
@@ -701,6 +716,7 @@ Public Class AbgleichTests
         Download()
         Assert.Equal("00340434161234567890|2026-03-04", CStr(MariaDB_Wert("select concat(OXTRACKCODE,'|',date(OXSENDDATE)) from oxorder where OXID='abglorder00000000000000000000001'")))
         Assert.Equal(1L, MariaDB_Anzahl("select count(*) from shopconnect where OXID='abglorder00000000000000000000001' and SCREFERENCE='versandstatus'"))
+        Assert.Single(BP_Saetze("Ansprechpartner").Where(Function(a) Attr(a, "Sel1") = "abglkunde00000000000000000000002"))
     End Sub
 
     <Fact>

@@ -188,6 +188,7 @@ Public Class FeldzuweisungTests
     <InlineData("HERSTELLERUPLOAD", "oxmanufacturers", "70002", "OXTITLE", "ADRESSEN_RE_ANSCHRIFT.Na1", "Mühlenbau GmbH")>
     <InlineData("ADRESSEDOWNLOAD", "ADRESSE", "{Kunde}", "SUCHBEG", "upper$(oxuser.oxuser_OXLNAME_RE) + ' ' + oxuser.oxcountry_OXISOALPHA2_RE", "TESTER DE")>
     <InlineData("ADRESSEDOWNLOADOHNEKK", "ADRESSE_OHNEKK", "{Kunde}", "SUCHBEG", "oxorder.oxorder_OXBILLCITY", "Köln")>
+    <InlineData("VORGANGDOWNLOAD", "VORGANG", "{Bestellung}", "BEZ", "oxorder.oxpayments_OXDESC", "Rechnung")>
     <InlineData("VORGANGPOSITIONDOWNLOAD", "VORGANGPOSITION", "{Position}", "ARTNR", "oxorderarticles.oxorderarticles_OXARTNUM + ' x ' + str$(oxorderarticles.oxorderarticles_OXAMOUNT,0,0)", "KB-500 x 2")>
     Public Sub Feldliste_und_Vorschau_in_jedem_Modus(ByVal Modus As String, ByVal Zieltabelle As String, ByVal Demonummer As String, ByVal Feldname As String, ByVal Formel As String, ByVal Erwartet As String)
         Shopdaten_anlegen()
