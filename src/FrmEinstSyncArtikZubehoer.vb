@@ -2,7 +2,7 @@
 ''' Einstellungen -> Synchronisation -> Artikel -> Zubehör: ob das Zubehör der Artikel (büro+
 ''' ARTIKELZUSAETZE) in den Shop (oxaccessoire2article) übertragen wird (NoSyncZubehoer) und die
 ''' Formel, die für jede Zubehörzeile entscheidet, ob sie übernommen wird (Feldzuweisung
-''' oxaccessoire2article.artikzubehoeruebernehmen, gelesen vom Artikelupload in FrmAbgleich.8 und
+''' oxaccessoire2article.artikzubehoeruebernehmen, gelesen vom Artikelupload in FrmAbgleich.ArtikelUpload und
 ''' ArtikZubehoerUebertragen). Die Vorschau rechnet die Formel für das Zubehör eines Artikels aus.
 ''' </summary>
 Public Class FrmEinstSyncArtikZubehoer

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Einstellungen -> Synchronisation -> Vorgang -> Allgemein: wie die Bestellungen aus dem Shop als
-''' büro+ Vorgänge übernommen werden (Bestellabgleich, frmAbgleich.18 / mdlShopConnectOXID.15):
+''' büro+ Vorgänge übernommen werden (Bestellabgleich, FrmAbgleich.BestellungenDownload / mdlShopConnectOXID.BPVorgangposAnlegen):
 ''' ob die Vorgänge danach gebucht werden (VorgangBuchen), wie viele Tage eine Bestellung, die die
 ''' Abholbedingung noch nicht erfüllt, erneut geprüft wird (VorgangEinlesenTagePrüfen) und in
 ''' welchem Selektionsfeld der Vorgangsposition die Shop-ID steht (BPVPOSelFeld_WSHOPID).

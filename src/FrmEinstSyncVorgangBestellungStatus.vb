@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Einstellungen -> Synchronisation -> Vorgang -> Bestellstatus: die Regeln (FB-Tabelle
 ''' ABLAUFBESTELLSTATUS), nach denen der Bestellabgleich (BGWDown_Bestellungstatus in
-''' FrmAbgleich.21) den Status (Ordner) der Shopbestellungen aus den büro+ Vorgängen setzt, und der
+''' FrmAbgleich.BestellungstatusDownload) den Status (Ordner) der Shopbestellungen aus den büro+ Vorgängen setzt, und der
 ''' Schalter NoBestellungStatus. Je Bestellstatus des Shops gibt es eine Regel; die Status liest
 ''' AblaufBestellStatusCheck aus der Shop-Konfiguration (aOrderfolder).
 ''' </summary>

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Einstellungen -> Synchronisation -> Vorgang -> Versand: ob und wie der Versandstatus der
 ''' Bestellungen (Paketnummern, Versanddatum) aus dem büro+ Versandarchiv in den Shop übertragen wird
-''' (Bestellabgleich, BGWDown_Versandstatus in frmAbgleich.19). Die Vorgangsarten sind Nummern der
+''' (Bestellabgleich, BGWDown_Versandstatus in FrmAbgleich.VersandstatusDownload). Die Vorgangsarten sind Nummern der
 ''' büro+ Vorgangsarten; daneben steht ihre Bezeichnung.
 ''' </summary>
 Public Class FrmEinstSyncVorgangVersand

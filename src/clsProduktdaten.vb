@@ -1,5 +1,5 @@
 ''' <summary>
-''' Klasse der Produktdaten. mdlShopConnectOXID.13.vb importiert sie nur (Imports
+''' Klasse der Produktdaten. mdlShopConnectOXID.ShopcacheLeeren.vb importiert sie nur (Imports
 ''' ShopConnectOXID.clsProduktdaten); kein Mitglied wird irgendwo verwendet.
 ''' </summary>
 Public Class clsProduktdaten

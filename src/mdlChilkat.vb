@@ -1,6 +1,6 @@
 ''' <summary>
 ''' FTP, HTTP und SSH-Tunnel über die Chilkat-Komponenten: die FTP-Verbindung zum Shop
-''' (ChilkatFTP, aufgebaut von ChilkatFtp_Verbindung_Aufbauen in mdlShopConnectOXID.4.vb), der
+''' (ChilkatFTP, aufgebaut von ChilkatFtp_Verbindung_Aufbauen in mdlShopConnectOXID.FeldzuweisungslisteOX.vb), der
 ''' HTTP-Aufruf der hochgeladenen PHP-Skripte (ChilKatHTTP) und der SSH-Tunnel zur MySQL-Datenbank
 ''' des Shops. Die FTP-Hilfen sind gegeneinander gesperrt, weil Oberfläche und FTP-Queue dieselbe
 ''' Verbindung benutzen.

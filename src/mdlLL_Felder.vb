@@ -2,7 +2,7 @@
 ''' Field mapping helpers around the formula engine: reading the mappings (FELDZUWEISUNGEN) and
 ''' the variables their formulas need, the status lines of the sync window and the generic
 ''' variable help of the formula dialog. (LL_Define_Fields, the fixed value lists, is in
-''' mdlShopConnectOXID.6.vb.)
+''' mdlShopConnectOXID.LLDefineFields.vb.)
 ''' </summary>
 Public Module mdlLL_Felder
 

@@ -2,7 +2,7 @@ Public Module mdlVerschlüsselung
 
     ''' <summary>
     ''' Der Lizenzstand des Programms. Er beginnt im Demo-Zustand (keine Lizenz, alle Module aus);
-    ''' nur SCLizenzcheck (mdlShopConnectOXID.3.vb) ändert ihn anhand der Lizenzdatei.
+    ''' nur SCLizenzcheck (mdlShopConnectOXID.Lizenzcheck.vb) ändert ihn anhand der Lizenzdatei.
     ''' </summary>
     Public Class CSLizenz
         Public ProgrammName As String = ""

@@ -16,7 +16,7 @@ Public Module mdlWEBDatenbank
         Public userID As Integer
     End Structure
 
-    ''' <summary>Gleiche Funktion wie ShopwareGetRealMediaPath (mdlShopConnectOXID.18.vb).</summary>
+    ''' <summary>Gleiche Funktion wie ShopwareGetRealMediaPath (mdlShopConnectOXID.Hilfsfunktionen.vb).</summary>
     Public Function Shopware5_GetRealMediaPath(ByVal Pfad As String) As String
         Return ShopwareGetRealMediaPath(Pfad)
     End Function

@@ -324,7 +324,7 @@ INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, 
   VALUES ('adresse_upload_bedingung', 'BOOLEAN', 'Adresse in den Shop synchronisieren?', 'ADRESSEN', 'allgemein', 'True', 'True', 'True bedeutet alle uebertragen', 'UP', 1);
 INSERT INTO APPPARAMETER (PARANAME, STRINGVALUE) VALUES ('MYSQLPORT', '3306');
 /* sco_abholung: die Bedingung, ob eine Bestellung eingelesen wird (Vorgang -> Vorgang;     */
-/* frmAbgleich.18 liest sie, Feldliste aktualisieren laesst die kleingeschriebene Zeile).   */
+/* FrmAbgleich.BestellungenDownload liest sie, Feldliste aktualisieren laesst die kleingeschriebene Zeile).   */
 INSERT INTO FELDZUWEISUNGEN (FELDNAME, FELDTYP, FELDBESCHREIBUNG, QUELLTABELLE, ZIELTABELLE, FELDZUWEISUNG, VORGABE, VORGABEBEZ, UPORDOWN, FELDLAENGE)
   VALUES ('sco_abholung', 'BOOLEAN', 'Bestellung einlesen?', 'VORGANG', 'VORGANG', 'True', 'True', 'True bedeutet alle Bestellungen einlesen', 'DOWN', 1);
 

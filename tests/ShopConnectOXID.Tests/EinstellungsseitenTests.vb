@@ -164,7 +164,7 @@ Public Class EinstellungsseitenTests
             Schliessen(Seite)
         End Try
 
-        ' As the article upload (FrmAbgleich.8, ArtikZubehoerUebertragen) reads them.
+        ' As the article upload (FrmAbgleich.ArtikelUpload, ArtikZubehoerUebertragen) reads them.
         Assert.Equal("if(ARTIKELZUSAETZE.ArtNr=""KM-200"",false,true)", GetFeldzuweisung("oxaccessoire2article", "artikzubehoeruebernehmen", -100, Nothing))
         Assert.Contains("ARTIKELZUSAETZE.ARTNR", GetUsedIdentifiers("oxaccessoire2article", "artikzubehoeruebernehmen"))
         Assert.True(CBool(Parameter("NoSyncZubehoer", FBProgramParameterType.BOOLEAN)))
@@ -198,7 +198,7 @@ Public Class EinstellungsseitenTests
             Schliessen(Seite)
         End Try
 
-        ' As the order download (frmAbgleich.18, mdlShopConnectOXID.15) reads them.
+        ' As the order download (FrmAbgleich.BestellungenDownload, mdlShopConnectOXID.BPVorgangposAnlegen) reads them.
         Assert.True(CBool(Parameter("VorgangBuchen", FBProgramParameterType.BOOLEAN)))
         Assert.Equal(5, IntegerNotDBNull(Parameter("VorgangEinlesenTagePrüfen", FBProgramParameterType.DOUBLE), 0))
         Assert.Equal("SEL1", Parameter("BPVPOSelFeld_WSHOPID", FBProgramParameterType.STRING).ToString)
@@ -231,7 +231,7 @@ Public Class EinstellungsseitenTests
             Schliessen(Seite)
         End Try
 
-        ' As the shipping status download (frmAbgleich.19) and the prerequisites check read them:
+        ' As the shipping status download (FrmAbgleich.VersandstatusDownload) and the prerequisites check read them:
         ' the document types as text that must convert to a number.
         Dim VersandVorgangart As Integer = FBHashGetProgrammParameter("VersandVorgangartArchiv", FBProgramParameterType.STRING)
         Dim VersandVorgangart2 As Integer = IntegerNotDBNull(FBHashGetProgrammParameter("VersandVorgangart2Archiv", FBProgramParameterType.STRING), 0)
