@@ -48,7 +48,7 @@ Partial Public Class FrmAbgleich
         Dim ShopCache_Nie_Leeren As Boolean = CBool(FBGetProgrammParameter("ShopCache_Nie_Leeren", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing))
         Dim swastueckelung As New Stopwatch
 
-        Dim iStartTimeAus As Integer ' Kennung der angeforderten Feldliste
+        Dim Feldliste As Integer ' Kennung der angeforderten Feldliste
         Dim dbw As Integer = 0 ' Anzahl der im Block gelesenen Datensätze
         ' Number of records requested per chunk read.
         Dim lValue As Short = 10000
@@ -144,16 +144,16 @@ Partial Public Class FrmAbgleich
             If Not UseIDCrypto Then
                 ' The field order here fixes the varBuffer indices used below: 0 = Nr, 1 = shop ID
                 ' field or ID, 2 = LtzAend.
-                iStartTimeAus = BPArtikelkategorien.AcquireFieldList("Nr:String," & BPArtKatSelFeldName & ":String,LtzAend:DateTime,WShopKZ:Boolean")
+                Feldliste = BPArtikelkategorien.AcquireFieldList("Nr:String," & BPArtKatSelFeldName & ":String,LtzAend:DateTime,WShopKZ:Boolean")
             Else
-                iStartTimeAus = BPArtikelkategorien.AcquireFieldList("Nr:String,ID:Integer,LtzAend:DateTime,WShopKZ:Boolean")
+                Feldliste = BPArtikelkategorien.AcquireFieldList("Nr:String,ID:Integer,LtzAend:DateTime,WShopKZ:Boolean")
             End If
             dbw = 0
 
             Do
                 ' This reads up to lValue (10000) records per call and returns the count in dbw. A
                 ' count of 0 means the range is exhausted.
-                varRead = BPArtikelkategorien.ReadFieldListValuesChunk(iStartTimeAus, lValue, dbw)
+                varRead = BPArtikelkategorien.ReadFieldListValuesChunk(Feldliste, lValue, dbw)
                 If dbw = 0 Then Exit Do
 
                 arr = varRead

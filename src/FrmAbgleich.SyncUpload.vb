@@ -145,7 +145,7 @@ Partial Public Class FrmAbgleich
                 Next
                 WriteZugangsdaten2Protokoll("") 'Zugangsdaten in Protokoll schreiben, wenn so eingestellt
 
-                'Schwarmfinanzierung
+                'Wasserzeichen
                 Wasserzeichen_Initialisieren()
 
                 'Artikelabgleich

@@ -17,10 +17,10 @@ Partial Public Class FrmEinstSync
 
         ' Upper-casing makes the match ignore the label's casing, so "land" and "Land" both count
         ' as LAND.
-        Dim Grund As String = LblFeldname.Text.ToUpper
+        Dim Feldname As String = LblFeldname.Text.ToUpper
         ' Field names not listed here keep the relations button hidden by the reset above, so that
         ' reset must stay before this block.
-        Select Case Grund
+        Select Case Feldname
             Case "AUSLKDEUKZ", "USTKAT", "LAND", "LILAND", "RELAND"
                 CmdRelations.Text = "mögliche Länder"
                 CmdRelations.Visible = True

@@ -35,7 +35,7 @@ Partial Public Class FrmEinstSync
         Strg_C_gedrückt = False
 
         Dim laufwerte As Integer
-        Dim MuserNr As String
+        Dim Abfrage As String
         ' anzahldsMusterdaten holds the value returned by AcquireFieldList, which is passed on to
         ' the chunk read.
         Dim anzahldsMusterdaten, laufinteger As Integer
@@ -60,13 +60,13 @@ Partial Public Class FrmEinstSync
                 Refresh()
 
                 'MySQL befragen - bpdemokundennr holen
-                MuserNr = "Select `oxuser`.`oxid` as id,"
-                MuserNr += " concat(COALESCE(`oxuser`.`oxfname`,''), ' ',COALESCE(`oxuser`.`oxlname`,''),' - ', COALESCE(`oxuser`.`oxcity`,'')) As Wert1"
-                MuserNr += " from `oxuser`"
-                MuserNr += " limit 10;"
+                Abfrage = "Select `oxuser`.`oxid` as id,"
+                Abfrage += " concat(COALESCE(`oxuser`.`oxfname`,''), ' ',COALESCE(`oxuser`.`oxlname`,''),' - ', COALESCE(`oxuser`.`oxcity`,'')) As Wert1"
+                Abfrage += " from `oxuser`"
+                Abfrage += " limit 10;"
                 ' All download areas fill the same table name, "oxlimit". The combo loop further
                 ' down reads its rows under that name.
-                MySQLFillDataset("oxlimit", 532, "", MuserNr, "")
+                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Adresse --> Download"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
@@ -75,7 +75,7 @@ Partial Public Class FrmEinstSync
                     MessageBox.Show(HilfsString)
                     ' The SQL text is appended only after the message box, so the user sees the
                     ' plain message and the log entry at auchraus also gets the query.
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
                 laufwerte = MySQLDataset.Tables("oxlimit").Rows.Count
@@ -83,7 +83,7 @@ Partial Public Class FrmEinstSync
                     HilfsString = "Es konnten keine Kundendaten als Muster aus dem Shop eingelesen werden." + vbNewLine
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
 
@@ -99,18 +99,18 @@ Partial Public Class FrmEinstSync
                 Refresh()
 
                 'MySQL befragen - bpdemokundennr holen
-                MuserNr = "Select `oxorder`.`oxuserid` as id,"
-                MuserNr += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,'')) As Wert1"
-                MuserNr += " from `oxorder`"
-                MuserNr += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", MuserNr, "")
+                Abfrage = "Select `oxorder`.`oxuserid` as id,"
+                Abfrage += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,'')) As Wert1"
+                Abfrage += " from `oxorder`"
+                Abfrage += " limit 10;"
+                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Adresse --> Download ohne Kundenkonto"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
                     HilfsString += "Gibt es die Tabelle oxorder überhaupt in der Datenbank?" & vbNewLine 'CRLF
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an, bei der hinterlegt wird: Kein Kundenkonto anlegen!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
                 laufwerte = MySQLDataset.Tables("oxlimit").Rows.Count
@@ -118,7 +118,7 @@ Partial Public Class FrmEinstSync
                     HilfsString = "Es konnten keine Kundendaten als Muster aus dem Shop eingelesen werden." + vbNewLine
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an, bei der hinterlegt wird: Kein Kundenkonto anlegen!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
 
@@ -229,18 +229,18 @@ Partial Public Class FrmEinstSync
                 Refresh()
 
                 'MySQL befragen - bpdemokundennr holen
-                MuserNr = "Select oxid as id,"
-                MuserNr += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,''),'-',oxorder.oxorderdate) As Wert1"
-                MuserNr += " from oxorder"
-                MuserNr += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", MuserNr, "")
+                Abfrage = "Select oxid as id,"
+                Abfrage += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,''),'-',oxorder.oxorderdate) As Wert1"
+                Abfrage += " from oxorder"
+                Abfrage += " limit 10;"
+                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Vorgang --> Vorgang" + vbNewLine
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
                     HilfsString += "Gibt es die Tabelle oxorder überhaupt in der Datenbank?" & vbNewLine 'CRLF
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
                 laufwerte = MySQLDataset.Tables("oxlimit").Rows.Count
@@ -248,7 +248,7 @@ Partial Public Class FrmEinstSync
                     HilfsString = "Es konnten keine Bestellungen als Muster aus dem Shop eingelesen werden." + vbNewLine
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
 
@@ -264,18 +264,18 @@ Partial Public Class FrmEinstSync
                 Refresh()
 
                 'MySQL befragen - bpdemokundennr holen
-                MuserNr = "Select oxid as id,"
-                MuserNr += " concat(COALESCE(`oxorderarticles`.`oxartnum`,''), ' ',COALESCE(`oxorderarticles`.`oxtitle`,''),' - ', COALESCE(`oxorderarticles`.`oxtimestamp`,'')) As Wert1"
-                MuserNr += " from oxorderarticles"
-                MuserNr += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", MuserNr, "")
+                Abfrage = "Select oxid as id,"
+                Abfrage += " concat(COALESCE(`oxorderarticles`.`oxartnum`,''), ' ',COALESCE(`oxorderarticles`.`oxtitle`,''),' - ', COALESCE(`oxorderarticles`.`oxtimestamp`,'')) As Wert1"
+                Abfrage += " from oxorderarticles"
+                Abfrage += " limit 10;"
+                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Vorgang --> Vorgangposition"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
                     HilfsString += "Gibt es die Tabelle oxorderarticles überhaupt in der Datenbank?" & vbNewLine 'CRLF
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
                 laufwerte = MySQLDataset.Tables("oxlimit").Rows.Count
@@ -283,7 +283,7 @@ Partial Public Class FrmEinstSync
                     HilfsString = "Es konnten keine Bestellungpositionen als Muster aus dem Shop eingelesen werden." + vbNewLine
                     HilfsString += "Legen Sie mindestens eine Kundenbestellung im Shop an!"
                     MessageBox.Show(HilfsString)
-                    HilfsString = HilfsString & vbNewLine & MuserNr
+                    HilfsString = HilfsString & vbNewLine & Abfrage
                     GoTo auchraus
                 End If
             ' An unknown area writes this message to the log at auchraus.

@@ -12,7 +12,7 @@ Public Class FrmEinstSyncAdresseAllgemein
    Private AktuelleDemoAspNr As String = "" ' Das ist die letzte BP Ansprechpartnernummer die ausgefüllte wurde
 
    Private Sub FrmEinstSyncAdresseAllgemein_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-      Dim Politik As String
+      Dim UsedIdentifiers As String
       Dim UpdateString As String
       Dim Build_FeldzuweisungText As String
       Dim SilentEditor As Boolean = False
@@ -44,9 +44,9 @@ Public Class FrmEinstSyncAdresseAllgemein
          If SilentEditor = False Then
             ' The identifier list returned by List & Label is quoted the same way and stored next
             ' to the formula.
-            Politik = mdlAllgemein.Replacestr(LL19.LL_Get_UsedIdentifierslist(TxtAdresse_Upload_Bedingung.Text), "'", "''")
+            UsedIdentifiers = mdlAllgemein.Replacestr(LL19.LL_Get_UsedIdentifierslist(TxtAdresse_Upload_Bedingung.Text), "'", "''")
             UpdateString = "Update Feldzuweisungen set Feldzuweisung='" & Build_FeldzuweisungText & "', " &
-                           "UsedIdentifiers='" & Politik & "' where Feldzuweisungen.feldname='adresse_upload_bedingung';"
+                           "UsedIdentifiers='" & UsedIdentifiers & "' where Feldzuweisungen.feldname='adresse_upload_bedingung';"
          Else
             UpdateString = "Update Feldzuweisungen set Feldzuweisung='" & Build_FeldzuweisungText & "' where Feldzuweisungen.feldname='adresse_upload_bedingung';"
          End If
@@ -58,9 +58,9 @@ Public Class FrmEinstSyncAdresseAllgemein
       Build_FeldzuweisungText = mdlAllgemein.Replacestr(Me.txtAnsprechpartner_Upload_Bedingung.Text, "'", "''")
       Try
          If SilentEditor = False Then
-            Politik = mdlAllgemein.Replacestr(LL19.LL_Get_UsedIdentifierslist(Me.txtAnsprechpartner_Upload_Bedingung.Text), "'", "''")
+            UsedIdentifiers = mdlAllgemein.Replacestr(LL19.LL_Get_UsedIdentifierslist(Me.txtAnsprechpartner_Upload_Bedingung.Text), "'", "''")
             UpdateString = "Update Feldzuweisungen set Feldzuweisung='" & Build_FeldzuweisungText & "', " &
-                           "UsedIdentifiers='" & Politik & "' where Feldzuweisungen.feldname='ansprechpartner_upload_bedingung';"
+                           "UsedIdentifiers='" & UsedIdentifiers & "' where Feldzuweisungen.feldname='ansprechpartner_upload_bedingung';"
          Else
             UpdateString = "Update Feldzuweisungen set Feldzuweisung='" & Build_FeldzuweisungText & "' where Feldzuweisungen.feldname='ansprechpartner_upload_bedingung';"
          End If
@@ -259,7 +259,7 @@ Public Class FrmEinstSyncAdresseAllgemein
    End Sub
 
    Private Sub CmdLL_FX_Adresse_Click(sender As Object, e As EventArgs) Handles cmdLL_FX_Adresse.Click
-      Dim DefaultIdentifier As LlFieldType = LlFieldType.Boolean
+      Dim Feldtyp As LlFieldType = LlFieldType.Boolean
       Dim EditString As String
       Dim Titel As String
       Dim EditAppendices As Boolean
@@ -278,7 +278,7 @@ Public Class FrmEinstSyncAdresseAllgemein
       ' to Boolean. An exception leaves the condition text unchanged.
       Try
          ' Der LL Formeleditor
-         LL19.LL.Core.LlDlgEditLine(Me.Handle, EditString, DefaultIdentifier, Titel, EditAppendices)
+         LL19.LL.Core.LlDlgEditLine(Me.Handle, EditString, Feldtyp, Titel, EditAppendices)
          TxtAdresse_Upload_Bedingung.Text = EditString
          SetVorschauAdresse()
       Catch ex As Exception
@@ -806,7 +806,7 @@ Public Class FrmEinstSyncAdresseAllgemein
    End Sub
 
    Private Sub CmdLL_FX_Ansprechpartner_Click(sender As Object, e As EventArgs) Handles cmdLL_FX_Ansprechpartner.Click
-      Dim DefaultIdentifier As LlFieldType = LlFieldType.Boolean
+      Dim Feldtyp As LlFieldType = LlFieldType.Boolean
       Dim EditString As String
       Dim Titel As String
       Dim EditAppendices As Boolean
@@ -820,7 +820,7 @@ Public Class FrmEinstSyncAdresseAllgemein
 
       Try
          ' Der LL Formeleditor
-         LL19.LL.Core.LlDlgEditLine(Me.Handle, EditString, DefaultIdentifier, Titel, EditAppendices)
+         LL19.LL.Core.LlDlgEditLine(Me.Handle, EditString, Feldtyp, Titel, EditAppendices)
          txtAnsprechpartner_Upload_Bedingung.Text = EditString
          SetVorschauAnsprechpartner()
       Catch ex As Exception

@@ -125,9 +125,9 @@ Public Class FrmEinstSyncArtikCross
     ''' switched off and fields cleared first, so no fields from an earlier use appear.
     ''' </summary>
     Private Sub CmdLL_FX_Referenz_Click(sender As Object, e As EventArgs) Handles cmdLL_FX.Click
-        Dim Nummer As combit.ListLabel19.LlFieldType
+        Dim Feldtyp As combit.ListLabel19.LlFieldType
 
-        Nummer = CType(33554432, combit.ListLabel19.LlFieldType)
+        Feldtyp = CType(33554432, combit.ListLabel19.LlFieldType)
 
         LL19.LL.Core.LlSetOption(combit.ListLabel19.LlOption.HelpAvailable, 0)
         LL19.LL.Core.LlSetOption(combit.ListLabel19.LlOption.SortVariables, 0)
@@ -142,7 +142,7 @@ Public Class FrmEinstSyncArtikCross
         bHelp = False
         Try
             ' If the call throws, the textbox keeps its previous formula and no preview runs.
-            LL19.LL.Core.LlDlgEditLine(Handle, strExpr, Nummer, strTitle, bHelp)
+            LL19.LL.Core.LlDlgEditLine(Handle, strExpr, Feldtyp, strTitle, bHelp)
             txtArtikReferenzUebernehmen.Text = strExpr
             SetVorschauReferenz()
         Catch ex As Exception
@@ -218,11 +218,11 @@ Public Class FrmEinstSyncArtikCross
         End Try
 
         Try
-            Dim Ueber As String
+            Dim Vorschautext As String
             ' A ¶ in the result is shown as a line break. Any evaluation error turns the label
             ' pink and leaves its previous text.
-            Ueber = CStr(LL19.LL.EvaluateExpression(Wert, False))
-            lblVorschauReferenz.Text = Replacestr(Ueber, "¶", vbNewLine)
+            Vorschautext = CStr(LL19.LL.EvaluateExpression(Wert, False))
+            lblVorschauReferenz.Text = Replacestr(Vorschautext, "¶", vbNewLine)
             lblVorschauReferenz.BackColor = Color.LightGreen
             ' Only a result of exactly TRUE or FALSE, in any case, gets the explanatory suffix.
             If lblVorschauReferenz.Text.ToUpper = "TRUE" Then

@@ -277,8 +277,8 @@ Public Class FrmEinstSyncArtikDokumente
         Dim strText = txtArtikDokumentUebernehmen.Text
         Dim ret As Boolean
         Dim Beschreibung As String
-        Dim dbg As combit.ListLabel19.LlFieldType
-        dbg = 33554432 'Listenvariable (Classic)
+        Dim Feldtyp As combit.ListLabel19.LlFieldType
+        Feldtyp = 33554432 'Listenvariable (Classic)
         LL.Core.LlSetOption(combit.ListLabel19.LlOption.DialogStyle, 0)
         LL.Core.LlSetOption(combit.ListLabel19.LlOption.DialogPreviewStyle, 0)
         Beschreibung = "Dokument übernehmen?"
@@ -288,7 +288,7 @@ Public Class FrmEinstSyncArtikDokumente
         Try
             ' If the dialog throws, the error is logged and shown and the text box keeps its old
             ' content.
-            LL.Core.LlDlgEditLine(Me.Handle, strText, dbg, Beschreibung, ret)
+            LL.Core.LlDlgEditLine(Me.Handle, strText, Feldtyp, Beschreibung, ret)
             txtArtikDokumentUebernehmen.Text = strText
             Call SetVorschau()
         Catch ex As System.Exception
@@ -465,9 +465,9 @@ Public Class FrmEinstSyncArtikDokumente
         Dim strText As String = ""
         Dim ret As Boolean
         Dim Beschreibung As String = ""
-        Dim dbg As combit.ListLabel19.LlFieldType
+        Dim Feldtyp As combit.ListLabel19.LlFieldType
 
-        dbg = 268435456 'Listenvariable (Classic)
+        Feldtyp = 268435456 'Listenvariable (Classic)
         LL.Core.LlSetOption(combit.ListLabel19.LlOption.DialogStyle, 0)
         LL.Core.LlSetOption(combit.ListLabel19.LlOption.DialogPreviewStyle, 0)
 
@@ -499,7 +499,7 @@ Public Class FrmEinstSyncArtikDokumente
         LL.Fields.Clear()
         ret = False
         Try
-            LL.Core.LlDlgEditLine(Me.Handle, strText, dbg, Beschreibung, ret)
+            LL.Core.LlDlgEditLine(Me.Handle, strText, Feldtyp, Beschreibung, ret)
 
             Select Case CType(sender, Button).Name.ToUpper
                 Case "CMDLL_FX_OXURL"

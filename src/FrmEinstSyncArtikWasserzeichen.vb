@@ -636,13 +636,13 @@ Public Class FrmEinstSyncArtikWasserzeichen
                 chkWatermark_use_Graphic.Checked = False
             Else
                 RemoveWriteProtection(Bild.GET_Bildname_mit_Endung)
-                Dim bitte As System.IO.FileStream
-                bitte = IO.File.Open(Bild.GET_Bildname_mit_Endung, System.IO.FileMode.Open)
+                Dim Logodatei As System.IO.FileStream
+                Logodatei = IO.File.Open(Bild.GET_Bildname_mit_Endung, System.IO.FileMode.Open)
                 Dim Puffer As New IO.MemoryStream
-                bitte.CopyTo(Puffer)
+                Logodatei.CopyTo(Puffer)
                 Puffer.Position = 0
                 Dim Logo As Image = Bitmap.FromStream(Puffer)
-                bitte.Close()
+                Logodatei.Close()
                 PBoxWZB.Image = Logo
                 Bildherkunft = Bild.GET_Bildname_mit_Endung
                 If chkWatermark_use_Graphic.Checked = True Then cmdVorschau.PerformClick()

@@ -129,28 +129,28 @@ Public Class FrmEinstSyncKategorieAllgemein
 
     Public Sub Comboseleintragen()
 
-        Dim Vpotmp As String = ""
+        Dim Suchstring As String = ""
 
         Dim i As Integer = 0
 
-        Vpotmp = Trim(txtBPARTKATSelFeld_WSHOPID.Text)
+        Suchstring = Trim(txtBPARTKATSelFeld_WSHOPID.Text)
 
         For i = 0 To ComboBPARTKATSelFeld_WSHOPID.Items.Count - 1
-            If Trim(Strings.Left(ComboBPARTKATSelFeld_WSHOPID.Items(i).ToString, InStr(ComboBPARTKATSelFeld_WSHOPID.Items(i).ToString, "-") - 1)) = Vpotmp Then
+            If Trim(Strings.Left(ComboBPARTKATSelFeld_WSHOPID.Items(i).ToString, InStr(ComboBPARTKATSelFeld_WSHOPID.Items(i).ToString, "-") - 1)) = Suchstring Then
                 ComboBPARTKATSelFeld_WSHOPID.SelectedIndex = i
                 Exit For
             End If
         Next
 
-        Vpotmp = Trim(txtOXBasisShopID.Text)
+        Suchstring = Trim(txtOXBasisShopID.Text)
 
         ' If no listed item matches, the current selection stays.
-        If Vpotmp = "" Then
-            Vpotmp = "oxbaseshop"
+        If Suchstring = "" Then
+            Suchstring = "oxbaseshop"
         End If
 
         For i = 0 To ComboOXBasisShopID.Items.Count - 1
-            If ComboOXBasisShopID.Items(i).ToString.Trim = Vpotmp Then
+            If ComboOXBasisShopID.Items(i).ToString.Trim = Suchstring Then
                 ComboOXBasisShopID.SelectedIndex = i
                 Exit For
             End If

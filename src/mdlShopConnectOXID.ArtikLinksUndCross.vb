@@ -422,11 +422,11 @@ WeitermitnaechstemCross:
     Public Function Ox2Shop(ZielTabelle As String, OXMAPID As Integer, Subshops As HashSet(Of Integer)) As Boolean
         'Für jede übergebene Subshop-ID wird eine Koppeltabelle hergestellt - alle Verknüpfungen, die nicht mehr zugewiesen sein sollen werden gelöscht
         Dim SQLCmd As String ' Für die Benutzung in SQL-Commands
-        Dim Agierer As Integer
-        Dim LoeschenAgierer As New HashSet(Of Integer)
+        Dim SubshopID As Integer
+        Dim ZuLoeschendeSubshops As New HashSet(Of Integer)
         Dim VorhandeneZuweisungen As New HashSet(Of Integer)
         Dim TatsaechlicheVerknuepfung As HashSet(Of Integer)
-        LoeschenAgierer.Clear()
+        ZuLoeschendeSubshops.Clear()
         VorhandeneZuweisungen.Clear()
 
         ' Starts as a copy of Subshops so that removing already linked shops leaves Subshops
@@ -447,26 +447,26 @@ WeitermitnaechstemCross:
         End If
 
         'Nun wird mit Tabellenoperationen geprüft, was gelöscht und was neu angelegt werden muss
-        For Each Agierer In Subshops
-            If VorhandeneZuweisungen.Contains(Agierer) = True Then
-                TatsaechlicheVerknuepfung.Remove(Agierer)
+        For Each SubshopID In Subshops
+            If VorhandeneZuweisungen.Contains(SubshopID) = True Then
+                TatsaechlicheVerknuepfung.Remove(SubshopID)
             End If
         Next
-        For Each Agierer In VorhandeneZuweisungen
-            If Subshops.Contains(Agierer) = False Then
-                LoeschenAgierer.Add(Agierer)
+        For Each SubshopID In VorhandeneZuweisungen
+            If Subshops.Contains(SubshopID) = False Then
+                ZuLoeschendeSubshops.Add(SubshopID)
             End If
         Next
 
         'Hier wird entsprechend gelöscht
-        For Each Agierer In LoeschenAgierer
-            SQLCmd = "Delete from " & ZielTabelle & " where OXSHOPID=" & Agierer & " and OXMAPOBJECTID=" & OXMAPID.ToString & ";" ' Delete durchführen!
+        For Each SubshopID In ZuLoeschendeSubshops
+            SQLCmd = "Delete from " & ZielTabelle & " where OXSHOPID=" & SubshopID & " and OXMAPOBJECTID=" & OXMAPID.ToString & ";" ' Delete durchführen!
             MySQLExecuteSQLNonQuery(SQLCmd, False)
         Next
 
         'Hier werden entsprechend die Datensätze eingetragen
-        For Each Agierer In TatsaechlicheVerknuepfung
-            SQLCmd = "Insert into " & ZielTabelle & " (OXSHOPID, OXMAPOBJECTID) values (" & Agierer.ToString & "," & OXMAPID.ToString & ");" 'Insert durchführen! 
+        For Each SubshopID In TatsaechlicheVerknuepfung
+            SQLCmd = "Insert into " & ZielTabelle & " (OXSHOPID, OXMAPOBJECTID) values (" & SubshopID.ToString & "," & OXMAPID.ToString & ");" 'Insert durchführen! 
             MySQLExecuteSQLNonQuery(SQLCmd, False)
         Next
 

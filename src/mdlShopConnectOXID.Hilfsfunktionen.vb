@@ -304,9 +304,8 @@ Wiedereinsprung:
                 Gruppenfelder.Remove(row.Item("Feldname").ToString)
             Else
                 Feldzuweisungsabfrage = "Update Feldzuweisungen set invisible=1 where feldzuweisungen.feldname='" & Replace(row.Item("Feldname").ToString, "'", "''") & "';"
-                Dim abfragestring As String = Feldzuweisungsabfrage
-                Dim Feldliste As String = ""
-                FBExecuteSQLNonQuery(abfragestring, Nothing, Feldliste)
+                Dim Hinweis As String = ""
+                FBExecuteSQLNonQuery(Feldzuweisungsabfrage, Nothing, Hinweis)
             End If
         Next
 

@@ -200,7 +200,7 @@ Partial Module mdlShopConnectOXID
         Dim OXLoopdrow As DataRow
         Dim bekanntestatushash As New Hashtable
         Dim hp As New Conversive.PHPSerializationLibrary.Serializer
-        Dim abc As DictionaryEntry
+        Dim Shopstatus As DictionaryEntry
 
 
         bekanntestatushash.Clear()
@@ -235,10 +235,10 @@ Partial Module mdlShopConnectOXID
         ' "NEW", shop lists only "OK": "*OK" becomes "OK" again and "*NEW" is deleted.
         sqlstring = "Update Ablaufbestellstatus set Shopstatus = '*' || shopstatus;"
         FBExecuteSQLNonQuery(sqlstring)
-        For Each abc In bekanntestatushash
+        For Each Shopstatus In bekanntestatushash
             ' All rows carry the '*' marker at this point, so the lookup must use the marked name.
             ' An id of 0 means the shop status is new and gets inserted with default settings.
-            sqlstring = "Select id from Ablaufbestellstatus where shopstatus='*" & Replacestr(abc.Key.ToString, "'", "''") & "';"
+            sqlstring = "Select id from Ablaufbestellstatus where shopstatus='*" & Replacestr(Shopstatus.Key.ToString, "'", "''") & "';"
             Stid = FBGetIDVALUE(sqlstring)
             If Stid = 0 Then
                 'ablaufbestellstatus
@@ -258,14 +258,14 @@ Partial Module mdlShopConnectOXID
                 sqlstring = sqlstring & "VsdAVAVArt,"
                 sqlstring = sqlstring & "VsdANichtVorhanden"
                 sqlstring = sqlstring & " ) values ("
-                sqlstring = sqlstring & "'" & Replacestr(abc.Key.ToString, "'", "''") & "',"
+                sqlstring = sqlstring & "'" & Replacestr(Shopstatus.Key.ToString, "'", "''") & "',"
                 sqlstring = sqlstring & "0,"
                 sqlstring = sqlstring & "0,"
                 sqlstring = sqlstring & "100,"
                 sqlstring = sqlstring & "'-----','egal','egal','-----','egal','egal','-----','egal','egal',0,'-----',0,'-----',0);"
                 FBExecuteSQLNonQuery(sqlstring)
             Else
-                sqlstring = "Update Ablaufbestellstatus set Shopstatus = '" & Replacestr(abc.Key.ToString, "'", "''") & "' where id = " & Stid.ToString
+                sqlstring = "Update Ablaufbestellstatus set Shopstatus = '" & Replacestr(Shopstatus.Key.ToString, "'", "''") & "' where id = " & Stid.ToString
                 FBExecuteSQLNonQuery(sqlstring)
             End If
             Protokoll.WriteEntry(sqlstring, 10)

@@ -57,7 +57,7 @@ Partial Module mdlShopConnectOXID
         Dim myTimer As Int32
         Dim myVerbindung As Boolean
         Dim myVersuche As Int32
-        Dim strUse As Boolean
+        Dim SSHVerwenden As Boolean
         Dim myFehler As Boolean
         Dim strDB As String
         Dim strIP As String
@@ -130,7 +130,7 @@ Partial Module mdlShopConnectOXID
         Else
             ' The SSH setting is read before the connection is rebuilt and is passed on to
             ' MySQLConnectToDatabase.
-            strUse = FBHashGetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN)
+            SSHVerwenden = FBHashGetProgrammParameter("SSHUse", FBProgramParameterType.BOOLEAN)
             Try
                 ' Close, Dispose and replacement each have their own Try, so a failure in one step
                 ' does not stop a new connection from being built.
@@ -184,7 +184,7 @@ Partial Module mdlShopConnectOXID
 
             ' An empty return string means the connection succeeded; any other text is the error
             ' message.
-            Meldung = MySQLConnectToDatabase(Mysqlcsb, strUse)
+            Meldung = MySQLConnectToDatabase(Mysqlcsb, SSHVerwenden)
             If Meldung <> "" Then
                 Mysql_CheckTableState = False
                 Meldung = "Neues Verbinden hat nicht geklappt." & ControlChars.NewLine & Meldung
