@@ -420,8 +420,7 @@ ExitedIfAdrNummerIsNothing:
                         ' A 'C' row without a mirror entry has no hash, so a GUID in "N" format
                         ' (32 hex digits, no dashes) serves as its oxid.
                         If Adressnr_Artikelnr_MD5 = "" Then
-                            Dim NewAdrArtNr = Guid.NewGuid()
-                            Adressnr_Artikelnr_MD5 = NewAdrArtNr.ToString().Replace("-", "")
+                            Adressnr_Artikelnr_MD5 = Guid.NewGuid().ToString().Replace("-", "")
                         End If
 
                         SQLInsertUpdate = "insert into sync_o_indivpreise (oxuseridoxartid,artnr,change,oxid,b2bprice) values ("

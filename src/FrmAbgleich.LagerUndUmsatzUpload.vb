@@ -289,7 +289,7 @@ Partial Public Class FrmAbgleich
                     ' Only articles with the shop flag WShopKZ set and a real last-sale date are
                     ' queued. A missing date counts as 01.01.1900 and is skipped.
                     If BooleanNotDBnull(BPArtikel.Fields("WShopKZ").Value, False) = True AndAlso
-                            CDate(DateNOTDBNull(BPArtikel.Fields("LtzUmsDat").Value, #1/1/1900#)) <> CDate("01.01.1900") Then
+                            DateNOTDBNull(BPArtikel.Fields("LtzUmsDat").Value, #1/1/1900#) <> CDate("01.01.1900") Then
 
                         EKTArtNr = StringNOTDBNull(BPARTIKEL_ARTNR.Text, "")
                         If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) And EKTArtNr <> "" Then
@@ -333,7 +333,7 @@ Partial Public Class FrmAbgleich
                         ' In the field list, Record(2) is WShopKZ and Record(1) is LtzUmsDat, in
                         ' the order of the AcquireFieldList string.
                         If BooleanNotDBnull(Record(2), False) = True AndAlso
-                                CDate(DateNOTDBNull(Record(1), #1/1/1900#)) <> CDate("01.01.1900") Then
+                                DateNOTDBNull(Record(1), #1/1/1900#) <> CDate("01.01.1900") Then
                             EKTArtNr = StringNOTDBNull(Record(0).ToString, "")
                             If Not ArtikelUmsatzLager_De_aktualisieren.Contains(EKTArtNr) And EKTArtNr <> "" Then
                                 ArtikelUmsatzLager_De_aktualisieren.Add(EKTArtNr)

@@ -41,8 +41,7 @@ Partial Public Class FrmEinstSync
                 CmdRelations.Visible = True
         End Select
 
-        Dim Grund2 As String = LblFeldname.Text.ToUpper
-        Select Case Grund2
+        Select Case LblFeldname.Text.ToUpper
             ' This list is checked apart from the one above; AUSLKDKZ shows only this button,
             ' without the relations button.
             Case "VSDART", "ZAHLBED", "AUSLKDKZ", "USTKAT", "AUSLKDEUKZ", "LAND"

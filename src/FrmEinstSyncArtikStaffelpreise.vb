@@ -361,8 +361,6 @@ Public Class FrmEinstSyncArtikStaffelpreise
             Next i
         End If
 
-        Dim ztsp As String
-
         ComboBPVorschauDemoArtikNr.Items.Clear()
 
         If BPArtikel.IsRanged Then BPArtikel.CancelRange()
@@ -374,8 +372,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
 
             ' The "number - search term" form is what Shown and ComboOXVorschauDemoNr_Textchange
             ' split apart again.
-            ztsp = StringNOTDBNull(BPARTIKEL_ARTNR.Text, "") & " - " & StringNOTDBNull(BPArtikel.Fields("Suchbeg").Text, "")
-            ComboBPVorschauDemoArtikNr.Items.Add(ztsp)
+            ComboBPVorschauDemoArtikNr.Items.Add(StringNOTDBNull(BPARTIKEL_ARTNR.Text, "") & " - " & StringNOTDBNull(BPArtikel.Fields("Suchbeg").Text, ""))
 
             j += 1
             BPArtikel.Next()

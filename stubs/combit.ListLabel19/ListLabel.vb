@@ -210,7 +210,7 @@ Namespace combit.ListLabel19
                 Dim ergebnis As DialogResult
                 Dim besitzer As Control = Nothing
                 If parentHandle <> IntPtr.Zero Then besitzer = Control.FromHandle(parentHandle)
-                If besitzer IsNot Nothing Then besitzer = If(CType(besitzer.FindForm(), Control), besitzer)
+                If besitzer IsNot Nothing Then besitzer = If(besitzer.FindForm(), besitzer)
                 dlg.Platzieren(If(besitzer IsNot Nothing AndAlso besitzer.Visible, besitzer.RectangleToScreen(besitzer.ClientRectangle), Rectangle.Empty))
                 If besitzer IsNot Nothing Then
                     ergebnis = dlg.ShowDialog(besitzer)

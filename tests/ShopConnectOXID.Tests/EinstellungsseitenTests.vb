@@ -82,7 +82,7 @@ Public Class EinstellungsseitenTests
             Assert.True(SMTPProtokollParameter.SMTPPort > 0)
             Assert.Equal("geheim", SMTPProtokollParameter.AuthPassword)
             Assert.True(SMTPProtokollParameter.EmailNotice_Hard_Error)
-            Assert.NotEqual("geheim", CStr(FBGetOneStringValue("select coalesce(PASSWORDVALUE, '') from APPPARAMETER where PARANAME='SMTPAUTHPASSWORD'", "")))
+            Assert.NotEqual("geheim", FBGetOneStringValue("select coalesce(PASSWORDVALUE, '') from APPPARAMETER where PARANAME='SMTPAUTHPASSWORD'", ""))
 
             Dim Seite As FrmEinstAllgMail = Oeffnen(Of FrmEinstAllgMail)()
             Try
