@@ -1079,7 +1079,7 @@ L4:
                     'hier mypos mit der Anzahl Positionen im Shop vergleichen - wenn gleich buchen, sonst nicht
                     If (mypos - mysonderartnrcounter) = AnAbgleichVorgangPositionenzahl Then
 
-                        BPSpecialObjectVorgangBuchen = BPapp.GetSpecialObject(CType(1, BpNT.SpecialObjects))
+                        BPSpecialObjectVorgangBuchen = BPapp.GetSpecialObject(BpNT.SpecialObjects.soVorgang)
                         BPSpecialObjectVorgangBuchen.Edit(sBPVorgang)
                         Try
                             If BPSpecialObjectVorgangBuchen.Buchen = True Then

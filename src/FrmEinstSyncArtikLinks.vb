@@ -242,8 +242,8 @@ Public Class FrmEinstSyncArtikLinks
         Dim strHinweis As String = ""
 
         intType = CType(33554432, combit.ListLabel19.LlFieldType)
-        LL.Core.LlSetOption(CType(8, combit.ListLabel19.LlOption), 0)
-        LL.Core.LlSetOption(CType(9, combit.ListLabel19.LlOption), 0)
+        LL.Core.LlSetOption(combit.ListLabel19.LlOption.HelpAvailable, 0)
+        LL.Core.LlSetOption(combit.ListLabel19.LlOption.SortVariables, 0)
 
         strRef = txtArtikLinkUebernehmen.Text
 
@@ -399,8 +399,8 @@ Public Class FrmEinstSyncArtikLinks
         Dim strDatenfeld As String = ""
 
         intType = CType(268435456, combit.ListLabel19.LlFieldType)
-        LL.Core.LlSetOption(CType(8, combit.ListLabel19.LlOption), 0)
-        LL.Core.LlSetOption(CType(9, combit.ListLabel19.LlOption), 0)
+        LL.Core.LlSetOption(combit.ListLabel19.LlOption.HelpAvailable, 0)
+        LL.Core.LlSetOption(combit.ListLabel19.LlOption.SortVariables, 0)
 
         Select Case DirectCast(sender, Global.PureComponents.EntrySet.Controls.Button).Name.ToUpper
             Case "CMDLL_FX_OXURLLINK"

@@ -86,7 +86,7 @@ Public Class FrmEinstSyncArtikWasserzeichen
         ' fast on large article tables. Records whose image type is -1 are skipped. x and
         ' Maxanzeigen start at 0.
         Do Until BPArtikel.Eof Or x >= 100 Or Maxanzeigen >= 10
-            If CType(BPArtikel.Fields("Bild").GetEditObject(CType(4, BpNT.EditTyp)), BpNT.IAutoImage).ImageType <> -1 Then
+            If CType(BPArtikel.Fields("Bild").GetEditObject(BpNT.EditTyp.etBild), BpNT.IAutoImage).ImageType <> BPBildType.EMPTY Then
                 ComboWatermark_BPARTNR.Items.Add(StringNOTDBNull(BPARTIKEL_ARTNR.Text, ""))
                 Maxanzeigen += 1
             End If

@@ -189,8 +189,8 @@ Public Class FrmEinstSyncVorgangSonderArtNr
             vFeldtyp = CType(&H8000000, combit.ListLabel19.LlFieldType) ' sonst normal
         End If
 
-        LL19.LL.Core.LlSetOption(CType(8, combit.ListLabel19.LlOption), 0)
-        LL19.LL.Core.LlSetOption(CType(9, combit.ListLabel19.LlOption), 0)
+        LL19.LL.Core.LlSetOption(combit.ListLabel19.LlOption.HelpAvailable, 0)
+        LL19.LL.Core.LlSetOption(combit.ListLabel19.LlOption.SortVariables, 0)
 
         vVorschautext = DirectCast(AktuellesControl, PureComponents.EntrySet.Controls.EditBox).Text
         vVorschaufeldname = ""

@@ -91,7 +91,7 @@ Module mdlBPKonstBilder
                 Return Bild
             End If
 
-            BildObjekt = CType(BPTabelle.Fields(Feldname).GetEditObject(CType(4, BpNT.EditTyp)), BpNT.IAutoImage)
+            BildObjekt = CType(BPTabelle.Fields(Feldname).GetEditObject(BpNT.EditTyp.etBild), BpNT.IAutoImage)
             Bild.GET_Bildtyp = CType(BildObjekt.ImageType, BPBildType)
             If Bild.GET_Bildtyp = BPBildType.EMPTY Then Return Bild
 

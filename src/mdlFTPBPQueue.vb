@@ -865,7 +865,7 @@ Module mdlFTPBPQueue
                     ' Documents are looked up through the ID index by the ID stored in NR. An ID
                     ' that is not found goes to Aufloeser, which deletes the shop media URL for
                     ' the entry's shop ID.
-                    BPFTPSpecialObjectDokument2 = CType(BPapp.GetSpecialObject(CType(2, BpNT.SpecialObjects)), BpNT.IAutoDokument2)
+                    BPFTPSpecialObjectDokument2 = CType(BPapp.GetSpecialObject(BpNT.SpecialObjects.cDokument), BpNT.IAutoDokument2)
                     BPFTPSpecialObjectDokument2.InitDB(BPArtikelFTP)
                     CType(BPFTPSpecialObjectDokument2.DataSet.Indices("ID"), BpNT.IAutoIndex).Select()
                     BPFTPSpecialObjectDokument2.DataSet.SetKey()

@@ -247,7 +247,7 @@ Partial Module mdlShopConnectOXID
             Exit Function
         End If
 
-        BPSpecialObjectVorgangAnlegen = CType(BPapp.GetSpecialObject(1), BpNT.IAutoVorgang)
+        BPSpecialObjectVorgangAnlegen = CType(BPapp.GetSpecialObject(BpNT.SpecialObjects.soVorgang), BpNT.IAutoVorgang)
         ' There are three attempts in total. Cancel discards the failed Append before the next
         ' try, and 5 seconds pass between attempts, so at most 10 seconds of waiting. The
         ' collected error text is logged only when the third attempt also fails.

@@ -426,13 +426,13 @@ Partial Module mdlShopConnectOXID
                 ' The price is written after the mapping loop, so no mapping row can overwrite it
                 ' afterwards. When no price formula exists, this block is skipped and the price
                 ' stored with the article stays.
-                BPBetragGrp = CType(BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Fields("EPr").GetEditObject(2), AutoBetragGrp)
+                BPBetragGrp = CType(BPSpecialObjectVorgangAnlegen.Positionen.DataSet.Fields("EPr").GetEditObject(BpNT.EditTyp.etBetrag), AutoBetragGrp)
                 ' The same number is stored as gross or net, depending on the mode of the amount
                 ' group.
                 If BPBetragGrp.IstBrutto Then
-                    BPBetragGrp.GesBrutto = CDbl(preis)
+                    BPBetragGrp.GesBrutto = preis
                 Else
-                    BPBetragGrp.GesNetto = CDbl(preis)
+                    BPBetragGrp.GesNetto = preis
                 End If
                 BPBetragGrp.Save()
             End If

@@ -8,8 +8,7 @@ Imports System.Windows.Forms
 
 Namespace combit.ListLabel19
 
-    ''' <summary>Options for LlCore.LlSetOption. The numbers are the stand-in's own; the program
-    ''' also passes 8 and 9 directly where it means HelpAvailable and SortVariables.</summary>
+    ''' <summary>Options for LlCore.LlSetOption. The numbers are the stand-in's own.</summary>
     Public Enum LlOption
         HelpAvailable = 8
         SortVariables = 9
