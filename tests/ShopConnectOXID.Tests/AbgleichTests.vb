@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports FirebirdSql.Data.FirebirdClient
 Imports MySql.Data.MySqlClient
 
-' Issue 12: the sync jobs end to end through the sync window FrmAbgleich (and the prerequisites
+' The sync jobs end to end through the sync window FrmAbgleich (and the prerequisites
 ' check), on the stand-ins: büro+ with its sample data, MariaDB as the shop (database oxid), the
 ' shop's FTP folder and PHP server of start.sh. The settings are those a user enters on the
 ' settings pages (selection fields, field lists read with "Feldliste aktualisieren", formulas),

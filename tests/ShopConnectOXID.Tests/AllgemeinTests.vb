@@ -3,7 +3,7 @@ Imports System.IO
 Imports FirebirdSql.Data.FirebirdClient
 Imports MySql.Data.MySqlClient
 
-' Issue 11: the program's own general logic. The watermark page's preview, the log sent by
+' The program's own general logic. The watermark page's preview, the log sent by
 ' e-mail from the page "Diagnose", the precheck on a settings database fresh from the schema,
 ' the demo state of the licence check, the stored passwords' encryption rules and the order
 ' folders read from the shop's oxconfig. Settings database: a fresh one (EinstellungenDatenbank);

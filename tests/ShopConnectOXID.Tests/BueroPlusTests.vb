@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Xml.Linq
 
-' Issue 5: büro+ (the BpNT stand-in) as the program reaches it: the splash screen finds büro+ and
+' Büro+ (the BpNT stand-in) as the program reaches it: the splash screen finds büro+ and
 ' its version, the DB sync reads büro+ articles and categories into the SYNC_N tables, the sync
 ' settings page previews a büro+ demo record, Wartung -> Migration von SW5 links shop users to
 ' büro+ contacts and clears the links; and the order-status rule on the "done" flag.

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports FirebirdSql.Data.FirebirdClient
 
-' Issue 4: the settings database. Each settings page keeps what was typed across a restart (the
+' The settings database. Each settings page keeps what was typed across a restart (the
 ' page is created as the navigator does, its controls set, closed - which saves - and created
 ' again), the maintenance jobs on "Zeiten" and the page "FBSql". All of it runs on a database
 ' made fresh from src/Datenbank/ShopConnectOXID.sql, as start.sh makes it, with the program's

@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.IO
 Imports MySql.Data.MySqlClient
 
-' Issue 10: the settings and maintenance pages that the settings navigator opens by name. Each
+' The settings and maintenance pages that the settings navigator opens by name. Each
 ' page is opened as the navigator does, worked through its controls and buttons, closed (which
 ' saves) and opened again; what it saved is read back the way the code that uses it reads it.
 ' The settings database is a fresh one (EinstellungenDatenbank), büro+ a fresh copy of the

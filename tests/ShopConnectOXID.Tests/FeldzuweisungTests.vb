@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports FirebirdSql.Data.FirebirdClient
 Imports MySql.Data.MySqlClient
 
-' Issue 8: the field-mapping editor FrmEinstSync in its modes, the Artikel pages' formulas and
+' The field-mapping editor FrmEinstSync in its modes, the Artikel pages' formulas and
 ' the Vorgang -> Sondernummer page, each created and worked as the settings navigator opens them.
 Public Class FeldzuweisungTests
 

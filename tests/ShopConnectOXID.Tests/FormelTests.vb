@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Globalization
 Imports combit.ListLabel19
 
-' Issue 8: the formula engine (List & Label stand-in) on the program's own formulas, and the
+' The formula engine (List & Label stand-in) on the program's own formulas, and the
 ' field-mapping rules around it (used identifiers, the variables a sync needs, inactive mappings).
 Public Class FormelTests
 

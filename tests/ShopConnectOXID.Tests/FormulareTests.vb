@@ -3,7 +3,7 @@ Imports FirebirdSql.Data.FirebirdClient
 Imports MySql.Data.MySqlClient
 Imports PureComponents.EntrySet.Lists
 
-' Issue 3: the windows open from where the program opens them (main menu, settings navigator,
+' The windows open from where the program opens them (main menu, settings navigator,
 ' buttons of the sync window) and show their controls; grid clicks and selections reach the
 ' forms' handlers. The main window is shown as after the login (started with /noAuto).
 Public Class FormulareTests
@@ -234,7 +234,7 @@ Public Class FormulareTests
         Assert.True(Diagnose.Visible)
         Assert.True(Diagnose.cmdDBSync.Visible)
 
-        ' Issue 19: the given SQL names the table "Shopconnect"; the customer links go, the rest stays.
+        ' The given SQL names the table "Shopconnect"; the customer links go, the rest stays.
         AbgleichTests.MySQL_verbinden()
         MariaDB_Wert("insert into shopconnect (oxtable, oxid, oxreffieldname, oxrefid) values ('oxorder', 'diagorder', 'oxuserid', 'diagkunde'), ('oxorder', 'diagorder', 'oxid', 'diagorder')")
         Diagnose.cmdDeleteDubletten.PerformClick()

@@ -1,7 +1,7 @@
 Imports System.Drawing
 Imports MySql.Data.MySqlClient
 
-' Issue 7: the OXID shop database (MariaDB, started by start.sh) and the jobs run on it: the
+' The OXID shop database (MariaDB, started by start.sh) and the jobs run on it: the
 ' settings page "OXID MySQL", Statistik, Wartung → Prüfungen with its repairs, Kategoriebaum neu
 ' aufbauen, the import-marker correction (order mode), Wartung → Tests and the MySql page.
 ' The settings point at MariaDB as a user enters them; each test puts its own shop rows in

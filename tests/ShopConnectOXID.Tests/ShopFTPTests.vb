@@ -1,6 +1,6 @@
 Imports System.IO
 
-' Issue 9: the shop's FTP server (settings page, PHP script, browser, media queue, thumbnails),
+' The shop's FTP server (settings page, PHP script, browser, media queue, thumbnails),
 ' its web server (shop cache), the SSH tunnel to the shop database and RTF texts as HTML.
 ' The services are those of start.sh: FTP 127.0.0.1:2121 (shop/shop) and PHP 127.0.0.1:8088 on
 ' the shop folder, SSH 127.0.0.1:2222 (shopssh/shopssh), MariaDB 127.0.0.1:3306 (oxid/oxid).

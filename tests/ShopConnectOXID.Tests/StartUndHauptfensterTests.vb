@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports FirebirdSql.Data.FirebirdClient
 
-' Issue 6: from the start to the main window, the main window's menu and the start parameters.
+' From the start to the main window, the main window's menu and the start parameters.
 ' The jobs that end the program (Programm_beenden calls End) run the built exe as a process of its
 ' own: in a folder of its own (under Mono its CommonAppDataFolder: INI, log, büro+ data) on a
 ' settings database made fresh from src/Datenbank/ShopConnectOXID.sql. Its windows are found on the
