@@ -123,7 +123,7 @@ Partial Public Class FrmAbgleich
             sqlOXUser = sqlOXUser & " (oxuser.oxid Not in (Select shopconnect.oxrefid from shopconnect where shopconnect.oxreffieldname ='oxuserid' group by oxrefid))  AND "
             sqlOXUser = sqlOXUser & " (oxuser.oxtimestamp >= '" & lastSyncTime.ToString("yyyy-MM-dd HH:mm:ss") & "'));"
             Protokoll.WriteEntry(sqlOXUser, 10)
-            mdlMySQLDatenbank.MySQLFillDataset("OXUSER", 350, "", sqlOXUser, "")
+            mdlMySQLDatenbank.MySQLFillDataset("OXUSER", MySQLDataAdapter_OXUser, "", sqlOXUser, "")
             ' If the fill left no table "OXUSER", Tables returns Nothing and reading Rows throws.
             ' That exit stores no new sync time.
             Try
@@ -204,15 +204,15 @@ Partial Public Class FrmAbgleich
                         If FZAufrufen = False Then
 
                             FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ADRESSE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' " & " and invisible=0 order by feldname;"
-                            mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", FZFilter, "", Nothing, Nothing)
+                            mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", FZFilter, "", Nothing, Nothing)
                             FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", FZFilter, "", Nothing, Nothing)
+                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", FZFilter, "", Nothing, Nothing)
                             FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", FZFilter, "", Nothing, Nothing)
+                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", FZFilter, "", Nothing, Nothing)
                             FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", FZFilter, "", Nothing, Nothing)
+                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", FZFilter, "", Nothing, Nothing)
                             FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", FZFilter, "", Nothing, Nothing)
+                            mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", FZFilter, "", Nothing, Nothing)
                             FZAufrufen = True
                         End If
                         OXUserAID = 0
@@ -309,15 +309,15 @@ Partial Public Class FrmAbgleich
                 ' The _OHNEKK mappings go into the same dataset table names the first loop used,
                 ' so this step must come after that loop is finished.
                 FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ADRESSE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", FZFilter, "", Nothing, Nothing)
+                mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", FZFilter, "", Nothing, Nothing)
                 FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", FZFilter, "", Nothing, Nothing)
+                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", FZFilter, "", Nothing, Nothing)
                 FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", FZFilter, "", Nothing, Nothing)
+                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", FZFilter, "", Nothing, Nothing)
                 FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", FZFilter, "", Nothing, Nothing)
+                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", FZFilter, "", Nothing, Nothing)
                 FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", FZFilter, "", Nothing, Nothing)
+                mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", FZFilter, "", Nothing, Nothing)
 
                 rekordAnzahlDS = UserOhneKKList.Count
                 zählerDS = 0
@@ -406,15 +406,15 @@ Partial Public Class FrmAbgleich
 
 
                     FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ADRESSE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' " & " and invisible=0 order by feldname;"
-                    mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", FZFilter, "", Nothing, Nothing)
+                    mdlFBDatenbank.FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", FZFilter, "", Nothing, Nothing)
                     FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", FZFilter, "", Nothing, Nothing)
+                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", FZFilter, "", Nothing, Nothing)
                     FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", FZFilter, "", Nothing, Nothing)
+                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", FZFilter, "", Nothing, Nothing)
                     FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", FZFilter, "", Nothing, Nothing)
+                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", FZFilter, "", Nothing, Nothing)
                     FZFilter = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE'" & " and invisible=0 order by feldname;"
-                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", FZFilter, "", Nothing, Nothing)
+                    mdlFBDatenbank.FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", FZFilter, "", Nothing, Nothing)
                     FZAufrufen = True
                 End If
                 OXUserAID = 0

@@ -610,7 +610,7 @@ continueRows:
                 s = s & " `oxobject2group`"
                 s = s & " Left OUTER JOIN `oxgroups` ON (`oxobject2group`.`OXGROUPSID` = `oxgroups`.`OXID`)"
                 s = s & " where oxobject2group.OXOBJECTID='" & ASP_RE_OXID & "';"
-                MySQLFillDataset("oxobject2group", 544, "", s, "")
+                MySQLFillDataset("oxobject2group", mysqldataadapter_oxobject2group, "", s, "")
                 For Each GruppenRow As DataRow In MySQLDataset.Tables("oxobject2group").Rows
                     If NewuserSCO.ContainsKey("SCOADRGRP_" & GruppenRow("OXTITLE").ToString) Then
                         'Die Shopconnectoption wird in dieser datenbank gefunden. 

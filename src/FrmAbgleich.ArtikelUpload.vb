@@ -551,7 +551,7 @@ nächster_durchgang:
         ' The table is filled as "sync_n_Artikel" but read below as "SYNC_N_ARTIKEL". DataSet
         ' resolves the name without regard to case as long as only one table matches. A
         ' missing table is caught and counted as 0 rows.
-        FBFillDataset("sync_n_Artikel", 31, "", sqlstring, "", Nothing, Nothing)
+        FBFillDataset("sync_n_Artikel", FBDataadapter_sync_n_Artikel, "", sqlstring, "", Nothing, Nothing)
         ' Only active, visible upload mappings for oxarticles, oxartextends and article SEO
         ' data are loaded. Column names and values are appended in the same pass, so the sort
         ' order keeps both lists aligned.
@@ -1765,7 +1765,7 @@ nächstesFeld:
                 If CSProgrammLizenz.EnterpriseEdition = True Then
                     Protokoll.WriteEntry("CS:Enterprise Lizenz gefunden. Shubshopeinstellungen werden vom Hauptartikel übernommen.", ProtokollStufe.PRO_Variablen)
                     sqlstring_OX = "Select oxshopid from oxarticles2shop where oxarticles2shop.oxmapobjectid=" & ID_Hauptart_BP & ";"
-                    MySQLFillDataset("oxarticles2shop", 536, "", sqlstring_OX, "")
+                    MySQLFillDataset("oxarticles2shop", MySQLDataAdapter_OXarticles2Shop, "", sqlstring_OX, "")
                     If IsNothing(MySQLDataset.Tables("oxarticles2shop")) = False Then
                         For Each ur As DataRow In MySQLDataset.Tables("oxarticles2shop").Rows
                             TempShopIDHashset.Add(CType(ur("oxshopid"), Integer))
@@ -2062,7 +2062,7 @@ letzteZeile:
         sqlstring_OX = sqlstring_OX & " group by oxid,oxcatnid"
         ' With the outer joins, an attribute without articles or categories comes back with a
         ' NULL OXCATNID. ToString turns that into an empty category ID in the inserted row.
-        MySQLFillDataset("oxobject2attribute", 410, "", sqlstring_OX, "")
+        MySQLFillDataset("oxobject2attribute", MySQLDataAdapter_OXObject2attribute, "", sqlstring_OX, "")
 
         sqlstring_OX = "insert into oxcategory2attribute (OXID,OXOBJECTID,OXATTRID,OXSORT) values "
         sqlstring_Head = sqlstring_OX
@@ -2096,7 +2096,7 @@ letzteZeile:
 
         'hier werden die Varianten mit der freien Eingabe durchgegangen und die Werte in die Datenbank geschrieben.
         sqlstring_OX = "select * from oxarticles where oxvarname<>'' and oxvarcount=0;"
-        MySQLFillDataset("VARIANTEN", 320, "", sqlstring_OX, "")
+        MySQLFillDataset("VARIANTEN", MySQLDataAdapter_Varianten, "", sqlstring_OX, "")
 
         For Each dzeile In MySQLDataset.Tables("VARIANTEN").Rows
             OXID_UPDATE_VARFELDER(StringNOTDBNull(dzeile("OXARTNUM"), ""))
@@ -2109,7 +2109,7 @@ letzteZeile:
 Deletejmp:
         sqlstring = "Select * from sync_o_articles where sync_o_articles.change='D';"
 
-        FBFillDataset("sync_o_articles", 50, "", sqlstring, "", Nothing, Nothing)
+        FBFillDataset("sync_o_articles", FBDataadapter_sync_o_articles, "", sqlstring, "", Nothing, Nothing)
         anzahl = FBDataset.Tables("sync_o_articles").Rows.Count
         If anzahl = 0 Then GoTo weiter
         Protokoll.WriteEntryProcedure(anzahl.ToString & " Artikel löschen ? -----------------------------------------------------------------------------", ProtokollStufe.PRO_Einsprung)

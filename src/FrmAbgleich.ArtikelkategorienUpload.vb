@@ -214,11 +214,11 @@ Partial Public Class FrmAbgleich
 
         ' Die Kategorien lesen, bei denen Änderungen bzw. Neueinträge durchzuführen sind.
         SQLstring1 = "Select nr,KatID,change,ltzaend from sync_n_ArtikelKategorien where sync_n_artikelkategorien.change='N' or sync_n_artikelkategorien.change='C';"
-        FBFillDataset("sync_n_ArtikelKategorien", 30, "", SQLstring1, "", Nothing, Nothing)
+        FBFillDataset("sync_n_ArtikelKategorien", FBDataadapter_sync_n_ArtikelKategorien, "", SQLstring1, "", Nothing, Nothing)
 
         ' Die Feldzuweisungen für die Kategorien lesen
         SQLstring1 = "Select * from Feldzuweisungen where (zielTabelle='oxcategories' or (Quelltabelle='ARTIKELKATEGORIEN' and Zieltabelle='oxobject2seodata')) and char_length(FELDZUWEISUNG )>0 and UPPER(INAKTIV)<>'TRUE' and UPORDOWN='UP' and invisible=0 Order by Feldname;"
-        FBFillDataset("Feldzuweisungen_OXCATEGORIES", 90, "", SQLstring1, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_OXCATEGORIES", FBDataAdapter_FELDZUWEISUNGEN_OXCATEGORIES, "", SQLstring1, "", Nothing, Nothing)
 
         ' Anzahl neue / geänderte Kategorien ermitteln
         Anzahl_Kategorien = FBDataset.Tables("SYNC_N_ARTIKELKATEGORIEN").Rows.Count
@@ -868,7 +868,7 @@ KategorieFertig:
 
         ' Die zu löschenden Kategorien lesen
         SQLstring1 = "Select * from sync_o_categories where sync_o_categories.change='D';"
-        FBFillDataset("sync_o_categories", 40, "", SQLstring1, "", Nothing, Nothing)
+        FBFillDataset("sync_o_categories", FBDataadapter_sync_o_categories, "", SQLstring1, "", Nothing, Nothing)
         Anzahl_löschkategorien = FBDataset.Tables("sync_o_categories").Rows.Count
         Meldung = Anzahl_löschkategorien.ToString & " Kategorien sollen gelöscht werden."
         BGWProgress.Art = BGWProgressArt.DGVSTATUSMELDUNG

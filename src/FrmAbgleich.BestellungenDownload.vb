@@ -94,7 +94,7 @@ Partial Public Class FrmAbgleich
 
         Protokoll.WriteEntry("Bestellungen: " & vbNewLine & sSql, 10)
 
-        MySQLFillDataset("OXNEUBESTELLUNG", 400, "", sSql, "")
+        MySQLFillDataset("OXNEUBESTELLUNG", MySQLDataAdapter_OXNeubestellung, "", sSql, "")
 
         Try
 
@@ -149,7 +149,7 @@ Partial Public Class FrmAbgleich
                 & "UPPER(Feldzuweisungen.inaktiv)='FALSE' " _
                 & " and invisible=0 order by feldname;"
 
-            FBFillDataset("FELDZUWEISUNGEN_VORGANG", 180, "", FBIDCRITERION, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_VORGANG", FBDataADapter_Feldzuweisungen_VORGANG, "", FBIDCRITERION, "", Nothing, Nothing)
 
             'Auch die Feldzuweisungen zur Vorgangposition einlesen:
 
@@ -158,7 +158,7 @@ Partial Public Class FrmAbgleich
                 & "UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
 
 
-            FBFillDataset("Feldzuweisungen_VORGANGPOSITION", 190, "", FBIDCRITERION, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_VORGANGPOSITION", FBDataADapter_Feldzuweisungen_VORGANGPOSITION, "", FBIDCRITERION, "", Nothing, Nothing)
 
             boolDownOk = True
 
@@ -263,7 +263,7 @@ Partial Public Class FrmAbgleich
 
                     sSql &= " oxorder.oxid='" + MySqlHelper.EscapeString(orderid) + "' GROUP BY `oxorder`.`OXID`;"
 
-                    If MySQLFillDataset("oxorder", 370, "", sSql, "") = False Then
+                    If MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", sSql, "") = False Then
                         Protokoll.WriteErrorEntry("Es gab einen Fehler beim Versuch alle Werte der Besellung einzulesen: " & vbNewLine & sSql)
                         GoTo L2
                     End If
@@ -480,7 +480,7 @@ Prüfeadressen:
                 & " and invisible=0 order by feldname;"
 
 
-            FBFillDataset("FELDZUWEISUNGEN_VORGANG", 180, "", FBIDCRITERION, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_VORGANG", FBDataADapter_Feldzuweisungen_VORGANG, "", FBIDCRITERION, "", Nothing, Nothing)
 
 
             'Auch die Feldzuweisungen zur Vorgangposition einlesen:
@@ -490,7 +490,7 @@ Prüfeadressen:
                 & "UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
 
 
-            FBFillDataset("Feldzuweisungen_VORGANGPOSITION", 190, "", FBIDCRITERION, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_VORGANGPOSITION", FBDataADapter_Feldzuweisungen_VORGANGPOSITION, "", FBIDCRITERION, "", Nothing, Nothing)
 
         End If
 
@@ -512,7 +512,7 @@ Prüfeadressen:
 
         Protokoll.WriteEntryProcedure("Bestellpositionen:" & vbNewLine & sSql, 10)
 
-        MySQLFillDataset("OXNEUBESTELLUNGPOS", 401, "", sSql, "")
+        MySQLFillDataset("OXNEUBESTELLUNGPOS", MySQLDataAdapter_OXNeubestellungpos, "", sSql, "")
 
         Try
             ItemCounter = MySQLDataset.Tables("OXNEUBESTELLUNGPOS").Rows.Count
@@ -721,7 +721,7 @@ Sonderartikelnummer:
                 ' error.
                 sSql &= "(Select oxid from shopconnect where screference='sonderartnr" & i.ToString & "')"
 
-                MySQLFillDataset("OXSONDERARTNR", 460, "", sSql, "")
+                MySQLFillDataset("OXSONDERARTNR", MySQLDataAdapter_OXSonderartnr, "", sSql, "")
 
                 Try
 

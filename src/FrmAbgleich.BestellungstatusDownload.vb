@@ -42,7 +42,7 @@ Partial Public Class FrmAbgleich
                 "order by Ablaufbestellstatus.pos;"
 
         ' Rules are read sorted by pos. That order decides which rule wins for an order.
-        FBFillDataset("Ablaufbestellstatus", 220, "", SQLstringZahlung, "", Nothing, Nothing)
+        FBFillDataset("Ablaufbestellstatus", FBDataAdapter_AblaufBestellstatus, "", SQLstringZahlung, "", Nothing, Nothing)
         Try
             ' An empty rule table ends the run with a message but still yields Result 100.
             If FBDataset.Tables("Ablaufbestellstatus").Rows.Count = 0 Then
@@ -94,7 +94,7 @@ Partial Public Class FrmAbgleich
             GoTo vorcancelletzmal
         End If
         mdlAllgemein.Protokoll.WriteEntry(SQLstring, 10)
-        MySQLFillDataset("OXORDER", 370, "", SQLstring, "")
+        MySQLFillDataset("OXORDER", MySQLDataAdapter_OXOrder, "", SQLstring, "")
 
         Try
             ' A missing OXORDER table is treated as zero orders.

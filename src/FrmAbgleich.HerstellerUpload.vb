@@ -49,7 +49,7 @@ Partial Public Class FrmAbgleich
         BGW.ReportProgress(0, BGWBP)
 
         SQL = "Select * from sync_n_hersteller where ltzaend='1900.01.01';"
-        FBFillDataset("SYNC_N_HERSTELLER", 60, "", SQL, "", Nothing, Nothing)
+        FBFillDataset("SYNC_N_HERSTELLER", FBDataAdapter_SYNC_N_Hersteller, "", SQL, "", Nothing, Nothing)
         'Sync_x_data Füllen
         If FBDataset.Tables("SYNC_N_HERSTELLER").Rows.Count = 0 Then
             Protokoll.WriteEntryProcedure("Keine neuen Hersteller zur Synchronisation vorhanden.", 999)
@@ -83,7 +83,7 @@ Partial Public Class FrmAbgleich
         SQL = "Select WSHOPID,AdrNR,change,ltzaend from sync_n_Hersteller where " &
               "sync_n_Hersteller.change='N' or " &
               "sync_n_Hersteller.change='C';"
-        FBFillDataset("sync_n_Hersteller", 60, "", SQL, "", Nothing, Nothing)
+        FBFillDataset("sync_n_Hersteller", FBDataAdapter_SYNC_N_Hersteller, "", SQL, "", Nothing, Nothing)
         'Die Feldzuweisungen holen
         SQL = "Select * from Feldzuweisungen where " &
                      "(zielTabelle='oxmanufacturers' " &

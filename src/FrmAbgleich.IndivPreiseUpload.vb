@@ -330,7 +330,7 @@ ExitedIfAdrNummerIsNothing:
         SQLInsertUpdate = "Select ASPIDARTID,AdrNr,ArtNr,Change,Ltzaend,Preis from sync_n_IndivPreise where sync_n_IndivPreise.change='N' or sync_n_IndivPreise.change='C';"
 
         ' Only new and changed rows are loaded; rows without a marking are left as they are.
-        FBFillDataset("sync_n_IndivPreise", 233, "", SQLInsertUpdate, "", Nothing, Nothing)
+        FBFillDataset("sync_n_IndivPreise", FBDataAdapter_Sync_N_IndivPreise, "", SQLInsertUpdate, "", Nothing, Nothing)
 
         MaxZeilen = FBDataset.Tables("sync_n_IndivPreise").Rows.Count
 
@@ -478,7 +478,7 @@ ExitedIfAdrNummerIsNothing:
         'Abschließende Umsetzung der Löschungen
         SQLInsertUpdate = "Select oxid from sync_o_IndivPreise where sync_o_IndivPreise.change='D';"
 
-        FBFillDataset("sync_o_IndivPreise", 234, "", SQLInsertUpdate, "", Nothing, Nothing)
+        FBFillDataset("sync_o_IndivPreise", FBDataAdapter_Sync_o_IndivPreise, "", SQLInsertUpdate, "", Nothing, Nothing)
 
         Anzahl = FBDataset.Tables("sync_o_IndivPreise").Rows.Count
 

@@ -32,7 +32,7 @@ Public Class FrmAdressDubletten
         Dim AnzahUsers As Integer = 0
 
         ' Loads the flag table USER_DUBLETTE into FBDataset. Both loops below read from it.
-        FBFillDataset("USER_DUBLETTE", 200, "", "", "", Nothing, Nothing)
+        FBFillDataset("USER_DUBLETTE", FBDataAdapter_USER_DUBLETTE, "", "", "", Nothing, Nothing)
 
         AnzahUsers = 0
         ' Builds an OR chain of ids, with single quotes doubled inside each value.
@@ -60,7 +60,7 @@ Public Class FrmAdressDubletten
             ' oxid='b' OR" becomes "... where  oxid='a' OR oxid='b' ", and the trailing space is
             ' harmless.
             Abfrage = Strings.Left(Abfrage, Abfrage.Length - 2)
-            MySQLFillDataset("Dubletten_mitKK", 440, "", Abfrage, "")
+            MySQLFillDataset("Dubletten_mitKK", MySQLDataAdapter_Dubletten_mitKK, "", Abfrage, "")
 
             DGVSHOP_mitKK.DataSource = MySQLDataset.Tables("Dubletten_mitKK")
             DGVSHOP_mitKK.AutoBinding = True
@@ -107,7 +107,7 @@ Public Class FrmAdressDubletten
             TP_OhneKK.Text = "Ohne Kundenkonto (0)"
         Else
             Abfrage = Strings.Left(Abfrage, Abfrage.Length - 2)
-            MySQLFillDataset("Dubletten_ohneKK", 450, "", Abfrage, "")
+            MySQLFillDataset("Dubletten_ohneKK", MySQLDataAdapter_Dubletten_ohneKK, "", Abfrage, "")
 
             DGVShop_OhneKK.DataSource = MySQLDataset.Tables("Dubletten_ohneKK")
             DGVShop_OhneKK.AutoBinding = True
@@ -395,38 +395,38 @@ Public Class FrmAdressDubletten
         If TC_Kundenkonto.SelectedIndex = 0 Then
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ADRESSE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' " &
                       " and invisible=0  order by feldname;"
-            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", Abfrage, "", Nothing, Nothing)
 
             ' An empty AdrNr and 0 create a new ERP address. CmdNeuerAsp passes an existing
             ' AdrNr/AnsNr instead. The third argument is True only for the with-account tab.
             NeueBPAdrNr = BPAdresse_Anlegen(LblOxUserID.Text, False, True, "", 0)
         Else
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ADRESSE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", Abfrage, "", Nothing, Nothing)
 
             NeueBPAdrNr = BPAdresse_Anlegen(LblOxUserID.Text, False, False, "", 0)
         End If
@@ -554,36 +554,36 @@ Public Class FrmAdressDubletten
         If TC_Kundenkonto.SelectedIndex = 0 Then
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ADRESSE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' " &
                       " and invisible=0 order by feldname;"
-            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", Abfrage, "", Nothing, Nothing)
 
             NeueAnsNr = BPAdresse_Anlegen(LblOxUserID.Text, False, True, BPAdrNr, BPAnsNr)
         Else
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ADRESSE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSCHRIFT_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_RE_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", Abfrage, "", Nothing, Nothing)
 
             Abfrage = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.ZielTabelle)='ANSPRECHPARTNER_LI_OHNEKK' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE' and invisible=0 order by feldname;"
-            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", Abfrage, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", Abfrage, "", Nothing, Nothing)
 
             NeueAnsNr = BPAdresse_Anlegen(LblOxUserID.Text, False, False, BPAdrNr, BPAnsNr)
         End If

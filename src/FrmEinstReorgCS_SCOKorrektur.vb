@@ -790,7 +790,7 @@ Public Class FrmEinstReorgCS_SCOKorrektur
 
     Private Sub CmdSQLBefehl_Click(sender As Object, e As EventArgs) Handles CmdSQLBefehl.Click
         Try
-            If MySQLFillDataset("Korrektur", 510, "", TxtSQLBefehl.Text, "") Then
+            If MySQLFillDataset("Korrektur", MySQLDataAdapter_KORREKTUR, "", TxtSQLBefehl.Text, "") Then
                 DGVDarstellen()
                 If RadButton_AlleNeuen.Checked Then
                     Try

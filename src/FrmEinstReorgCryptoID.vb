@@ -1079,7 +1079,7 @@ Abschluss:
         'Prüfung durchführen. 
         'Zunächst die Kategorien in der Liste laden
         SQL = "Select OXID from oxcategories where left(oxcategories.oxid,19)<>'" & IDCrypto & "';"
-        MySQLFillDataset("oxcategories", 533, "", SQL, "")
+        MySQLFillDataset("oxcategories", MySQLDataAdapter_OXCategories, "", SQL, "")
 
         PBarFortschritt.Minimum = 0
         PBarFortschritt.Value = 0
@@ -1204,7 +1204,7 @@ Abschluss:
         ' this step.
         SQL = "Select OXID,oxartnum from oxarticles where left(oxarticles.oxid,19)<>'" & IDCrypto & "';"
 
-        MySQLFillDataset("oxarticles", 374, "", SQL, "")
+        MySQLFillDataset("oxarticles", MySQLDataAdapter_OXArticles, "", SQL, "")
 
         PBarFortschritt.Minimum = 0
         PBarFortschritt.Value = 0
@@ -1511,7 +1511,7 @@ Abschluss:
 
         SQL = "Select OXID,oxtitle from oxmanufacturers where left(oxmanufacturers.oxid,19)<>'" & IDCrypto & "';"
 
-        MySQLFillDataset("oxmanufacturers", 538, "", SQL, "")
+        MySQLFillDataset("oxmanufacturers", MySQLDataAdapter_oxmanufacturers, "", SQL, "")
 
         PBarFortschritt.Minimum = 0
         PBarFortschritt.Value = 0

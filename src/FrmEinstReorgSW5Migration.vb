@@ -179,7 +179,7 @@ Public Class FrmEinstReorgSW5Migration
         ' Items.Contains check above, which limits it to column names read from oxuser in Shown.
         strSelect = "Select oxid," & ComboOXUserAlleFelder.Text & " as sw5id from oxuser;"
         Protokoll.WriteEntry(strSelect, 999)
-        MySQLFillDataset("oxuser", 350, "", strSelect, "")
+        MySQLFillDataset("oxuser", MySQLDataAdapter_OXUser, "", strSelect, "")
         ' A failed read leaves no "oxuser" table in the dataset, so the run stops here.
         If IsNothing(MySQLDataset.Tables("oxuser")) Then
             MessageBox.Show("Es gab einen Fehler beim Versuch die Daten zu lesen: " & strSelect)

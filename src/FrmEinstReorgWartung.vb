@@ -51,7 +51,7 @@ Public Class FrmEinstReorgWartung
         ' attribute, so AnzAttr counts titles, not surplus rows. Example: three attributes titled
         ' the same give one row, and two of them are merged away.
         SQLSelect = "SELECT count(OXid) as anz, oxattribute.oxtitle  FROM oxattribute GROUP BY oxattribute.oxtitle HAVING Anz > 1"
-        MySQLFillDataset("oxattribute", 537, "", SQLSelect, "")
+        MySQLFillDataset("oxattribute", MySQLDataAdapter_OXAttribute, "", SQLSelect, "")
         If IsNothing(MySQLDataset.Tables("oxattribute")) Then
             Protokoll.WriteEntry("Es gab einen Fehler beim Versuch doppelte Attribute zu erkennen: " + SQLSelect, 999)
             CmdAttrDoppelt.Enabled = False
@@ -88,7 +88,7 @@ Public Class FrmEinstReorgWartung
                 SQLSelect = "Select OXID from oxattribute where oxattribute.oxtitle='" + MySqlHelper.EscapeString(StringNOTDBNull(DatRowMaster("oxtitle"), "")) + "' limit 1;"
                 LOGOriginal = MySQLGetStringVALUE(SQLSelect)
                 SQLSelect = "Select OXID from oxattribute where oxattribute.oxtitle='" + MySqlHelper.EscapeString(StringNOTDBNull(DatRowMaster("oxtitle"), "")) + "';"
-                MySQLFillDataset("Korrektur", 510, "", SQLSelect, "")
+                MySQLFillDataset("Korrektur", MySQLDataAdapter_KORREKTUR, "", SQLSelect, "")
                 ' Rows are read under "korrektur" although they were filled as "Korrektur". This
                 ' works because the DataSet falls back to a case-insensitive table lookup, as long
                 ' as no second table differs only in case. The inner fill uses its own table name
@@ -140,7 +140,7 @@ Public Class FrmEinstReorgWartung
         ' query filters on the same field name, so it returns only 'oxuserid' rows whose oxrefid
         ' occurs more than once as an 'oxuserid' entry.
         SQLSelect = "SELECT id, oxrefid FROM shopconnect s1 WHERE s1.oxreffieldname='oxuserid' AND (SELECT count(*) FROM shopconnect WHERE oxreffieldname='oxuserid' and oxrefid = s1.oxrefid) >1"
-        MySQLFillDataset("shopconnect", 541, "", SQLSelect, "")
+        MySQLFillDataset("shopconnect", MySQLDataAdapter_shopconnect, "", SQLSelect, "")
 
         If IsNothing(MySQLDataset.Tables("shopconnect")) Then
             Protokoll.WriteEntry("Es gab einen Fehler beim Versuch doppelte UserID's in der Tabelle ShopConnect zu erkennen: " + SQLSelect, 999)
@@ -247,7 +247,7 @@ Public Class FrmEinstReorgWartung
         SQL = SQL + " `oxcategories2shop`.`OXSHOPID` IS NULL AND"
         SQL = SQL + " `oxcategories`.`oxmapid` IS NOT NULL"
 
-        MySQLFillDataset("oxcategories2shop", 535, "", SQL, "")
+        MySQLFillDataset("oxcategories2shop", MySQLDataAdapter_OXCategories2Shop, "", SQL, "")
         If IsNothing(MySQLDataset.Tables("oxcategories2shop")) Then
             Protokoll.WriteErrorEntry("Es gibt einen Fehler beim Versuch die nicht gültigen oxcategories2shop Zuweisungen zu erkennen." + vbNewLine + SQL)
             LblKat2Shop.Text = "Fehler Kat2Shop -> Protokoll"
@@ -346,7 +346,7 @@ Public Class FrmEinstReorgWartung
         SQL = SQL + " `oxarticles2shop`.`OXSHOPID` IS NULL AND"
         SQL = SQL + "  `oxarticles`.`oxmapid` IS NOT NULL"
 
-        MySQLFillDataset("oxarticles2shop", 536, "", SQL, "")
+        MySQLFillDataset("oxarticles2shop", MySQLDataAdapter_OXarticles2Shop, "", SQL, "")
         If IsNothing(MySQLDataset.Tables("oxarticles2shop")) Then
             Protokoll.WriteErrorEntry("Es gibt einen Fehler beim Versuch die nicht gültigen oxarticles2shop Zuweisungen zu erkennen." + vbNewLine + SQL)
             LblArt2Shop.Text = "Fehler Art2Shop -> Protokoll"
@@ -652,7 +652,7 @@ Abschluss:
         SQL = SQL + " LEFT OUTER JOIN `oxshops` ON (`oxarticles2shop`.`OXSHOPID` = `oxshops`.`OXID`)"
         SQL = SQL + " WHERE"
         SQL = SQL + " `oxshops`.`OXID` IS NULL"
-        MySQLFillDataset("oxarticles2shop", 536, "", SQL, "")
+        MySQLFillDataset("oxarticles2shop", MySQLDataAdapter_OXarticles2Shop, "", SQL, "")
         If IsNothing(MySQLDataset.Tables("oxarticles2shop")) Then
             Protokoll.WriteErrorEntry("Es gibt einen Fehler beim Versuch die nicht gültigen oxarticles2shop Zuweisungen zu erkennen." + vbNewLine + SQL)
             LblUngültigeShopzuweisungArt.Text = "Fehler CheckOXArticles2ShopZuweisung -> Protokoll"
@@ -749,7 +749,7 @@ Abschluss:
         SQL = SQL + " LEFT OUTER JOIN `oxshops` ON (`oxcategories2shop`.`OXSHOPID` = `oxshops`.`OXID`)"
         SQL = SQL + " WHERE"
         SQL = SQL + " `oxshops`.`OXID` IS NULL"
-        MySQLFillDataset("oxcategories2shop", 535, "", SQL, "")
+        MySQLFillDataset("oxcategories2shop", MySQLDataAdapter_OXCategories2Shop, "", SQL, "")
         If IsNothing(MySQLDataset.Tables("oxcategories2shop")) Then
             Protokoll.WriteErrorEntry("Es gibt einen Fehler beim Versuch die nicht gültigen oxcategories2shop Zuweisungen zu erkennen." + vbNewLine + SQL)
             LblUngültigeShopzuweisungKat.Text = "Fehler CheckOXCategories2ShopZuweisung -> Protokoll"

@@ -175,7 +175,7 @@ Public Class FrmEinstReorgZeiten
         Basefolder = CStr(FBHashGetProgrammParameter("FTPROOTFOLDER", FBProgramParameterType.STRING))
         OXPicColmLst = New List(Of String)
 
-        MySQLFillDataset("oxarticles", 374, "", "", "")
+        MySQLFillDataset("oxarticles", MySQLDataAdapter_OXArticles, "", "", "")
 
         If IsNothing(MySQLDataset.Tables("oxarticles")) = False Then
             RekordAnzahl = MySQLDataset.Tables("oxarticles").Rows.Count

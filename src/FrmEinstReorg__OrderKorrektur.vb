@@ -35,7 +35,7 @@ Public Class FrmEinstReorg__OrderKorrektur
         sql = sql & " LEFT OUTER JOIN `shopconnect` ON (`oxorder`.`OXID` = `shopconnect`.`oxrefid` and `shopconnect`.`oxtable`='oxorder')"
         sql = sql & " where shopconnect.oxrefid is null;"
 
-        Call MySQLFillDataset("KORREKTUR", 510, "", sql, "")
+        Call MySQLFillDataset("KORREKTUR", MySQLDataAdapter_KORREKTUR, "", sql, "")
 
         Try
             ' A failed fill can leave the table missing. The resulting exception is handled as

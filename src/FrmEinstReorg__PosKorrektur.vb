@@ -44,7 +44,7 @@ Public Class FrmEinstReorg__PosKorrektur
         ' such a row is what removes it from this list.
         MySQL &= " `shopconnect`.`oxid` IS NULL"
 
-        MySQLFillDataset("KORREKTUR", 510, "", MySQL, "")
+        MySQLFillDataset("KORREKTUR", MySQLDataAdapter_KORREKTUR, "", MySQL, "")
         If IsIDE() Then Protokoll.WriteEntryProcedure("PosKorrektur:" & MySQL, 999)
         ' If the fill failed, the KORREKTUR table may not exist. Reading it here throws, and the
         ' catch hides the controls instead of binding.

@@ -65,7 +65,7 @@ Public Class FrmEinstReorg__SonderArtNrKorrektur
         SQLString &= " WHERE "
         SQLString &= " `shopconnect`.`oxid` is null"
 
-        MySQLFillDataset("KORREKTUR", 510, "", SQLString, "")
+        MySQLFillDataset("KORREKTUR", MySQLDataAdapter_KORREKTUR, "", SQLString, "")
         Try
             ' Reading Rows fails when the fill left no KORREKTUR table. The catch turns that into
             ' a logged error instead of a crash.

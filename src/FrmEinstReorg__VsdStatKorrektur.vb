@@ -29,7 +29,7 @@ Public Class FrmEinstReorg__VsdStatKorrektur
         strSQL += " LEFT OUTER JOIN `shopconnect` ON (`oxorder`.`OXID` = `shopconnect`.`oxid` and shopconnect.screference ='versandstatus')"
         strSQL += " WHERE "
         strSQL += " `shopconnect`.`oxid` is null"
-        MySQLFillDataset("KORREKTUR", 510, "", strSQL, "")
+        MySQLFillDataset("KORREKTUR", MySQLDataAdapter_KORREKTUR, "", strSQL, "")
         Try
             Dim i As Integer
             ' Only probes the table: if the fill left no KORREKTUR table, Tables() returns Nothing

@@ -68,7 +68,7 @@ Partial Public Class FrmEinstSync
         If Not IsNothing(MySQLDataset.Tables("Relationen")) Then
             MySQLDataset.Tables("Relationen").Dispose()
         End If
-        MySQLFillDataset("Relationen", 500, "", Sql, "")
+        MySQLFillDataset("Relationen", MySQLDataAdapter_Relationen, "", Sql, "")
 
         If IsNothing(MySQLDataset.Tables("Relationen")) Then
             MessageBox.Show("Kann keine Einträge finden.")
@@ -172,7 +172,7 @@ Partial Public Class FrmEinstSync
                 Exit Sub
         End Select
 
-        MySQLFillDataset("oxlimit", 532, "", Sql, "")
+        MySQLFillDataset("oxlimit", MySQLDataAdapter_OXLimit, "", Sql, "")
 
         If IsNothing(MySQLDataset.Tables("oxlimit")) Then
             Select Case EinstFormName

@@ -149,7 +149,7 @@ Partial Public Class FrmEinstSync
                 End If
             Case "LILAND"
                 Dim strQuery As String = "Select oxid,oxunnum3 from oxcountry where oxactive=1;"
-                Call MySQLFillDataset("oxcountry", 330, "", strQuery, "")
+                Call MySQLFillDataset("oxcountry", MySQLdataAdapter_OXCountry, "", strQuery, "")
                 strBPAufrufLAND = ""
                 For Each r As DataRow In MySQLDataset.Tables("oxcountry").Rows
                     ' Maps the shop country OXID to its numeric country code. A missing code
@@ -164,7 +164,7 @@ Partial Public Class FrmEinstSync
                 Next
             Case "RELAND"
                 Dim strQuery As String = "Select oxid,oxunnum3 from oxcountry where oxactive=1;"
-                Call MySQLFillDataset("oxcountry", 330, "", strQuery, "")
+                Call MySQLFillDataset("oxcountry", MySQLdataAdapter_OXCountry, "", strQuery, "")
                 strBPAufrufLAND = ""
                 For Each r As DataRow In MySQLDataset.Tables("oxcountry").Rows
                     strBPAufrufLAND &= "IF(oxorder.oxorder_OXBILLCOUNTRYID='" & StringNOTDBNull(r("oxid"), "") & "'," & IntegerNotDBNull(r("oxunnum3"), 276).ToString() & "," & vbCrLf
@@ -321,7 +321,7 @@ Partial Public Class FrmEinstSync
 
             Case "VSDART"
                 Dim strQuery As String = "Select OXID,OXTITLE from oxdeliveryset;"
-                Call MySQLFillDataset("oxdeliveryset", 530, "", strQuery, "")
+                Call MySQLFillDataset("oxdeliveryset", mySQLDataAdapter_OXDeliveryset, "", strQuery, "")
                 ' The VSDART output is a hint text with a sample formula, not a usable formula.
                 ' The user has to edit it and remove the explanations.
                 strBPAufrufLAND = "Es muss eine IF Abfrage zusammengestellt werden ähnlich wie folgt:" & vbCrLf
@@ -356,7 +356,7 @@ Partial Public Class FrmEinstSync
                 strBPAufrufLAND &= "Der gesamte Hinweis-Zusatztext darf in der Feldformel natürlich nicht drin stehen und muss wieder entfernt werden - er dient nur als Hilfestellung. Die Funktion muss direkt mit ""IF"" abfangen und mit "")"" aufhören. Jede Klammer, die geöffnet wird muss auch geschlossen werden!"
             Case "ZAHLBED"
                 Dim strQuery As String = "Select oxid,oxdesc from oxpayments;"
-                Call MySQLFillDataset("oxpayments", 531, "", strQuery, "")
+                Call MySQLFillDataset("oxpayments", mySQLDataAdapter_OXPayments, "", strQuery, "")
 
                 ' With no payment types the text box is not changed.
                 If IsNothing(MySQLDataset.Tables("oxpayments")) OrElse MySQLDataset.Tables("oxpayments").Rows.Count = 0 Then

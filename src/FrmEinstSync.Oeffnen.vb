@@ -66,7 +66,7 @@ Partial Public Class FrmEinstSync
                 Abfrage += " limit 10;"
                 ' All download areas fill the same table name, "oxlimit". The combo loop further
                 ' down reads its rows under that name.
-                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
+                MySQLFillDataset("oxlimit", MySQLDataAdapter_OXLimit, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Adresse --> Download"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
@@ -103,7 +103,7 @@ Partial Public Class FrmEinstSync
                 Abfrage += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,'')) As Wert1"
                 Abfrage += " from `oxorder`"
                 Abfrage += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
+                MySQLFillDataset("oxlimit", MySQLDataAdapter_OXLimit, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Adresse --> Download ohne Kundenkonto"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
@@ -233,7 +233,7 @@ Partial Public Class FrmEinstSync
                 Abfrage += " concat(COALESCE(`oxorder`.`oxbillfname`,''), ' ',COALESCE(`oxorder`.`oxbilllname`,''),' - ', COALESCE(`oxorder`.`oxbillcity`,''),'-',oxorder.oxorderdate) As Wert1"
                 Abfrage += " from oxorder"
                 Abfrage += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
+                MySQLFillDataset("oxlimit", MySQLDataAdapter_OXLimit, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Vorgang --> Vorgang" + vbNewLine
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
@@ -268,7 +268,7 @@ Partial Public Class FrmEinstSync
                 Abfrage += " concat(COALESCE(`oxorderarticles`.`oxartnum`,''), ' ',COALESCE(`oxorderarticles`.`oxtitle`,''),' - ', COALESCE(`oxorderarticles`.`oxtimestamp`,'')) As Wert1"
                 Abfrage += " from oxorderarticles"
                 Abfrage += " limit 10;"
-                MySQLFillDataset("oxlimit", 532, "", Abfrage, "")
+                MySQLFillDataset("oxlimit", MySQLDataAdapter_OXLimit, "", Abfrage, "")
                 If IsNothing(MySQLDataset.Tables("oxlimit")) Then
                     HilfsString = "Fehler beim Öffnen des Formulars: Vorgang --> Vorgangposition"
                     HilfsString += "Die Select Abfrage ergibt 0 Datensätze! (Siehe Protokoll)" & vbNewLine 'CRLF
@@ -427,7 +427,7 @@ auchraus:
         sqlstr += " and invisible=0 "
         sqlstr += " order by feldname;"
 
-        FBFillDataset("FELDZUWEISUNGEN", 120, "", sqlstr, "", Nothing, Nothing)
+        FBFillDataset("FELDZUWEISUNGEN", FBDataAdapter_FELDZUWEISUNGEN, "", sqlstr, "", Nothing, Nothing)
         ' The column index map is rebuilt from the freshly filled table before the grid is bound.
         HashSpaltenindex = Formular_DGVFuellen(Nothing, "")
 

@@ -111,7 +111,7 @@ Partial Public Class FrmEinstSync
                 strSQL &= " GROUP BY `oxuser`.`OXID`"
                 strSQL &= " Limit 1;"
 
-                Call MySQLFillDataset("oxuser", 350, "", strSQL, "")
+                Call MySQLFillDataset("oxuser", MySQLDataAdapter_OXUser, "", strSQL, "")
 
                 ' Two checks are made: first whether a table of this name exists in the dataset at
                 ' all, then whether it holds a row.
@@ -205,7 +205,7 @@ Partial Public Class FrmEinstSync
                 strSQL &= " GROUP BY `oxorder`.`OXID`"
                 strSQL &= " Limit 1;"
 
-                Call MySQLFillDataset("oxorder", 370, "", strSQL, "")
+                Call MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", strSQL, "")
 
                 If IsNothing(MySQLDataset.Tables("oxorder")) Then
                     LblVorschau.Text = "<DIE DEMO OXIDADRESSE KANN NICHT GEFUNDEN WERDEN - BITTE GÜLTIGE ADRNR EINTRAGEN>"
@@ -749,7 +749,7 @@ jump1:
                 strSQL &= " GROUP BY `oxorder`.`OXID`"
                 strSQL &= " Limit 1;"
 
-                Call MySQLFillDataset("oxorder", 370, "", strSQL, "")
+                Call MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", strSQL, "")
 
                 If IsNothing(MySQLDataset.Tables("oxorder")) Then
                     LblVorschau.Text = "<DIE DEMO OXID BESTELLUNG KANN NICHT GEFUNDEN WERDEN - BITTE GÜLTIGE ORDERID EINTRAGEN>"

@@ -68,7 +68,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
 
         ' Apostrophes in the group are doubled so they stay inside the SQL string literal.
         fs = "Select Feldname,Feldzuweisung from Feldzuweisungen where ZielTABELLE='oxprice2article' and pricegroup='" & ComboPriceGroup.Text.Replace("'", "''") & "';"
-        FBFillDataset("Feldzuweisungen_oxprice2article", 70, "", fs, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_oxprice2article", FBDataAdapter_FELDZUWEISUNGEN_OXPRICE2ARTICLE, "", fs, "", Nothing, Nothing)
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -76,7 +76,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
         ' If group 'A' has no rows, nothing is inserted and the boxes keep their text.
         If FBDataset.Tables("Feldzuweisungen_oxprice2article").Rows.Count = 0 Then
             fs = "Select * from Feldzuweisungen where zieltabelle='oxprice2article' and pricegroup='A';"
-            FBFillDataset("Feldzuweisungen_oxprice2article", 70, "", fs, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_oxprice2article", FBDataAdapter_FELDZUWEISUNGEN_OXPRICE2ARTICLE, "", fs, "", Nothing, Nothing)
             If Not IsNothing(FBDataset.Tables("Feldzuweisungen_oxprice2article")) Then
                 For Each r As DataRow In FBDataset.Tables("Feldzuweisungen_oxprice2article").Rows
                     fs = "INSERT INTO Feldzuweisungen (Feldname,Feldtyp,Feldbeschreibung,Quelltabelle,"
@@ -117,7 +117,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
                 Next
             End If
             fs = "Select Feldname,Feldzuweisung from Feldzuweisungen where ZielTABELLE='oxprice2article' and pricegroup='" & ComboPriceGroup.Text.Replace("'", "''") & "';"
-            FBFillDataset("Feldzuweisungen_oxprice2article", 70, "", fs, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen_oxprice2article", FBDataAdapter_FELDZUWEISUNGEN_OXPRICE2ARTICLE, "", fs, "", Nothing, Nothing)
         End If
 
         ' Feldname is compared case-sensitively against lower-case names. A box with no matching

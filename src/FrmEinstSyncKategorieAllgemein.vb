@@ -91,7 +91,7 @@ Public Class FrmEinstSyncKategorieAllgemein
         ComboOXBasisShopID.Items.Clear()
 
         xsql = "Select oxid from oxshops;"
-        Call MySQLFillDataset("OXSHOPS", 376, "", xsql, "")
+        Call MySQLFillDataset("OXSHOPS", MySQLDataAdapter_OXShops, "", xsql, "")
 
         ' If the shop table could not be read, only "oxbaseshop" is offered and nothing is
         ' preselected.

@@ -287,7 +287,7 @@ Public Class FrmEinstSyncVorgangSonderArtNr
 
             ' Debug Info ausgeben
             If IsIde() = True Then Protokoll.WriteEntry(SQL, 999)
-            MySQLFillDataset("oxorder", 370, "", SQL, "")
+            MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", SQL, "")
             Try
                 ' The table is missing when the fill failed. In that case, Rows raises an error
                 ' and the method stops after logging the SQL.

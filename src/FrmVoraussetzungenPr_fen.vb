@@ -1881,7 +1881,7 @@ Public Class FrmVoraussetzungenPrüfen
         ' Only rows that have a non-empty mapping, direction DOWN and inaktiv FALSE are counted.
         ' Zero rows block synchronisation, and a non-zero count adds no row.
         SQLString = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ADRESSE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE';"
-        FBFillDataset("FELDZUWEISUNGEN_ADRESSE", 130, "", SQLString, "", Nothing, Nothing)
+        FBFillDataset("FELDZUWEISUNGEN_ADRESSE", FBDataADapter_Feldzuweisungen_Adresse, "", SQLString, "", Nothing, Nothing)
 
         AnzDS = FBDataset.Tables("FELDZUWEISUNGEN_ADRESSE").Rows.Count
         If AnzDS = 0 Then
@@ -1906,7 +1906,7 @@ Public Class FrmVoraussetzungenPrüfen
         AktuellerProzess += 1
         ' Same rule as for addresses, for invoice addresses.
         SQLString = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE';"
-        FBFillDataset("Feldzuweisungen_Anschrift_RE", 140, "", SQLString, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_Anschrift_RE", FBDataADapter_Feldzuweisungen_Anschrift_RE, "", SQLString, "", Nothing, Nothing)
 
         AnzDS = FBDataset.Tables("Feldzuweisungen_Anschrift_RE").Rows.Count
         If AnzDS = 0 Then
@@ -1933,7 +1933,7 @@ Public Class FrmVoraussetzungenPrüfen
 
         ' Same rule as for addresses, for delivery addresses.
         SQLString = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSCHRIFT_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE';"
-        FBFillDataset("Feldzuweisungen_Anschrift_LI", 150, "", SQLString, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_Anschrift_LI", FBDataADapter_Feldzuweisungen_Anschrift_LI, "", SQLString, "", Nothing, Nothing)
 
         AnzDS = FBDataset.Tables("Feldzuweisungen_Anschrift_LI").Rows.Count
         If AnzDS = 0 Then
@@ -1960,7 +1960,7 @@ Public Class FrmVoraussetzungenPrüfen
         AktuellerProzess += 1
         ' Same rule as for addresses, for invoice contacts.
         SQLString = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_RE' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE';"
-        FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", 160, "", SQLString, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_Ansprechpartner_RE", FBDataADapter_Feldzuweisungen_Ansprechpartner_RE, "", SQLString, "", Nothing, Nothing)
 
         AnzDS = FBDataset.Tables("Feldzuweisungen_Ansprechpartner_RE").Rows.Count
         If AnzDS = 0 Then
@@ -1987,7 +1987,7 @@ Public Class FrmVoraussetzungenPrüfen
 
         ' Same rule as for addresses, for delivery contacts.
         SQLString = "Select * from Feldzuweisungen where UPPER(Feldzuweisungen.zielTabelle)='ANSPRECHPARTNER_LI' and Feldzuweisung<>'' and UPPER(Feldzuweisungen.upordown)='DOWN' and UPPER(Feldzuweisungen.inaktiv)='FALSE';"
-        FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", 170, "", SQLString, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen_Ansprechpartner_LI", FBDataADapter_Feldzuweisungen_Ansprechpartner_LI, "", SQLString, "", Nothing, Nothing)
 
         AnzDS = FBDataset.Tables("Feldzuweisungen_Ansprechpartner_LI").Rows.Count
         If AnzDS = 0 Then
@@ -2054,7 +2054,7 @@ Public Class FrmVoraussetzungenPrüfen
         SQLString = "select * from oxgroups where oxid like 'oxidprice%' order by oxid;"
         ' This query uses whatever shop connection is already open. The connection settings are
         ' rebuilt only further below.
-        NichtleeresResult = MySQLFillDataset("oxgroups", 375, "", SQLString, "")
+        NichtleeresResult = MySQLFillDataset("oxgroups", MySQLDataAdapter_OXGroups, "", SQLString, "")
 
         ' Every check after this point sits in the Else branch. If the group query fails, the
         ' mapping, MySQL, FTP, clock, cache and mandatory-field checks are all skipped, and the
@@ -2799,7 +2799,7 @@ Public Class FrmVoraussetzungenPrüfen
 
             'Hier werden die Pflichtfelder des Feldzuweisungsdialogs geprüft.
             SQLString = "Select * from Feldzuweisungen where UPPER(Pflicht)='TRUE';"
-            FBFillDataset("Feldzuweisungen", 120, "", SQLString, "", Nothing, Nothing)
+            FBFillDataset("Feldzuweisungen", FBDataAdapter_FELDZUWEISUNGEN, "", SQLString, "", Nothing, Nothing)
 
             Try
                 'Pflichtfelder des Feldzuweisungsdialogs prüfen 

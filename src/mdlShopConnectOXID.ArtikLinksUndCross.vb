@@ -303,7 +303,7 @@ Partial Module mdlShopConnectOXID
         SQLCmd = "Select oxobjectid from oxobject2article where oxarticlenid='" & MySqlHelper.EscapeString(If(BPArtOXID, "")) & "';"
         ' Read before any rule is evaluated, because the sync below needs the full list of stored
         ' links to decide what to delete.
-        MySQLFillDataset("oxobject2article", 542, "", SQLCmd, "")
+        MySQLFillDataset("oxobject2article", MySQLDataAdapter_oxobject2article, "", SQLCmd, "")
         For Each CrossRow As DataRow In MySQLDataset.Tables("oxobject2article").Rows
             CrossArtOXIDAlt.Add(StringNOTDBNull(CrossRow.Item("oxobjectid"), ""))
         Next
@@ -435,7 +435,7 @@ WeitermitnaechstemCross:
 
         'jetzt werden die aktuellen Verknüpfungen aus der Datenbank gezogen
         SQLCmd = "Select OXSHOPID from " & ZielTabelle & " where OXMAPOBJECTID = " & OXMAPID.ToString & ";"
-        MySQLFillDataset("OX2SHOP", 543, "", SQLCmd, "")
+        MySQLFillDataset("OX2SHOP", MySQLDataAdapter_OX2Shop, "", SQLCmd, "")
         If IsNothing(MySQLDataset.Tables("OX2SHOP")) = False Then
             For Each SHOPROW As DataRow In MySQLDataset.Tables("OX2SHOP").Rows
                 VorhandeneZuweisungen.Add(IntegerNotDBNull(SHOPROW.Item("OXSHOPID"), 0))

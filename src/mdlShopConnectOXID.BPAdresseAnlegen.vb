@@ -231,7 +231,7 @@ Partial Module mdlShopConnectOXID
         Protokoll.WriteEntryProcedure(SQLZeile, 10)
         ' Both modes fill the same dataset table "oxuser", and every later read uses Rows(0) of
         ' it.
-        If MySQLFillDataset("oxuser", 350, "", SQLZeile, "") = False Then
+        If MySQLFillDataset("oxuser", MySQLDataAdapter_OXUser, "", SQLZeile, "") = False Then
             Protokoll.WriteEntryProcedure("Die MySQL Abfrage hat einen Fehler verursacht." & vbCrLf & SQLZeile, 999)
             Return "-1"
         End If

@@ -53,7 +53,7 @@ Partial Module mdlShopConnectOXID
         If IsIde() Then
             Protokoll.WriteEntryProcedure(Sql, 999)
         End If
-        If MySQLFillDataset("oxorder", 370, "", Sql, "") = False Then
+        If MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", Sql, "") = False Then
             Text = "-1"
             Return Text
         End If
@@ -237,7 +237,7 @@ Partial Module mdlShopConnectOXID
         strSql &= TableNameShopware & " on (oxobject2seodata.oxobjectid = " & TableNameShopware & ".oxid)"
         strSql &= " where oxobject2seodata.oxobjectid IS NULL"
 
-        MySQLFillDataset("oxobject2seodata", 490, "", strSql, "")
+        MySQLFillDataset("oxobject2seodata", MySQLDataAdapter_OXObject2seodata, "", strSql, "")
 
         ' Each row uses language 0 and empty keywords and description.
         strSql = "Insert into oxobject2seodata (oxobjectid,oxshopid,oxlang,oxkeywords,oxdescription) values "

@@ -71,7 +71,7 @@ Partial Module mdlShopConnectOXID
         If IsIde() Then
             Protokoll.WriteEntryProcedure(SQLStmt, 999)
         End If
-        If Not MySQLFillDataset("oxorder", 370, "", SQLStmt, "") Then
+        If Not MySQLFillDataset("oxorder", MySQLDataAdapter_OXOrder, "", SQLStmt, "") Then
             BPVorgang_Anlegen = "-1"
             Exit Function
         End If

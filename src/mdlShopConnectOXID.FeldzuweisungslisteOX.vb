@@ -118,7 +118,7 @@ Partial Module mdlShopConnectOXID
         Feldzuweisungsbelegung.Clear()
 
         For Each Zieltabelle As String In Zieltabellen
-            If Not MySQLFillDataset("ALLEFELDER", 300, "", "Show columns from " & Zieltabelle, "") Then
+            If Not MySQLFillDataset("ALLEFELDER", MySQLDataAdapter_AlleFelder, "", "Show columns from " & Zieltabelle, "") Then
                 Meldung = "Konnte keine Feldliste für Tabelle: " & Zieltabelle & " einlesen. Bitte prüfen Sie das Protokoll."
                 Protokoll.WriteEntry(Meldung, 999)
                 MessageBox.Show(Meldung)

@@ -224,7 +224,7 @@ Wiedereinsprung:
         Dim Feldzuweisungsabfrage As String
         Dim Feldzuweisungsid As Integer
         Dim Gruppenfelder As New HashSet(Of String)
-        MySQLFillDataset("OXGROUPS", 0375, "", S, "")
+        MySQLFillDataset("OXGROUPS", MySQLDataAdapter_OXGroups, "", S, "")
         If IsNothing(MySQLDataset.Tables("OXGROUPS")) Then
             MessageBox.Show("Es gab einen Fehler beim Versuch die Tabelle oxgroups auszulesen...")
             Exit Sub
@@ -294,7 +294,7 @@ Wiedereinsprung:
             Case "ARTIKEL"
                 Feldzuweisungsabfrage = "select Feldname from Feldzuweisungen where Feldname like 'SCOARTGRP_%' AND INVISIBLE=0;"
         End Select
-        FBFillDataset("Feldzuweisungen", 0120, "", Feldzuweisungsabfrage, "", Nothing, Nothing)
+        FBFillDataset("Feldzuweisungen", FBDataAdapter_FELDZUWEISUNGEN, "", Feldzuweisungsabfrage, "", Nothing, Nothing)
         For Each row As DataRow In FBDataset.Tables("Feldzuweisungen").Rows
 
             ' Fields that still match a current group are taken out of the set. The rest are

@@ -290,7 +290,7 @@ Partial Module mdlShopConnectOXID
                 ' and a Contains test would not tell them apart.
                 If (ZielFeldname = "ARTIKEL.SCO_ZIELSHOP") Or (ZielFeldname = "ALLEFELDER") Then
                     Dim strSQl As String = "select OXID,OXNAME from oxshops;"
-                    If MySQLFillDataset("oxshops", 376, "", strSQl, "") = True Then
+                    If MySQLFillDataset("oxshops", MySQLDataAdapter_OXShops, "", strSQl, "") = True Then
                         For Each MySQLDataRow As DataRow In MySQLDataset.Tables("oxshops").Rows
                             ' Dots and spaces are removed from the shop name to form the field
                             ' name. The value is the shop's oxid.
@@ -308,7 +308,7 @@ Partial Module mdlShopConnectOXID
 
                 If (ZielFeldname = "ARTIKELKATEGORIEN.SCO_ZIELSHOP") Or (ZielFeldname = "ALLEFELDER") Then
                     Dim strSQl As String = "select OXID,OXNAME from oxshops;"
-                    If MySQLFillDataset("oxshops", 376, "", strSQl, "") = True Then
+                    If MySQLFillDataset("oxshops", MySQLDataAdapter_OXShops, "", strSQl, "") = True Then
                         For Each MySQLDataRow As DataRow In MySQLDataset.Tables("oxshops").Rows
                             LL.Fields.Add("ARTIKELKATEGORIENSHOP:" & MySQLDataRow.Item("OXNAME").ToString.Replace(".", "").Replace(" ", ""), StringNOTDBNull(MySQLDataRow.Item("oxid"), ""))
                         Next
@@ -324,7 +324,7 @@ Partial Module mdlShopConnectOXID
 
                 If (ZielFeldname = "ADRESSEN.SCO_ZIELSHOP") Or (ZielFeldname = "ALLEFELDER") Then
                     Dim strSQl As String = "select OXID,OXNAME from oxshops;"
-                    If MySQLFillDataset("oxshops", 376, "", strSQl, "") = True Then
+                    If MySQLFillDataset("oxshops", MySQLDataAdapter_OXShops, "", strSQl, "") = True Then
                         For Each MySQLDataRow As DataRow In MySQLDataset.Tables("oxshops").Rows
                             LL.Fields.Add("ADRESSEN:" & MySQLDataRow.Item("OXNAME").ToString.Replace(".", "").Replace(" ", ""), StringNOTDBNull(MySQLDataRow.Item("oxid"), ""))
                         Next

@@ -206,7 +206,7 @@ Partial Module mdlShopConnectOXID
         bekanntestatushash.Clear()
         sqlstring = "select oxvarname, oxvartype,  DECODE( oxvarvalue, 'fq45QS09_fqyx09239QQ')  as oxvarvalue from oxconfig where oxshopid = '" & OXBasisShopID & "' and " & _
                         " OXVARNAME='aOrderfolder';"
-        MySQLFillDataset("oxconfig", 520, "", sqlstring)
+        MySQLFillDataset("oxconfig", mySQLDataAdapter_OXConfig, "", sqlstring)
         Try
             ' Tables("oxconfig") returns Nothing when the fill did not create the table, so
             ' reading Rows throws. That case is treated as a failure.
