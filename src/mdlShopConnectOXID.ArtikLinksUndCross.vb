@@ -285,8 +285,8 @@ Partial Module mdlShopConnectOXID
         Dim BenötigteZuweisungsVariablen As New HashSet(Of String)
         Dim Crosszuweisungen As String = HashGetFeldzuweisung("oxobject2article.artikreferenzuebernehmen", "")
         ' Holds the IDCrypto program parameter as text. It is passed straight to
-        ' GenerateIDfromBPID at 315.
-        Dim UseIDCrypto As String = StringNOTDBNull(FBHashGetProgrammParameter("IDCrypto", mdlFBDatenbank.FBProgramParameterType.STRING), "")
+        ' GenerateIDfromBPID.
+        Dim IDCrypto As String = StringNOTDBNull(FBHashGetProgrammParameter("IDCrypto", mdlFBDatenbank.FBProgramParameterType.STRING), "")
 
         ArtikBenoetigteAbfragevariablen.Clear()
         ArtikBenoetigteAbfragevariablen.Add("oxobject2article")
@@ -349,7 +349,7 @@ Partial Module mdlShopConnectOXID
                         Protokoll.WriteErrorEntry(Meldung)
                     Else
                         If BooleanNotDBnull(FBHashGetProgrammParameter("UseIDCrypto", mdlFBDatenbank.FBProgramParameterType.BOOLEAN), False) = True Then
-                            CrossOXID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL2, CLng(BPArtikel2.Fields("id").Value), UseIDCrypto, 1)
+                            CrossOXID = GenerateIDfromBPID(BPTabellenname_Auswahl.ARTIKEL2, CLng(BPArtikel2.Fields("id").Value), IDCrypto, 1)
                         Else
                             CrossOXID = StringNOTDBNull(BPArtikel2.Fields(FBHashGetProgrammParameter("BPARTSelFeld_WSHOPID", mdlFBDatenbank.FBProgramParameterType.STRING).ToString).Text, "").Trim
                         End If

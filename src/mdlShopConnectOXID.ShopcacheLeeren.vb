@@ -23,13 +23,6 @@ Partial Module mdlShopConnectOXID
         BGWShopcache_Leeren.WorkerReportsProgress = True
         BGWShopcache_Leeren.WorkerSupportsCancellation = False
 
-        If BGWShopcache_Leeren.IsBusy Then
-            BGWShopcache_Leeren.Dispose()
-            BGWShopcache_Leeren = New BackgroundWorker
-            BGWShopcache_Leeren.WorkerReportsProgress = True
-            BGWShopcache_Leeren.WorkerSupportsCancellation = False
-        End If
-
         ' Silent travels as the worker argument and is read back from e.Argument in DoWork.
         BGWShopcache_Leeren.RunWorkerAsync(Silent)
 
