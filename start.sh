@@ -65,7 +65,7 @@ XML
 #   start_firebird <CommonAppDataFolder>
 # Idempotent, as root on Debian 12: installs firebird3.0-server if missing, starts the server
 # (fbguard, as the package's init script does; there is no systemd here) on localhost:3050, sets
-# SYSDBA's password to masterkey (the program logs in as SYSDBA/masterkey), creates the database
+# SYSDBA's password to masterkey (the program's default login), creates the database
 # file from src/Datenbank/ShopConnectOXID.sql when it is missing, and writes
 # <CommonAppDataFolder>/Datenbank/ShopConnectOXID.INI ([Database] FBServer, DATABASEALIAS).
 # The schema script is $FB_SCHEMA, by default $ROOT/src/Datenbank/ShopConnectOXID.sql.

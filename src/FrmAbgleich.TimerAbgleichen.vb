@@ -146,7 +146,7 @@ Partial Public Class FrmAbgleich
                 'Programmdauer aktualisieren
                 If Status_Artikelabgleich <> Abgleich_Status.GESTARTET Then
                     UpDateSyncZeit = FBHashGetProgrammParameter("SYNCZEIT_ARTIK_LTZERFOLG", FBProgramParameterType.DATE)
-                    If IsNothing(UpDateSyncZeit) Then
+                    If UpDateSyncZeit = Nothing Then
                         Abgleich_DGVStatus_Eintragen(DGVStatustabelle.ARTIKEL, "Verbindung zur Datenbank getrennt. SCO muss neu gestartet werden", Meldungsfarbe.rot)
                         TimerAbgleichen.Stop()
                         Exit Sub
@@ -159,7 +159,7 @@ Partial Public Class FrmAbgleich
 
                 If Status_BestellungAbgleich <> Abgleich_Status.GESTARTET Then
                     DownDateSyncZeit = FBHashGetProgrammParameter("SYNCZEIT_BESTELLUNGEN_LTZERFOLG", FBProgramParameterType.DATE)
-                    If IsNothing(DownDateSyncZeit) Then
+                    If DownDateSyncZeit = Nothing Then
                         Abgleich_DGVStatus_Eintragen(DGVStatustabelle.BESTELLUNG, "Verbindung zur Datenbank getrennt. SCO muss neu gestartet werden", Meldungsfarbe.rot)
                         TimerAbgleichen.Stop()
                         Exit Sub

@@ -14,9 +14,6 @@ Partial Class FrmEinstAllgMySQL
         Dim TabelleOK As Boolean = False
         Try
             TabelleOK = OXID_Check_shopconnect_Table()
-            ' When the table is new, OXID_Check_shopconnect_Table sends its CREATE TABLE twice and
-            ' reports the second one's failure; a second pass finds the table and adds the indexes.
-            If Not TabelleOK AndAlso MySQLExistsTable("shopconnect") Then TabelleOK = OXID_Check_shopconnect_Table()
             TabelleOK = TabelleOK AndAlso OXID_Check_shopconnect_Collation()
         Catch ex As Exception
             Protokoll.WriteErrorEntry("Cmd4_SCODBTabelleTest_Click: " & ex.Message)

@@ -1,8 +1,8 @@
 Public Class FrmEinstSyncArtikStaffelpreise
 
     ''' <summary>
-    ''' The price box focused last; SetVorschau and CmdLL_FX_Click act on it. It is Nothing until a
-    ''' TXTOX box first gets focus.
+    ''' The price box focused last; SetVorschau and CmdLL_FX_Click act on it. Shown sets it to
+    ''' txtOXAMOUNT0 until a TXTOX box gets focus.
     ''' </summary>
     Dim AktuellesControl As Control
 
@@ -122,7 +122,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
 
         ' Feldname is compared case-sensitively against lower-case names. A box with no matching
         ' row keeps the text it had, so it is not cleared when the group changes. Each Text
-        ' assignment fires PreisTextChanged, so SetVorschau writes the focused box, if any, back
+        ' assignment fires PreisTextChanged, so SetVorschau writes AktuellesControl, if any, back
         ' under the group now selected in ComboPriceGroup.
         For Each r As DataRow In FBDataset.Tables("Feldzuweisungen_oxprice2article").Rows
             If StringNOTDBNull(r("FELDNAME"), "") = "oxamount0" Then
@@ -403,7 +403,7 @@ Public Class FrmEinstSyncArtikStaffelpreise
                 AddHandler ctl2.KeyDown, AddressOf PreisKeyDown
                 AddHandler ctl2.TextChanged, AddressOf PreisTextChanged
             End If
-            If ctl2.Name.ToUpper = "OXAMOUNT0" Then
+            If ctl2.Name.ToUpper = "TXTOXAMOUNT0" Then
                 AktuellesControl = ctl2
             End If
 
@@ -476,8 +476,8 @@ Public Class FrmEinstSyncArtikStaffelpreise
         Else
             lblVorschautext.Text = ""
         End If
-        ' Focus fires PreisGotFocus, which makes txtOXAMOUNT0 AktuellesControl before SetVorschau
-        ' runs. When the boxes are disabled, focus fails and AktuellesControl is not set here.
+        ' Focus fires PreisGotFocus, which marks txtOXAMOUNT0 before SetVorschau runs. When the
+        ' boxes are disabled, focus fails and AktuellesControl stays txtOXAMOUNT0 from above.
         txtOXAMOUNT0.Focus()
         SetVorschau()
 

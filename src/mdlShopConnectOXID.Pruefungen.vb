@@ -163,6 +163,7 @@ Partial Module mdlShopConnectOXID
             End Try
         Next
         Protokoll.WriteEntryProcedure("Thumbnails im " & Bildordner & " wurden gelöscht." & sw2.ElapsedMilliseconds.ToString, 10)
+        Return True
     End Function
     ''' <summary>
     ''' Sets all seven QuickUpdateNo* program parameters back to False.
@@ -321,7 +322,6 @@ Partial Module mdlShopConnectOXID
                         " changetime timestamp NOT NULL DEFAULT CURRENT_TIMESTAMP ON UPDATE CURRENT_TIMESTAMP," &
                         " PRIMARY KEY(id)" &
                         ") ENGINE = InnoDB;"
-            Call MySQLExecuteSQLNonQuery(sqlString)
             Erg = MySQLExecuteSQLNonQuery(sqlString)
             If Not Erg Then
                 sqlString = "Fehler beim Erstellen der eigenen shopconnect Datenbanktabelle in der OXID Datenbank"

@@ -344,8 +344,9 @@ Partial Module mdlShopConnectOXID
             Protokoll.WriteEntryProcedure(Meldung, 999)
         End If
 
-        FBcsb.UserID = "SYSDBA"
-        FBcsb.Password = "masterkey"
+        ' The database user comes from the INI file; without one, the Firebird default account.
+        FBcsb.UserID = New INIAccess().INIRead(myINIDatei, "Database", "FBUser", "SYSDBA")
+        FBcsb.Password = New INIAccess().INIRead(myINIDatei, "Database", "FBPassword", "masterkey")
         FBcsb.Dialect = 3
         FBcsb.Charset = "NONE"
         ' 3050 is the standard Firebird port.

@@ -338,6 +338,7 @@ Public Class FeldzuweisungTests
         Dim Alt As Dictionary(Of Integer, Object) = Zuweisungen_merken("oxprice2article")
         Dim AltUebertragen As Object = FBGetProgrammParameter("ArtikStaffelpreiseuebertragen", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)
         Dim AltMitGruppe As Object = FBGetProgrammParameter("ARTIKStaffelpreisMitPriceGroup", FBProgramParameterType.BOOLEAN, "APPPARAMETER", Nothing)
+        FBSetProgrammParameter("ArtikStaffelpreiseuebertragen", FBProgramParameterType.BOOLEAN, False, "APPPARAMETER", Nothing)
         Dim Form As New FrmEinstSyncArtikStaffelpreise()
         Try
             Seite_oeffnen(Form)
@@ -346,6 +347,9 @@ Public Class FeldzuweisungTests
             Form.ComboBPVorschauDemoArtikNr.Text = "KB-500"
             Antworten(Sub() Warten(1400), {}, Form)
             Form.chkArtikStaffelpreiseuebertragen.Checked = True
+            ' The page opened with the boxes disabled, so none has had focus: fx works on tier 0 "ab Menge".
+            Formeldialog_beantworten(Sub() Form.cmdLL_FX.PerformClick(), "1", Form)
+            Assert.Equal("1", Form.txtOXAMOUNT0.Text)
             Form.txtOXADDABS0.Focus()
             Antworten(Sub() Warten(200), {}, Form)
             Formeldialog_beantworten(Sub() Form.cmdLL_FX.PerformClick(), "Round(ARTIKEL.VkPr * 0.9, 2)", Form)

@@ -248,6 +248,21 @@ Public Class OXIDDatenbankTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Einstellungen_Schritt_4_legt_die_fehlende_Tabelle_shopconnect_an()
+        Shop("RENAME TABLE shopconnect TO shopconnect_scot7")
+        Try
+            Using Seite As FrmEinstAllgMySQL = MySQLSeite()
+                Schritte_2_bis_4(Seite)
+                Assert.Equal(Color.LightGreen, Seite.TxtSCODBTabelleTest.BackColor)
+            End Using
+            Assert.True(MySQLExistsTable("shopconnect"))
+        Finally
+            Shop("DROP TABLE IF EXISTS shopconnect")
+            Shop("RENAME TABLE shopconnect_scot7 TO shopconnect")
+        End Try
+    End Sub
+
 #End Region
 
 #Region "Statistik"

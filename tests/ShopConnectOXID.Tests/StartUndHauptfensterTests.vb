@@ -353,6 +353,25 @@ Public Class StartUndHauptfensterTests
     End Sub
 
     <Fact>
+    Public Sub Start_nimmt_den_Datenbankbenutzer_aus_der_INI()
+        Dim Bisher As FbConnectionStringBuilder = FBcsb
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "sco-ini-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(Ordner, "Datenbank"))
+        File.WriteAllText(Path.Combine(Ordner, "Datenbank", "ShopConnectOXID.INI"),
+                          "[Database]" & vbLf & "FBServer=localhost" & vbLf & "DATABASEALIAS=" & Datenbank.Datei & vbLf & "FBUser=SCOADMIN" & vbLf & "FBPassword=geheim" & vbLf)
+        mdlAllgemein.CommonAppDataFolder = Ordner
+        Try
+            FB_Database_Connectionstring()
+            Assert.Equal("SCOADMIN", FBcsb.UserID)
+            Assert.Equal("geheim", FBcsb.Password)
+        Finally
+            mdlAllgemein.CommonAppDataFolder = TestUmgebung.DatenOrdner
+            FBcsb = Bisher
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Anmeldung_mit_unbekannter_Firma_wird_abgewiesen()
         Datenbank.Einstellen(Sub()
                                  FBSetProgrammParameter("BPAnmeldename", FBProgramParameterType.STRING, "Unbekannte Firma,SC", "APPPARAMETER", Nothing)
