@@ -786,6 +786,7 @@ Public Class AbgleichTests
     <Fact>
     Public Sub Zeitautomatik_gleicht_gleich_ab_und_plant_den_naechsten_Abgleich()
         Abgleich_oeffnen()
+        Dim Vorher As Date = Now
         Ja_sagen(Sub()
                      Fenster.ChkZeitautomatikUpload.Checked = True
                      Warten(300)
@@ -793,7 +794,8 @@ Public Class AbgleichTests
         ' Ticking it starts the upload at once; the next one comes after the interval.
         Assert.Equal(Today, CDate(Parameter("SYNCZEIT_ARTIK_LTZERFOLG", FBProgramParameterType.DATE)).Date)
         Assert.Equal(1L, MariaDB_Anzahl("select count(*) from oxarticles where OXARTNUM='KM-200'"))
-        Assert.StartsWith("Zeitautomatik - Abgleich: " & Format(Now.AddMinutes(1), "HH:mm"), Fenster.ChkZeitautomatikUpload.Text)
+        ' The slot is the minute of the tick that started the upload, which may lie before a minute change.
+        Assert.True({Vorher, Now}.Any(Function(t) Fenster.ChkZeitautomatikUpload.Text.StartsWith("Zeitautomatik - Abgleich: " & Format(t.AddMinutes(1), "HH:mm"))), Fenster.ChkZeitautomatikUpload.Text)
         Fenster.ChkZeitautomatikUpload.Checked = False
         Assert.Equal("Zeitautomatik deaktiviert.", Fenster.ChkZeitautomatikUpload.Text)
         Assert.Equal(Abgleich_Status.AUS, Status_Artikelabgleich)
