@@ -31,7 +31,7 @@ Public Class BueroPlusTests
         FBHashProgrammParameter.Clear()
         If Not IsNothing(MySQLVerbindung) Then MySQLVerbindung.Close()
         Assert.True(Mysql_CheckTableState(), "MySQL: " & mdlAllgemein.Meldung)
-        ' As the page "OXID MySQL" does; its first run reports an error although it creates the table.
+        ' As the page "OXID MySQL" does.
         OXID_Check_shopconnect_Table()
         Assert.True(MySQLExistsTable("shopconnect"))
     End Sub

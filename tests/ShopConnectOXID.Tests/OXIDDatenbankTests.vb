@@ -26,7 +26,6 @@ Public Class OXIDDatenbankTests
         Auf_MariaDB_einstellen()
         AnzeigeFormular = Nothing
         Assert.Equal("", MySQLConnectToDatabase(GetMySQLZugangsdaten(True), False))
-        If Not MySQLExistsTable("shopconnect") Then OXID_Check_shopconnect_Table()
         Assert.True(OXID_Check_shopconnect_Table(), "shopconnect")
         Aufraeumen()
     End Sub
